@@ -1,0 +1,243 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmRetOblig
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmRetOblig))
+        Me.toDt = New System.Windows.Forms.TextBox()
+        Me.fromDt = New System.Windows.Forms.TextBox()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.OKBtn = New System.Windows.Forms.Button()
+        Me.CancelBtn = New System.Windows.Forms.Button()
+        Me.optAllOb = New System.Windows.Forms.RadioButton()
+        Me.optOpenOb = New System.Windows.Forms.RadioButton()
+        Me.optFullOb = New System.Windows.Forms.RadioButton()
+        Me.GroupBox2 = New System.Windows.Forms.GroupBox()
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.vrn = New System.Windows.Forms.TextBox()
+        Me.CompName = New System.Windows.Forms.TextBox()
+        Me.Label5 = New System.Windows.Forms.Label()
+        Me.ChangeVRBtn = New System.Windows.Forms.Button()
+        Me.GroupBox2.SuspendLayout()
+        Me.GroupBox1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'toDt
+        '
+        Me.toDt.Location = New System.Drawing.Point(114, 196)
+        Me.toDt.Name = "toDt"
+        Me.toDt.Size = New System.Drawing.Size(100, 20)
+        Me.toDt.TabIndex = 5
+        '
+        'fromDt
+        '
+        Me.fromDt.Location = New System.Drawing.Point(114, 168)
+        Me.fromDt.Name = "fromDt"
+        Me.fromDt.Size = New System.Drawing.Size(100, 20)
+        Me.fromDt.TabIndex = 3
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(15, 199)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(81, 13)
+        Me.Label1.TabIndex = 4
+        Me.Label1.Text = "Return To Date"
+        '
+        'Label3
+        '
+        Me.Label3.AutoSize = True
+        Me.Label3.Location = New System.Drawing.Point(15, 171)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(91, 13)
+        Me.Label3.TabIndex = 2
+        Me.Label3.Text = "Return From Date"
+        '
+        'OKBtn
+        '
+        Me.OKBtn.Location = New System.Drawing.Point(233, 215)
+        Me.OKBtn.Name = "OKBtn"
+        Me.OKBtn.Size = New System.Drawing.Size(75, 23)
+        Me.OKBtn.TabIndex = 6
+        Me.OKBtn.Text = "OK"
+        Me.OKBtn.UseVisualStyleBackColor = True
+        '
+        'CancelBtn
+        '
+        Me.CancelBtn.Location = New System.Drawing.Point(314, 215)
+        Me.CancelBtn.Name = "CancelBtn"
+        Me.CancelBtn.Size = New System.Drawing.Size(75, 23)
+        Me.CancelBtn.TabIndex = 7
+        Me.CancelBtn.Text = "Cancel"
+        Me.CancelBtn.UseVisualStyleBackColor = True
+        '
+        'optAllOb
+        '
+        Me.optAllOb.AutoSize = True
+        Me.optAllOb.Location = New System.Drawing.Point(6, 16)
+        Me.optAllOb.Name = "optAllOb"
+        Me.optAllOb.Size = New System.Drawing.Size(91, 17)
+        Me.optAllOb.TabIndex = 0
+        Me.optAllOb.Text = "All Obligations"
+        Me.optAllOb.UseVisualStyleBackColor = True
+        '
+        'optOpenOb
+        '
+        Me.optOpenOb.AutoSize = True
+        Me.optOpenOb.Checked = True
+        Me.optOpenOb.Location = New System.Drawing.Point(118, 16)
+        Me.optOpenOb.Name = "optOpenOb"
+        Me.optOpenOb.Size = New System.Drawing.Size(106, 17)
+        Me.optOpenOb.TabIndex = 1
+        Me.optOpenOb.TabStop = True
+        Me.optOpenOb.Text = "Open Obligations"
+        Me.optOpenOb.UseVisualStyleBackColor = True
+        '
+        'optFullOb
+        '
+        Me.optFullOb.AutoSize = True
+        Me.optFullOb.Location = New System.Drawing.Point(245, 16)
+        Me.optFullOb.Name = "optFullOb"
+        Me.optFullOb.Size = New System.Drawing.Size(115, 17)
+        Me.optFullOb.TabIndex = 2
+        Me.optFullOb.Text = "Fulfilled Obligations"
+        Me.optFullOb.UseVisualStyleBackColor = True
+        '
+        'GroupBox2
+        '
+        Me.GroupBox2.Controls.Add(Me.optFullOb)
+        Me.GroupBox2.Controls.Add(Me.optOpenOb)
+        Me.GroupBox2.Controls.Add(Me.optAllOb)
+        Me.GroupBox2.Location = New System.Drawing.Point(12, 104)
+        Me.GroupBox2.Name = "GroupBox2"
+        Me.GroupBox2.Size = New System.Drawing.Size(377, 47)
+        Me.GroupBox2.TabIndex = 1
+        Me.GroupBox2.TabStop = False
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Controls.Add(Me.Label2)
+        Me.GroupBox1.Controls.Add(Me.vrn)
+        Me.GroupBox1.Controls.Add(Me.CompName)
+        Me.GroupBox1.Controls.Add(Me.Label5)
+        Me.GroupBox1.Controls.Add(Me.ChangeVRBtn)
+        Me.GroupBox1.Location = New System.Drawing.Point(12, 12)
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.Size = New System.Drawing.Size(377, 86)
+        Me.GroupBox1.TabIndex = 0
+        Me.GroupBox1.TabStop = False
+        Me.GroupBox1.Text = "Selected VAT Registration"
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Location = New System.Drawing.Point(3, 50)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(68, 13)
+        Me.Label2.TabIndex = 2
+        Me.Label2.Text = "VAT Reg No"
+        '
+        'vrn
+        '
+        Me.vrn.Location = New System.Drawing.Point(102, 47)
+        Me.vrn.Name = "vrn"
+        Me.vrn.ReadOnly = True
+        Me.vrn.Size = New System.Drawing.Size(111, 20)
+        Me.vrn.TabIndex = 3
+        Me.vrn.TabStop = False
+        '
+        'CompName
+        '
+        Me.CompName.Location = New System.Drawing.Point(102, 19)
+        Me.CompName.Name = "CompName"
+        Me.CompName.ReadOnly = True
+        Me.CompName.Size = New System.Drawing.Size(258, 20)
+        Me.CompName.TabIndex = 1
+        Me.CompName.TabStop = False
+        '
+        'Label5
+        '
+        Me.Label5.AutoSize = True
+        Me.Label5.Location = New System.Drawing.Point(3, 22)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(82, 13)
+        Me.Label5.TabIndex = 0
+        Me.Label5.Text = "Company Name"
+        '
+        'ChangeVRBtn
+        '
+        Me.ChangeVRBtn.Location = New System.Drawing.Point(257, 45)
+        Me.ChangeVRBtn.Name = "ChangeVRBtn"
+        Me.ChangeVRBtn.Size = New System.Drawing.Size(103, 23)
+        Me.ChangeVRBtn.TabIndex = 4
+        Me.ChangeVRBtn.Text = "Change"
+        Me.ChangeVRBtn.UseVisualStyleBackColor = True
+        '
+        'frmRetOblig
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(406, 257)
+        Me.Controls.Add(Me.GroupBox1)
+        Me.Controls.Add(Me.CancelBtn)
+        Me.Controls.Add(Me.OKBtn)
+        Me.Controls.Add(Me.toDt)
+        Me.Controls.Add(Me.fromDt)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.GroupBox2)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "frmRetOblig"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "   Retrieve VAT Obligations"
+        Me.GroupBox2.ResumeLayout(False)
+        Me.GroupBox2.PerformLayout()
+        Me.GroupBox1.ResumeLayout(False)
+        Me.GroupBox1.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+
+    Friend WithEvents toDt As System.Windows.Forms.TextBox
+    Friend WithEvents fromDt As System.Windows.Forms.TextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents OKBtn As System.Windows.Forms.Button
+    Friend WithEvents CancelBtn As System.Windows.Forms.Button
+    Friend WithEvents optAllOb As System.Windows.Forms.RadioButton
+    Friend WithEvents optOpenOb As System.Windows.Forms.RadioButton
+    Friend WithEvents optFullOb As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents vrn As System.Windows.Forms.TextBox
+    Friend WithEvents CompName As System.Windows.Forms.TextBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents ChangeVRBtn As System.Windows.Forms.Button
+End Class
