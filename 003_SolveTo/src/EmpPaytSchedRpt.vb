@@ -48,25 +48,25 @@ Public Class EmpPaytSchedRpt
 
     Public ReadOnly Property FromDate_yyyyMMdd() As String
         Get
-            Return convertors.FormatXD(m_FromDate)
+            Return GlobalProcs.FormatXD(m_FromDate)
         End Get
     End Property
 
     Public ReadOnly Property ToDate_yyyyMMdd() As String
         Get
-            Return convertors.FormatXD(m_ToDate)
+            Return GlobalProcs.FormatXD(m_ToDate)
         End Get
     End Property
 
     Public ReadOnly Property FromDate_ddMMyyyy() As String
         Get
-            Return convertors.FormatD(m_FromDate)
+            Return GlobalProcs.FormatD(m_FromDate)
         End Get
     End Property
 
     Public ReadOnly Property ToDate_ddMMyyyy() As String
         Get
-            Return convertors.FormatD(m_ToDate)
+            Return GlobalProcs.FormatD(m_ToDate)
         End Get
     End Property
 
@@ -135,7 +135,7 @@ Public Class EmpPaytSchedRpt
     Public Sub Add(DR As OleDb.OleDbDataReader)
         ' Each DR value is joined to "", so a DBNull reads as empty text. An empty PmtDate keys a
         ' section "" that sorts before every date, and text CDate cannot read throws.
-        Dim K As String = convertors.FormatXD(CStr("") & DR("PmtDate"))
+        Dim K As String = GlobalProcs.FormatXD(CStr("") & DR("PmtDate"))
         Dim Sect As Sect
         If Sects.ContainsKey(K) Then
             Sect = Sects.Item(K)
@@ -196,11 +196,11 @@ Public Class EmpPaytSchedRpt
     ''' </summary>
     Public ReadOnly Property DataRow As String()
         Get
-            Return {"Total", "", convertors.FormatC(f_GTNet),
-                    convertors.FormatC(f_GTTax),
-                    convertors.FormatC(f_GTNI),
-                    convertors.FormatC(f_GTPension),
-                    convertors.FormatC(f_GTStudentLn)}
+            Return {"Total", "", GlobalProcs.FormatC(f_GTNet),
+                    GlobalProcs.FormatC(f_GTTax),
+                    GlobalProcs.FormatC(f_GTNI),
+                    GlobalProcs.FormatC(f_GTPension),
+                    GlobalProcs.FormatC(f_GTStudentLn)}
         End Get
     End Property
     ''' <summary>
@@ -263,7 +263,7 @@ Public Class EmpPaytSchedRpt
         Public Sub New(ByVal DR As OleDb.OleDbDataReader)
             f_Employee = CStr("") & DR("Name")
             ' Held as yyyy-MM-dd and shown as dd/MM/yyyy by DataRow.
-            f_PmtDate = convertors.FormatXD(CStr("") & DR("PmtDate"))
+            f_PmtDate = GlobalProcs.FormatXD(CStr("") & DR("PmtDate"))
             f_NetAmt = CDecS(CStr("") & DR("Net"))
             f_Tax = CDecS(CStr("") & DR("PAYETax"))
             f_NI = CDecS(CStr("") & DR("TotalNIC"))
@@ -273,12 +273,12 @@ Public Class EmpPaytSchedRpt
         Public ReadOnly Property DataRow As String()
             Get
                 Return {f_Employee,
-                        convertors.FormatD(f_PmtDate),
-                        convertors.FormatC(f_NetAmt),
-                        convertors.FormatC(f_Tax),
-                        convertors.FormatC(f_NI),
-                        convertors.FormatC(f_Pension),
-                        convertors.FormatC(f_StudentLn)}
+                        GlobalProcs.FormatD(f_PmtDate),
+                        GlobalProcs.FormatC(f_NetAmt),
+                        GlobalProcs.FormatC(f_Tax),
+                        GlobalProcs.FormatC(f_NI),
+                        GlobalProcs.FormatC(f_Pension),
+                        GlobalProcs.FormatC(f_StudentLn)}
             End Get
         End Property
 
@@ -335,11 +335,11 @@ Public Class EmpPaytSchedRpt
         End Function
         Public ReadOnly Property DataRow As String()
             Get
-                Return {"Totals", "", convertors.FormatC(f_Net),
-                        convertors.FormatC(f_Tax),
-                        convertors.FormatC(f_NI),
-                        convertors.FormatC(f_Pension),
-                        convertors.FormatC(f_StudentLn)}
+                Return {"Totals", "", GlobalProcs.FormatC(f_Net),
+                        GlobalProcs.FormatC(f_Tax),
+                        GlobalProcs.FormatC(f_NI),
+                        GlobalProcs.FormatC(f_Pension),
+                        GlobalProcs.FormatC(f_StudentLn)}
             End Get
         End Property
     End Class
