@@ -56,6 +56,31 @@ Public Class SolveToTests
     End Sub
 
     <Fact>
+    Public Sub EmpPaytSchedRpt_GroupsRowsByPaymentDateInDateOrderWithSectionAndGrandTotals()
+        Dim Con As New OleDb.OleDbConnection("Provider=Microsoft.Jet.Oledb.4.0;Data Source=" & TestData.BlankDatabase())
+        Con.Open()
+        Call New OleDb.OleDbCommand("CREATE TABLE Payts ([Name] TEXT(50), [PmtDate] DATE, [Net] CURRENCY, [PAYETax] CURRENCY, [TotalNIC] CURRENCY, " &
+            "[TotalPension] CURRENCY, [StudentLoan] CURRENCY, [TotNonNICTermPayt] CURRENCY)", Con).ExecuteNonQuery()
+        For Each V As String In {"'Ann', #5/31/2024#, 1500.5, 300, 120, 50, 0, 0", "'Bob', #4/30/2024#, 1000, 150, 60, 25, 10, 0",
+                                 "'Cy', #5/31/2024#, 1000, 200, 80, 30, NULL, 0"}
+            Call New OleDb.OleDbCommand("INSERT INTO Payts VALUES (" & V & ")", Con).ExecuteNonQuery()
+        Next
+        Dim Rpt As New EmpPaytSchedRpt("2024-04-06", "2024-06-05")
+        Dim DR As OleDb.OleDbDataReader = New OleDb.OleDbCommand("SELECT * FROM Payts ORDER BY [Name]", Con).ExecuteReader()
+        While DR.Read()
+            Rpt.Add(DR)
+        End While
+        DR.Close()
+        Con.Close()
+        Assert.Equal({"2024-04-30", "2024-05-31"}, Rpt.Sects.Keys.ToArray())
+        Dim May As EmpPaytSchedRpt.Sect = Rpt.Sects("2024-05-31")
+        Assert.Equal({"Ann", "31/05/2024", "1,500.50", "300.00", "120.00", "50.00", "0.00"}, May.Rows(0).DataRow)
+        Assert.Equal({"Totals", "", "2,500.50", "500.00", "200.00", "80.00", "0.00"}, May.DataRow)
+        Assert.Equal({"Total", "", "3,500.50", "650.00", "260.00", "105.00", "10.00"}, Rpt.DataRow)
+        Assert.Equal(105D, Rpt.PenProv)
+    End Sub
+
+    <Fact>
     Public Sub SetOnP32_TotalsStatutoryRecoveryAndTakesAllowanceOffAmountDue()
         Dim R As New P32Rec With {.PAYEIncTax = "1,000.00", .GrossNICs = "400", .AmountDue = "5000",
             .EmpAllow = "1200", .SMPRec = "10", .OSPPRec = "1", .ASPPRec = "2", .SAPRec = "3", .SPBPRec = "4",

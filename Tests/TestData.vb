@@ -1,0 +1,24 @@
+Imports System.Data.OleDb
+
+''' <summary>
+''' Data the tests share.
+''' </summary>
+Public Module TestData
+
+    ''' <summary>
+    ''' Makes "VAT Pro.mdb" in a new temporary folder from Blank VAT Pro.sql, as the install step
+    ''' makes the blank database, and returns its path.
+    ''' </summary>
+    Public Function BlankDatabase() As String
+        Dim Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "VATProTests", Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(Folder)
+        Dim Db As String = IO.Path.Combine(Folder, "VAT Pro.mdb")
+        IO.File.WriteAllBytes(Db, {})
+        Dim Con As New OleDbConnection("Provider=Microsoft.Jet.Oledb.4.0;Data Source=" & Db)
+        Con.Open()
+        Call New OleDbCommand(IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Blank VAT Pro.sql")), Con).ExecuteNonQuery()
+        Con.Close()
+        Return Db
+    End Function
+
+End Module
