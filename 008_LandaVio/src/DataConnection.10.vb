@@ -42,10 +42,10 @@ Partial Public Class DataConnection
         Dim Ret As New SubResponse
         Dim rdr As OleDbDataReader = Nothing
         Try
-            Dim enc As New Encryptor("YOUR_ENCRYPTION_KEY")
+            Dim enc As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             ' A subID of zero or below returns an empty SubResponse without touching the database.
             If subID > 0 Then
-                rdr = get_SubResponsRec(m_con, subID)
+                rdr = SubResponsRec(m_con, subID)
                 If rdr.Read Then
                     Ret.subID = subID
                     ' This result is discarded.
@@ -108,7 +108,7 @@ Partial Public Class DataConnection
     Public Function CreateImportRec(f As String, typ As String) As Long
         Dim Ret As Long = 0
         Try
-            Dim enc As New Encryptor("YOUR_ENCRYPTION_KEY")
+            Dim enc As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             Dim SQLB As New SQLBuilder
             SQLB.TableName = "Import"
             SQLB.IDName = "impID"
@@ -123,7 +123,7 @@ Partial Public Class DataConnection
             c.ExecuteNonQuery()
             ' The identity is read on the same connection straight after the insert, so it returns
             ' the impID of this row.
-            Ret = cLongS(get_IDENTITY(m_con))
+            Ret = cLongS(IDENTITY(m_con))
         Catch ex As Exception
             Throw ex
         End Try
@@ -133,9 +133,9 @@ Partial Public Class DataConnection
         Dim rdr As OleDbDataReader = Nothing
         lv.Items.Clear()
         Try
-            Dim enc As New Encryptor("YOUR_ENCRYPTION_KEY")
+            Dim enc As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             Dim lst As New List(Of ListViewItem)
-            rdr = get_ImportsforList(Connection)
+            rdr = ImportsforList(Connection)
             While rdr.Read
                 Dim ID As String = GetTextTest(rdr, "ImpID")
                 Dim lvi As New ListViewItem
@@ -179,9 +179,9 @@ Partial Public Class DataConnection
         Dim Ret As Boolean = False
         RM = ""
         Try
-            Dim ni1 As Long = get_NoImportedAlloceSale(m_con, impID)
-            Dim ni2 As Long = get_NoImportedAllocePurchases(m_con, impID)
-            Dim ni3 As Long = get_NoImportedSubmittedVRs(m_con, impID)
+            Dim ni1 As Long = NoImportedAlloceSale(m_con, impID)
+            Dim ni2 As Long = NoImportedAllocePurchases(m_con, impID)
+            Dim ni3 As Long = NoImportedSubmittedVRs(m_con, impID)
             ' Submitted returns are checked before allocations, so when both apply RM reports the
             ' submitted returns.
             If ni3 > 0 Then
@@ -226,7 +226,7 @@ Partial Public Class DataConnection
         Dim rdr As OleDbDataReader = Nothing
         Try
             Dim lst As New List(Of ListViewItem)
-            rdr = get_ProcFuncList(Connection)
+            rdr = ProcFuncList(Connection)
             While rdr.Read
                 Dim pf As New ProcFuncsRec
                 pf.Ref = "" & rdr("pfRef")
@@ -323,7 +323,7 @@ Partial Public Class DataConnection
         lv.Items.Clear()
         Try
             Dim lst As New List(Of ListViewItem)
-            rdr = get_LinkedVATRegs(Connection, sndRID, fName, fVRN, LinkedOnly)
+            rdr = LinkedVATRegs(Connection, sndRID, fName, fVRN, LinkedOnly)
             While rdr.Read
                 Dim ID As String = GetTextTest(rdr, "vrID")
                 Dim lvi As New ListViewItem
@@ -411,7 +411,7 @@ Partial Public Class DataConnection
         End Try
     End Sub
     Public Function CheckIsCashAcc(vrID As Long) As Boolean
-        Return get_IsCashAcc(Connection, vrID)
+        Return IsCashAcc(Connection, vrID)
     End Function
 #End Region
 

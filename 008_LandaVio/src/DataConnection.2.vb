@@ -349,7 +349,7 @@ Partial Public Class DataConnection
         End Try
         Return retStr
     End Function
-    Private Sub RunQuery(DB As OleDbConnection, Qry As String, P() As Object)
+    Private Sub RunQuery(DB As OleDbConnection, Qry As String, ParamArray P() As Object)
         Try
             Dim cmd As New OleDbCommand(Qry, DB)
             If P IsNot Nothing Then

@@ -15,7 +15,7 @@ Partial Public Class DataConnection
         Dim rdr As OleDbDataReader = Nothing
 
         Try
-            rdr = get_VATRegs(m_con, "", "", excDereg)
+            rdr = VATRegs(m_con, "", "", excDereg)
             While rdr.Read
                 i += 1
                 ' Inserting at i - 1 puts each row after the previous one, so list order matches
@@ -43,7 +43,7 @@ Partial Public Class DataConnection
         Dim rdr As OleDbDataReader = Nothing
 
         Try
-            rdr = get_VATRegs(m_con, "", "", False)
+            rdr = VATRegs(m_con, "", "", False)
             While rdr.Read
                 lst.Add(cIntS(GetTextTest(rdr, "vrID")), GetTextTest(rdr, "CompanyName"))
             End While
@@ -60,7 +60,7 @@ Partial Public Class DataConnection
         Dim rdr As OleDbDataReader = Nothing
 
         Try
-            rdr = get_Senders(Connection)
+            rdr = Senders(Connection)
             While rdr.Read
                 i += 1
                 cb.Items.Insert(i - 1, New Lists.ListFld(GetTextTest(rdr, "SenderName", "Sender " & CStr(i)), cLongS(GetTextTest(rdr, "sndrID"))))
@@ -95,7 +95,7 @@ Partial Public Class DataConnection
     End Sub
 
     ''' <summary>
-    ''' Same pattern as PopulateSendersCB, using the get_SendersForSHAll reader.
+    ''' Same pattern as PopulateSendersCB, using the SendersForSHAll reader.
     ''' </summary>
     Public Sub PopulateSHSendersAll(ByRef cb As ComboBox, Optional ByRef AutoSel As Boolean = True)
         Dim i As Integer = 0
@@ -103,7 +103,7 @@ Partial Public Class DataConnection
         Dim rdr As OleDbDataReader = Nothing
 
         Try
-            rdr = get_SendersForSHAll(Connection)
+            rdr = SendersForSHAll(Connection)
             While rdr.Read
                 i += 1
                 cb.Items.Insert(i - 1, New Lists.ListFld(GetTextTest(rdr, "SenderName", "Sender " & CStr(i)), cLongS(GetTextTest(rdr, "sndrID"))))
@@ -119,7 +119,7 @@ Partial Public Class DataConnection
     End Sub
 
     ''' <summary>
-    ''' Same pattern as PopulateSendersCB, using the get_SendersForSH reader.
+    ''' Same pattern as PopulateSendersCB, using the SendersForSH reader.
     ''' </summary>
     Public Sub PopulateSHSendersCB(ByRef cb As ComboBox, Optional ByRef AutoSel As Boolean = True)
         Dim i As Integer = 0
@@ -127,7 +127,7 @@ Partial Public Class DataConnection
         Dim rdr As OleDbDataReader = Nothing
 
         Try
-            rdr = get_SendersForSH(Connection)
+            rdr = SendersForSH(Connection)
             While rdr.Read
                 i += 1
                 cb.Items.Insert(i - 1, New Lists.ListFld(GetTextTest(rdr, "SenderName", "Sender " & CStr(i)), cLongS(GetTextTest(rdr, "sndrID"))))
@@ -148,7 +148,7 @@ Partial Public Class DataConnection
         Dim rdr As OleDbDataReader = Nothing
 
         Try
-            rdr = get_VATRegs(Connection, "", "", False)
+            rdr = VATRegs(Connection, "", "", False)
             While rdr.Read
                 i += 1
                 Lst.Items.Insert(i - 1, New Lists.ListFld(GetTextTest(rdr, "CompanyName", "VAT reg " & CStr(i)), cLongS(GetTextTest(rdr, "vrID"))))
@@ -172,7 +172,7 @@ Partial Public Class DataConnection
         Dim rdr As OleDbDataReader = Nothing
 
         Try
-            rdr = get_AddIns(Connection)
+            rdr = AddIns(Connection)
             While rdr.Read
                 i += 1
                 Lst.Items.Insert(i - 1, New Lists.ListFld(GetTextTest(rdr, "addInRef"), cLongS(GetTextTest(rdr, "aiID"))))
@@ -199,9 +199,9 @@ Partial Public Class DataConnection
         ' when no row is found.
         BC = "" : PC = "" : Title = "" : F1 = "" : F2 = "" : Surname = "" : PhoneNo = ""
         Try
-            Dim en As Encryptor = New Encryptor("<DATA_ENCRYPTION_KEY>")
+            Dim en As Encryptor = New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             If vrn <> "" Then
-                rdr = get_VatRegECRecForVRN(m_con, vrn)
+                rdr = VatRegECRecForVRN(m_con, vrn)
                 If rdr.Read Then
                     ret = cLongS("" & rdr.Item("vrID"))
                     BC = Decrypt(en, GetTextTest(rdr, "EncBranchCode"))
@@ -231,9 +231,9 @@ Partial Public Class DataConnection
         Dim rdr As OleDbDataReader = Nothing
 
         Try
-            Dim en As Encryptor = New Encryptor("<DATA_ENCRYPTION_KEY>")
+            Dim en As Encryptor = New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             If vrn <> "" Then
-                rdr = Me(m_con, vrn)
+                rdr = VatRegRecForVRN(m_con, vrn)
                 If rdr.Read Then
                     ret = cLongS("" & rdr.Item("vrID"))
                 End If
@@ -256,7 +256,7 @@ Partial Public Class DataConnection
 
         Try
             If vrn <> "" Then
-                rdr = Me(m_con, vrn)
+                rdr = VatRegRecForVRN(m_con, vrn)
                 If rdr.Read Then
                     ret = SToB("" & rdr.Item("CashAcc"))
                 End If
@@ -389,7 +389,7 @@ Partial Public Class DataConnection
             ' Returns False unless vrID is positive and both dates parse. Any matching row makes
             ' the result True.
             If vrID > 0 AndAlso Date.TryParse(PSD, dtSD) AndAlso Date.TryParse(PED, dtED) Then
-                ERdr = get_VatExistVRID(m_con, vrID, dtSD, dtED)
+                ERdr = VatExistVRID(m_con, vrID, dtSD, dtED)
                 If ERdr.Read Then ret = True
                 ERdr.Close()
             End If
@@ -409,9 +409,9 @@ Partial Public Class DataConnection
         Dim rdr As OleDbDataReader = Nothing
 
         Try
-            Dim en As Encryptor = New Encryptor("<DATA_ENCRYPTION_KEY>")
+            Dim en As Encryptor = New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             If vrID > 0 Then
-                rdr = get_VatRetForPrint(m_con, vrID)
+                rdr = VatRetForPrint(m_con, vrID)
                 If rdr.Read Then
                     ret = New VatRetData
 

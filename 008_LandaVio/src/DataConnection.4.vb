@@ -19,8 +19,8 @@ Partial Public Class DataConnection
         Dim rv As VatRetData = Nothing
         Dim rd As OleDbDataReader = Nothing
         Try
-            Dim enc As New Encryptor("<ENCRYPTION_KEY>")
-            rd = get_VatRetForPrintUsingVRNAndKEy(m_con, VRN, PKey)
+            Dim enc As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
+            rd = VatRetForPrintUsingVRNAndKEy(m_con, VRN, PKey)
             If rd.Read Then
                 rv = New VatRetData
                 rv.CompanyName = GetText(rd, "CompanyName")
@@ -80,9 +80,9 @@ Partial Public Class DataConnection
         Dim rv As API_VATRetData = Nothing
         Dim rd As OleDbDataReader = Nothing
         Try
-            Dim enc As New Encryptor("<ENCRYPTION_KEY>")
+            Dim enc As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             If vrID <= 0 Then Exit Function
-            rd = get_VatRetforAPI(m_con, vrID)
+            rd = VatRetforAPI(m_con, vrID)
             If rd.Read Then
                 rv = New API_VATRetData
                 rv.retID = vrID
@@ -151,9 +151,9 @@ Partial Public Class DataConnection
         Dim rv As API_Base = Nothing
         Dim rd As OleDbDataReader = Nothing
         Try
-            Dim enc As New Encryptor("<ENCRYPTION_KEY>")
+            Dim enc As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             If vrID <= 0 Then Exit Function
-            rd = get_BaseDateforAPI(m_con, vrID)
+            rd = BaseDateforAPI(m_con, vrID)
             If rd.Read Then
                 rv = New API_Base
                 rv.sndrID = GetText(rd, "sndrID")
@@ -184,9 +184,9 @@ Partial Public Class DataConnection
         Dim rv As API_Base = Nothing
         Dim rd As OleDbDataReader = Nothing
         Try
-            Dim enc As New Encryptor("<ENCRYPTION_KEY>")
+            Dim enc As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             If sndrID <= 0 Then Exit Function
-            rd = get_BaseDateforAPIForSender(m_con, sndrID)
+            rd = BaseDateforAPIForSender(m_con, sndrID)
             If rd.Read Then
                 rv = New API_Base
                 rv.sndrID = GetText(rd, "sndrID")
@@ -215,11 +215,11 @@ Partial Public Class DataConnection
         Dim rv As API_AuthAgent = Nothing
         Dim rd As OleDbDataReader = Nothing
         Try
-            Dim enc As New Encryptor("<ENCRYPTION_KEY>")
+            Dim enc As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             If IDs Is Nothing Then Exit Function
             If IDs.VatRegID <= 0 OrElse IDs.sndrID <= 0 Then Exit Function
             rv = New API_AuthAgent
-            rd = get_BaseDateforAPIForSender(m_con, IDs.sndrID)
+            rd = BaseDateforAPIForSender(m_con, IDs.sndrID)
             If rd.Read Then
                 rv.sndrID = GetText(rd, "sndrID")
                 rv.ARN = Decrypt(enc, GetTextTest(rd, "EncARN"))
@@ -234,7 +234,7 @@ Partial Public Class DataConnection
             rv.Service = "MTD-VAT"
             ' rd is reassigned only after the first reader is closed, so the Catch always closes
             ' the reader currently open.
-            rd = get_AgentAuthforAPI(m_con, IDs.VatRegID)
+            rd = AgentAuthforAPI(m_con, IDs.VatRegID)
             If rd.Read Then
                 rv.vrID = GetText(rd, "vrID")
                 rv.VRN = GetText(rd, "VRN")
@@ -270,11 +270,11 @@ Partial Public Class DataConnection
         Dim rv As API_Invitation = Nothing
         Dim rd As OleDbDataReader = Nothing
         Try
-            Dim enc As New Encryptor("<ENCRYPTION_KEY>")
+            Dim enc As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             If IDs Is Nothing Then Exit Function
             If IDs.VatRegID <= 0 OrElse IDs.sndrID <= 0 Then Exit Function
             rv = New API_Invitation
-            rd = get_BaseDateforAPIForSender(m_con, IDs.sndrID)
+            rd = BaseDateforAPIForSender(m_con, IDs.sndrID)
             If rd.Read Then
                 rv.sndrID = GetText(rd, "sndrID")
                 rv.ARN = Decrypt(enc, GetTextTest(rd, "EncARN"))
@@ -285,7 +285,7 @@ Partial Public Class DataConnection
                 rv.HMRCAuth = GetText(rd, "HMRCAuth")
             End If
             rd.Close()
-            rd = get_InvitationDataforAPI(m_con, IDs.VatRegID)
+            rd = InvitationDataforAPI(m_con, IDs.VatRegID)
             If rd.Read Then
                 rv.vrID = GetText(rd, "vrID")
                 rv.VRN = GetText(rd, "VRN")
@@ -336,9 +336,9 @@ Partial Public Class DataConnection
         ' The list is cleared first, so it stays empty if the query fails.
         lv.Items.Clear()
         Try
-            Dim enc As New Encryptor("<ENCRYPTION_KEY>")
+            Dim enc As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             Dim tLvArr As New List(Of ListViewItem)
-            VatRetsrs = get_VATRetsForList(Connection, vrID, DueFrom, dueTo, Unsub, SubToday, DueCurrentMonth, SubFrom, SubTo, ExcInAct)
+            VatRetsrs = VATRetsForList(Connection, vrID, DueFrom, dueTo, Unsub, SubToday, DueCurrentMonth, SubFrom, SubTo, ExcInAct)
             While VatRetsrs.Read
                 Dim id As String = GetTextTest(VatRetsrs, "vatRetID")
                 Dim tLvi As New ListViewItem

@@ -10,7 +10,7 @@ Partial Class DataConnection
     ''' </summary>
     Public Sub SaveSubmission(ByRef VReg As SubRec)
         Try
-            Dim crypt As New Encryptor("ENCRYPTION-KEY-PLACEHOLDER")
+            Dim crypt As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             Dim Bldr As New SQLBuilder
             Bldr.TableName = "Submission"
             Bldr.IDName = "subID"
@@ -76,7 +76,7 @@ Partial Class DataConnection
         Dim Rtn As New VATReg
         Dim rdr As OleDbDataReader = Nothing
         Try
-            Dim crypt = New Encryptor("ENCRYPTION-KEY-PLACEHOLDER")
+            Dim crypt = New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             If vrID > 0 Then
                 rdr = VatRegRec(m_con, vrID)
                 If rdr.Read Then
@@ -133,7 +133,7 @@ Partial Class DataConnection
     ''' </summary>
     Public Sub SaveVATReg(ByRef VReg As VATReg, Optional Verbose As Boolean = True)
         Try
-            Dim crypt As New Encryptor("ENCRYPTION-KEY-PLACEHOLDER")
+            Dim crypt As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             Dim Bldr As New SQLBuilder
             Bldr.TableName = "VatRegs"
             Bldr.IDName = "vrID"
@@ -206,7 +206,7 @@ Partial Class DataConnection
         Dim Rtn As New VATRegForSub
         Dim rdr As OleDbDataReader = Nothing
         Try
-            Dim crypt = New Encryptor("ENCRYPTION-KEY-PLACEHOLDER")
+            Dim crypt = New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             If vrID > 0 Then
                 rdr = VatRegRecForSub(m_con, vrID)
                 If rdr.Read Then
@@ -311,7 +311,7 @@ Partial Class DataConnection
         Dim Rtn = New SenderRec
         Dim rdr As OleDbDataReader = Nothing
         Try
-            Dim crypt As New Encryptor("ENCRYPTION-KEY-PLACEHOLDER")
+            Dim crypt As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             If sID > 0 Then
                 rdr = SenderRec(m_con, sID)
                 If rdr.Read Then
@@ -349,7 +349,7 @@ Partial Class DataConnection
     End Function
     Public Sub SaveSenderRec(ByRef Sndr As SenderRec, Optional Verbose As Boolean = True)
         Try
-            Dim crypt As New Encryptor("ENCRYPTION-KEY-PLACEHOLDER")
+            Dim crypt As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             Dim Bldr As New SQLBuilder
             With Bldr
                 .TableName = "Senders"

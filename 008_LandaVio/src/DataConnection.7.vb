@@ -95,9 +95,9 @@ Partial Public Class DataConnection
                     ' "123456789" gives "API - 123456789".
                     If CN = "" Then CN = "API - " & vrn
                     RunQuery(m_con, "INSERT INTO VatRegs(CompanyName, VRN, sndrID) VALUES(?, ?, ?)", CN, vrn, sndrID)
-                    ' get_IDENTITY returns the last ID generated on this connection, so it must
+                    ' IDENTITY returns the last ID generated on this connection, so it must
                     ' run straight after the INSERT, before any other insert on m_con.
-                    ID = CLng(get_IDENTITY(m_con))
+                    ID = CLng(IDENTITY(m_con))
                 End If
                 GetVRID = ID
             Else
@@ -118,7 +118,7 @@ Partial Public Class DataConnection
         Dim DR As OleDbDataReader = Nothing
         Try
             If vrID > 0 Then
-                DR = get_VatRegRec(m_con, vrID)
+                DR = VatRegRec(m_con, vrID)
                 ' Only the first row is read. With no row, or with vrID <= 0, the result stays "".
                 If DR.Read Then
                     Get_VRNForReg = GetTextTest(DR, "VRN")
@@ -137,7 +137,7 @@ Partial Public Class DataConnection
         Dim DR As OleDbDataReader = Nothing
         Try
             If vrID > 0 Then
-                DR = get_VatRegRecForVatRet(m_con, vrID)
+                DR = VatRegRecForVatRet(m_con, vrID)
                 ' Only the first row is read. With no row, or with vrID <= 0, the result stays "".
                 If DR.Read Then
                     Get_VRNForReturn = GetTextTest(DR, "VRN")
@@ -159,7 +159,7 @@ Partial Public Class DataConnection
         Dim DR As OleDbDataReader = Nothing
         Try
             If vrID > 0 Then
-                DR = get_VatRetRec(m_con, vrID)
+                DR = VatRetRec(m_con, vrID)
                 ' With no matching row, or with vrID <= 0, a fresh initialised return is returned
                 ' instead. Nothing is returned only after an error.
                 If DR.Read Then
@@ -188,7 +188,7 @@ Partial Public Class DataConnection
         Dim DR As OleDbDataReader = Nothing
         Try
             If vatRegID > 0 Then
-                DR = get_VatRetRecForLinking(m_con, vatRegID, Dt)
+                DR = VatRetRecForLinking(m_con, vatRegID, Dt)
                 ' Only the first matching row is loaded.
                 If DR.Read Then
                     GetVatRetForDate = New VATReturn
@@ -206,7 +206,7 @@ Partial Public Class DataConnection
 
     Function SaveVATRet(ByRef ret As VATReturn, Optional VerBose As Boolean = True) As Boolean
         Try
-            Dim Encryptor As New Encryptor("YOUR_ENCRYPTION_KEY")
+            Dim Encryptor As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             Dim MyBuilder As New SQLBuilder
             MyBuilder.TableName = "VATREturns"
             MyBuilder.IDName = "vatRetID"
@@ -278,7 +278,7 @@ Partial Public Class DataConnection
                     ' The new ID is read right after the insert on the same connection and written
                     ' back through ByRef, so the caller's object holds the database key from here
                     ' on.
-                    ret.vatRetID = cLongS(get_IDENTITY(m_con))
+                    ret.vatRetID = cLongS(IDENTITY(m_con))
                 End If
             End If
             ' SetOrigs runs even when nothing was written, so after a successful call the object
@@ -337,7 +337,7 @@ Partial Public Class DataConnection
 #Region "Vat Returns"
 
     Private Sub LoadVRRecFromDR(ByRef ret As VATReturn, DR As OleDbDataReader)
-        Dim Encryptor As New Encryptor("YOUR_ENCRYPTION_KEY")
+        Dim Encryptor As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
         ' Dates are read as yyyy-MM-dd text. The columns are the same ones SaveVATRet writes, so a
         ' name change must be made in both places.
         ret.vatRetID = cLongS(GetTextTest(DR, "vatRetID"))
@@ -407,9 +407,9 @@ Partial Public Class DataConnection
         Dim MySales As New Sales
         Dim DR As OleDbDataReader = Nothing
         Try
-            Dim Encryptor As New Encryptor("YOUR_ENCRYPTION_KEY")
+            Dim Encryptor As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             If salesID > 0 Then
-                DR = get_SalesRec(m_con, salesID)
+                DR = SalesRec(m_con, salesID)
 
                 ' salesID is taken from the argument, not from the row. With no row, or with
                 ' salesID <= 0, an initialised new Sales is returned.
@@ -448,7 +448,7 @@ Partial Public Class DataConnection
 
     Public Function SaveSales(ByRef sales As Sales) As Boolean
         Try
-            Dim Encryptor As New Encryptor("YOUR_ENCRYPTION_KEY")
+            Dim Encryptor As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             Dim MyBuilder As New SQLBuilder
             MyBuilder.TableName = "Sales"
             MyBuilder.IDName = "salesID"
@@ -483,7 +483,7 @@ Partial Public Class DataConnection
                 If MyBuilder.IsInsert Then
                     ' The new salesID is read straight after the insert on the same connection and
                     ' returned through the ByRef argument.
-                    sales.salesID = cLongS(get_IDENTITY(m_con))
+                    sales.salesID = cLongS(IDENTITY(m_con))
                 End If
             End If
             Call sales.SetOrigs()

@@ -15,7 +15,7 @@ Partial Public Class DataConnection
         ID = 0
         Dim DR As OleDbDataReader = Nothing
         Try
-            Dim enc As New Encryptor("ENCRYPTION_KEY")
+            Dim enc As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             Dim V As String() = Nothing
             Dim A As String() = Nothing
             Dim B As String = "SELECT I.ImpDate, S.salesID FROM Sales AS S LEFT JOIN Import AS I ON S.ImportID = I.impID WHERE "
@@ -68,7 +68,7 @@ Partial Public Class DataConnection
         ImportDate = ""
         Dim DR As OleDbDataReader = Nothing
         Try
-            Dim enc As New Encryptor("ENCRYPTION_KEY")
+            Dim enc As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             Dim V As String() = Nothing
             Dim A As String() = Nothing
             Dim B As String = "SELECT I.ImpDate FROM Sales AS S LEFT JOIN Import AS I ON S.ImportID = I.impID WHERE "
@@ -113,7 +113,7 @@ Partial Public Class DataConnection
         ImportDate = ""
         Dim DR As OleDbDataReader = Nothing
         Try
-            Dim enc As New Encryptor("ENCRYPTION_KEY")
+            Dim enc As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             Dim V As String() = Nothing
             Dim A As String() = Nothing
             Dim B As String = "SELECT I.ImpDate FROM Purchases AS P LEFT JOIN Import AS I ON P.ImportID = I.impID WHERE "
@@ -232,7 +232,7 @@ Partial Public Class DataConnection
         Dim DR As OleDbDataReader = Nothing
         Dim rtn As New Purchases
         Try
-            Dim enc As New Encryptor("ENCRYPTION_KEY")
+            Dim enc As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             If purchaseID > 0 Then
                 DR = PurchasesRec(m_con, purchaseID)
                 If DR.Read Then
@@ -276,7 +276,7 @@ Partial Public Class DataConnection
     ''' </summary>
     Public Function SavePurchase(ByRef Purchase As Purchases) As Boolean
         Try
-            Dim enc As New Encryptor("ENCRYPTION_KEY")
+            Dim enc As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
             Dim SQLBuild As New SQLBuilder
             SQLBuild.TableName = "purchases"
             SQLBuild.IDName = "purchaseID"
@@ -309,7 +309,7 @@ Partial Public Class DataConnection
                 SQLCmd.ExecuteNonQuery()
                 ' The new ID is read on the same connection straight after the insert, so nothing
                 ' may execute on m_con between the two.
-                If SQLBuild.IsInsert Then Purchase.purchaseID = cLongS(get_IDENTITY(m_con))
+                If SQLBuild.IsInsert Then Purchase.purchaseID = cLongS(IDENTITY(m_con))
             End If
             ' Runs even when nothing was written, so the record's current values become the new
             ' baseline.
@@ -397,7 +397,7 @@ Partial Public Class DataConnection
             SQLBuild.SetParameters(SQLCmd)
             If SQLBuild.IsInsert OrElse SQLBuild.Count > 0 Then
                 SQLCmd.ExecuteNonQuery()
-                If SQLBuild.IsInsert Then TCd.tcID = cLongS(get_IDENTITY(m_con))
+                If SQLBuild.IsInsert Then TCd.tcID = cLongS(IDENTITY(m_con))
             End If
             TCd.SetOrigs()
             Return True

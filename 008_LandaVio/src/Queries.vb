@@ -1,4 +1,4 @@
-Module Queries
+Public Module Queries
 #Region "Select"
     Public Const GETVATREG As String = "SELECT VatRegs.* FROM VatRegs WHERE (((VatRegs.vrID)=?));"
     Public Const GETVATREGFORSUB As String = "SELECT VatRegs.*, Senders.* FROM VatRegs LEFT JOIN Senders ON VatRegs.sndrID = Senders.sndrID WHERE VatRegs.vrID=?;"
@@ -160,6 +160,17 @@ Module Queries
     Public Const REMOVEALLLINKTOSNDR As String = "UPDATE VatRegs SET sndrID=NULL WHERE sndrID=?"
     Public Const LISTVALIDTXNCODES As String = "SELECT tcRef, tcAltRef FROM TxnCodes WHERE tcPorS=?"
 #End Region
+    ''' <summary>
+    ''' The transaction codes (Txns/Txn with Vers, Code, Desc, PorS, Notes and Entry) that the data
+    ''' file upgrade inserts and updates, read from TxnCodes.xml built into this assembly.
+    ''' </summary>
+    Public Function GetTxnCodes() As System.Xml.XmlDocument
+        Dim Doc As New System.Xml.XmlDocument
+        Using S As IO.Stream = GetType(Queries).Assembly.GetManifestResourceStream("TxnCodes.xml")
+            Doc.Load(S)
+        End Using
+        Return Doc
+    End Function
 End Module
 ''' <summary>
 ''' This selects which submissions to list: all of them, successes only, or failures only.

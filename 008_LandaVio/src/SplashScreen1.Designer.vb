@@ -58,6 +58,6 @@ Partial Class SplashScreen1
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
 End Class

@@ -1394,9 +1394,9 @@ Public Class VATReturn
 			' The two branches differ only in the connection method called. Both receive the
 			' return ID and the current adjustments, so set m_vatRetID, AdjVATSales and
 			' AdjVATPurchases before calling.
-			Con.GetBoxAmtForVRUseTxnCode(m_vatRetID, VATSales, VATAquisitions, VATTotal, VATPurchases, VATNet, totalSales, totalPurchases, totalSupplies, totalAquisitions, cLongS(m_AdjVATSales), cLongS(m_AdjVATPurchases))
+			Con.GetBoxAmtForVRUseTxnCode(m_vatRetID, VATSales, VATAquisitions, VATTotal, VATPurchases, VATNet, totalSales, totalPurchases, totalSupplies, totalAquisitions, cLongS(m_AdjVATSales * 100), cLongS(m_AdjVATPurchases * 100))
 		Else
-			Con.GetBoxAmtForVR(m_vatRetID, VATSales, VATAquisitions, VATTotal, VATPurchases, VATNet, totalSales, totalPurchases, totalSupplies, totalAquisitions, cLongS(m_AdjVATSales), cLongS(m_AdjVATPurchases))
+			Con.GetBoxAmtForVR(m_vatRetID, VATSales, VATAquisitions, VATTotal, VATPurchases, VATNet, totalSales, totalPurchases, totalSupplies, totalAquisitions, cLongS(m_AdjVATSales * 100), cLongS(m_AdjVATPurchases * 100))
 		End If
 
 		' The box amounts arrive as whole Long values and are divided by 100 here, so each
@@ -1436,9 +1436,9 @@ Public Class VATReturn
 			Dim totalSupplies As Long = 0
 			Dim totalAquisitions As Long = 0
 			If UseTxnCode Then
-				Con.GetBoxAmtForVRUseTxnCode(m_vatRetID, VATSales, VATAquisitions, VATTotal, VATPurchases, VATNet, totalSales, totalPurchases, totalSupplies, totalAquisitions, cLongS(m_AdjVATSales), cLongS(m_AdjVATPurchases))
+				Con.GetBoxAmtForVRUseTxnCode(m_vatRetID, VATSales, VATAquisitions, VATTotal, VATPurchases, VATNet, totalSales, totalPurchases, totalSupplies, totalAquisitions, cLongS(m_AdjVATSales * 100), cLongS(m_AdjVATPurchases * 100))
 			Else
-				Con.GetBoxAmtForVR(m_vatRetID, VATSales, VATAquisitions, VATTotal, VATPurchases, VATNet, totalSales, totalPurchases, totalSupplies, totalAquisitions, cLongS(m_AdjVATSales), cLongS(m_AdjVATPurchases))
+				Con.GetBoxAmtForVR(m_vatRetID, VATSales, VATAquisitions, VATTotal, VATPurchases, VATNet, totalSales, totalPurchases, totalSupplies, totalAquisitions, cLongS(m_AdjVATSales * 100), cLongS(m_AdjVATPurchases * 100))
 			End If
 
 			' This block repeats CalcAmounts. Keep both copies in step so a saved return and
