@@ -950,7 +950,7 @@ Public Class cVELROLIXVatPro
 
     Public Function PrintVATReturns(ByRef ErrCode As String, ByRef ErrDesc As String, ByVal ReturnKeys() As String) As Boolean
         PrintVATReturns = False
-        Dim Prt As VelrolixRtiPrinting.TemplatePrinter = Nothing
+        Dim Prt As HSDRTIPrinting.TemplatePrinter = Nothing
         Try
 
             If ReturnKeys Is Nothing Then
@@ -965,7 +965,7 @@ Public Class cVELROLIXVatPro
                 ErrDesc = DESC_PRINT_INVALID
                 Exit Function
             End If
-            Prt = New VelrolixRtiPrinting.TemplatePrinter
+            Prt = New HSDRTIPrinting.TemplatePrinter
             Prt.AppDataPathString = AppDataPath
             Dim TmpName As String = "VATRET"
             ' NoOf is the number of keys, e.g. three keys give UBound 2 and NoOf 3.
