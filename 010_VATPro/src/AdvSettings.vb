@@ -122,7 +122,7 @@ Class AdvSettings
   Protected Function SettingsDoc() As System.Xml.XmlDocument
     Dim SetDoc As New System.Xml.XmlDocument
     Try
-      SetDoc.Load(My.Settings.UserSettingsFile)
+      SetDoc.Load(Properties.UserSettingsFile)
     Catch ex As Exception
     End Try
     SettingsDoc = SetDoc
@@ -130,7 +130,7 @@ Class AdvSettings
 
   Protected Sub SaveSettingsDoc(ByVal Doc As Xml.XmlDocument)
     Try
-      Doc.Save(My.Settings.UserSettingsFile)
+      Doc.Save(Properties.UserSettingsFile)
     Catch ex As Exception
 
     End Try

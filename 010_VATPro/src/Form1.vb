@@ -66,19 +66,19 @@ Public Class Form1
             Me.lvSucc.Items.Clear()
             Me.lvFailed.Items.Clear()
             Select Case Proc
-                Case cVATSub.Process.CheckRelationShip
+                Case cVATSub.Process.CheckRelationships
                     Me.lvSucc.Items.AddRange(API.Success.ToArray)
                     Me.lvFailed.Items.AddRange(API.Failed.ToArray)
-                Case cVATSub.Process.CreateTestAgent
+                Case cVATSub.Process.ListAuthReq
                     Me.lvSucc.Items.AddRange(API.Success.ToArray)
                     Me.lvFailed.Items.AddRange(API.Failed.ToArray)
-                Case cVATSub.Process.DeleteAgentID
+                Case cVATSub.Process.DeleteInvitations
                     Me.lvSucc.Items.AddRange(API.Success.ToArray)
                     Me.lvFailed.Items.AddRange(API.Failed.ToArray)
-                Case cVATSub.Process.GetInvites
+                Case cVATSub.Process.GetInvitations
                     Me.lvSucc.Items.AddRange(API.Success.ToArray)
                     Me.lvFailed.Items.AddRange(API.Failed.ToArray)
-                Case cVATSub.Process.RequestAuth
+                Case cVATSub.Process.SubAuthReq
                     Me.lvSucc.Items.AddRange(API.Success.ToArray)
                     Me.lvFailed.Items.AddRange(API.Failed.ToArray)
             End Select

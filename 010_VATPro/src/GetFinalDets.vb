@@ -28,7 +28,7 @@ Friend Module GetFinalDets
             API.CF.Invoke(d, New Object() {API, Proc, RV, ErrMsg})
         Else
             Select Case Proc
-                Case cVATSub.Process.PtlyCalcFinancialDets
+                Case cVATSub.Process.GetFinancialDets
                     If Not RV Then
                         MsgBox(ErrMsg, vbOKOnly + vbExclamation, "Issue Get Financial Details")
                         Exit Select

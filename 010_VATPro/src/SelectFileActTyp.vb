@@ -1,4 +1,4 @@
-Imports VATProTypes.RefsCol
+Imports VATPro.RefsCol
 
 Friend Class SelectFileActTyp
 	Inherits System.Windows.Forms.Form

@@ -648,14 +648,14 @@ Friend Class cImportSnP : Inherits cImportBase
                             If RImp = DuplicateFlag.Cancel Then Exit For
                         Else
                             If CheckSalesUpd(Rows(C), UImp, ImporTID, UpdSID, UpdateRec) Then
-                                Dim Sales As Sales
+                                Dim Sales As LandaVio.Sales
                                 ' An update changes only the payment date of the existing sale.
                                 ' All other values from the file are ignored.
                                 If UpdateRec Then
                                     Sales = My.Application.DataCon.GetSales(UpdSID)
                                     Sales.PaytDate = Rows(C).PaytDate
                                 Else
-                                    Sales = New Sales
+                                    Sales = New LandaVio.Sales
                                     Sales.vatRegID = Rows(C).vrID
                                     If Rows(C).InvoiceNumber = "" AndAlso GenMissingInvNo Then
                                         ' The generated number is the prefix, a two-digit year,
@@ -701,7 +701,7 @@ Friend Class cImportSnP : Inherits cImportBase
                             If RImp = DuplicateFlag.Cancel Then Exit For
                         Else
 
-                            Dim pur As New Purchases
+                            Dim pur As New LandaVio.Purchases
                             pur.InitNew()
                             pur.vatRegID = Rows(C).vrID
                             If Rows(C).InvoiceNumber = "" AndAlso GenMissingInvNo Then
@@ -762,7 +762,7 @@ Friend Class cImportSnP : Inherits cImportBase
     Protected Function CheckSales(Row As SnPRows, ByRef flags As DuplicateFlag, ImporTID As Long) As Boolean
         CheckSales = True
         If flags = DuplicateFlag.DuplicateAll Then Exit Function
-        Dim Sales As New Sales
+        Dim Sales As New LandaVio.Sales
         Sales.InitNew()
         Sales.vatRegID = Row.vrID
         Sales.InvoiceNo = Row.InvoiceNumber
@@ -813,7 +813,7 @@ Friend Class cImportSnP : Inherits cImportBase
         ' DuplicateAll short-circuits only for unpaid rows. A row with a payment date is still
         ' matched against unpaid sales so it can update one.
         If flags = DuplicateFlag.DuplicateAll And Row.PaytDate = "" Then Exit Function
-        Dim Sales As New Sales()
+        Dim Sales As New LandaVio.Sales()
         Sales.InitNew()
         Sales.vatRegID = Row.vrID
         Sales.InvoiceNo = Row.InvoiceNumber
@@ -877,7 +877,7 @@ Friend Class cImportSnP : Inherits cImportBase
     Protected Function CheckPurchase(ROW As SnPRows, ByRef flags As DuplicateFlag, ImporTID As Long) As Boolean
         CheckPurchase = True
         If flags = DuplicateFlag.DuplicateAll Then Exit Function
-        Dim pur As New Purchases
+        Dim pur As New LandaVio.Purchases
         pur.InitNew()
         pur.vatRegID = ROW.vrID
         pur.InvoiceNo = ROW.InvoiceNumber

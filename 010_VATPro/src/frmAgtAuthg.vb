@@ -38,7 +38,7 @@ Public Class frmAgtAuthg
             Return
         End If
         Select Case Proc
-            Case EvtaNor.cVATSub.Process.ListRequestedAuths
+            Case EvtaNor.cVATSub.Process.ListAuthReq
                 If RV Then
                     Dim Rp As New frmInvRpt
                     Rp.LoadAgent(Agent_SndrID)

@@ -168,7 +168,7 @@ Friend Class frmInvRpt
         End If
 
         Select Case Proc
-            Case EvtaNor.cVATSub.Process.ListAuthRequests
+            Case EvtaNor.cVATSub.Process.ListAuthReq
                 If RV = True Then
                     ' Clearing first makes a refresh replace the rows rather than append to them.
                     ' On failure the old rows stay.

@@ -376,7 +376,7 @@ Friend Class mainMenu
                 ' Each case fills the report's success and failure lists from the same cVATSub
                 ' instance that ran the retrieval. Any Process value not listed here shows
                 ' nothing.
-                Case cVATSub.Process.ObligationsRetrieved
+                Case cVATSub.Process.ListObl
                     Dim prmpt As New frmObligRpt
 
                     'add info based on success/failure of obligation retrieval
@@ -384,7 +384,7 @@ Friend Class mainMenu
                     prmpt.lvFailed.Items.AddRange(API.Failed.ToArray)
 
                     prmpt.ShowDialog()
-                Case cVATSub.Process.ReturnGot
+                Case cVATSub.Process.GetRet
                     'display to screen that return has been downloaded
                     Dim prmpt As New frmRetRpt
 
@@ -393,7 +393,7 @@ Friend Class mainMenu
                     prmpt.lvFailed.Items.AddRange(API.Failed.ToArray)
 
                     prmpt.ShowDialog()
-                Case cVATSub.Process.LiabilitiesRetrieved
+                Case cVATSub.Process.ListLiab
                     'display amounts due
                     Dim prmpt As New frmLiabRpt
 
@@ -402,7 +402,7 @@ Friend Class mainMenu
                     prmpt.lvFailed.Items.AddRange(API.Failed.ToArray)
 
                     prmpt.ShowDialog()
-                Case cVATSub.Process.PaymentsRetrieved
+                Case cVATSub.Process.ListPyts
                     Dim prmpt As New frmPaytRpt
 
                     'add info based on success/failure of obligation retrieval
@@ -410,7 +410,7 @@ Friend Class mainMenu
                     prmpt.lvFailed.Items.AddRange(API.Failed.ToArray)
 
                     prmpt.ShowDialog()
-                Case cVATSub.Process.PenaltiesRetrieved
+                Case cVATSub.Process.GetPenaties
                     Dim prmpt As New frmPntlyRpt
 
                     'add info based on success/failure of obligation retrieval

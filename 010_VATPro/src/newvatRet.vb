@@ -56,7 +56,7 @@ Friend Class newvatRet
                     If My.Application.DataCon.SaveVATRet(Ret, True) Then
                         My.Application.DataCon.AllocSales(Ret.vatRetID, Ret.periodEndDate, LandaVio.GlobalProcs.cLongS(Ret.vatRegistrationID))
                         My.Application.DataCon.AllocPurchases(Ret.vatRetID, Ret.periodEndDate, LandaVio.GlobalProcs.cLongS(Ret.vatRegistrationID))
-                        Ret.CalcAmounts(My.Application.DataCon, My.Settings.DB_UseTxnCode)
+                        Ret.CalcAmounts(My.Application.DataCon, Properties.DB_UseTxnCode)
                         My.Application.DataCon.SaveVATRet(Ret, True)
                         Updated = True
                         ' The caller reads these only after Updated is True.

@@ -73,7 +73,7 @@ Friend Class subHistory
         If optStatFail.Checked Then
             stat = StatFlag.Failed
         ElseIf optStatSuc.Checked Then
-            stat = StatFlag.Successful
+            stat = StatFlag.Success
         End If
         If optDateAfter.Checked AndAlso txtDateAfter.Text <> "" Then
             If IsDate(txtDateAfter.Text) Then
