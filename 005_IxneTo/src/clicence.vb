@@ -829,7 +829,7 @@ chk0:
 
     End Function
 
-    Private Sub setMask()
+    Friend Sub setMask()
         Dim curVal As Integer
         For curVal = 0 To 18 Step 2
             pRef(curVal) = Chr(47 + (curVal + 2) / 2)
@@ -1055,7 +1055,7 @@ chk0:
 
     End Sub
 
-    Private Function GetInstallDate() As String
+    Friend Function GetInstallDate() As String
         Dim tmpDate As String = Format(GetInstallDateAsDate(), "ddyyMM")
         Return tmpDate
     End Function
