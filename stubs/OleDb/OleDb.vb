@@ -309,7 +309,9 @@ Namespace System.Data.OleDb
         End Property
         Public Function GetOrdinal(ByVal Name As String) As Integer
             For I As Integer = 0 To m_Rdr.FieldCount - 1
-                If String.Compare(m_Rdr.GetName(I), Name, True) = 0 Then Return I
+                ' SQLite names a column of a bracketed join whose name another column there repeats
+                ' "name:1"; Jet keeps the name.
+                If String.Compare(Text.RegularExpressions.Regex.Replace(m_Rdr.GetName(I), ":\d+$", ""), Name, True) = 0 Then Return I
             Next
             Throw New IndexOutOfRangeException(Name)
         End Function
