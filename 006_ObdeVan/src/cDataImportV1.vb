@@ -4,7 +4,7 @@ Option Infer Off
 Option Strict Off
 Imports System.Runtime.InteropServices
 Imports Microsoft.Office.Interop
-Imports AddInFunctions
+Imports ObdeVan.AddInFunctions
 Imports System.Collections.ObjectModel
 Public Class cDataImportV1
 	' data link to server module: 

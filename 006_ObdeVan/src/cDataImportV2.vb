@@ -1,4 +1,4 @@
-Imports AddInFunctions
+Imports ObdeVan.AddInFunctions
 
 Friend Class cDataImportV2
 	Protected Datacon As LandaVio.DataConnection
