@@ -5,7 +5,7 @@ Public Class BackupTests
 
     ' A data folder laid out as the program's: settings (backup root and documents folder set),
     ' the data file, the mappings and one document.
-    Private Shared Function NewDataFolder() As String
+    Friend Shared Function NewDataFolder() As String
         Dim D As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Directory.CreateDirectory(D & "/Settings/xml")
         Directory.CreateDirectory(D & "/Settings/Database")
@@ -18,7 +18,7 @@ Public Class BackupTests
     End Function
 
     ' As Tools > Backup sets it up.
-    Private Shared Function NewBackUp(D As String) As cBackUp
+    Friend Shared Function NewBackUp(D As String) As cBackUp
         Dim B As New cBackUp
         B.AppDataPath = D
         B.UserSettings = D & "\Settings\xml\UserSettings.xml"
