@@ -28,7 +28,7 @@ Partial Public Class cVATSub
             ' a maximum of 0.
             upb = UBound(m_VRIDS)
             If m_IsAPI Then
-                VatReturnsRec = New List(Of VATReturn)
+                VatReturnsRec = New List(Of VATProTypes.VATReturn)
             Else
                 Failed = New List(Of ListViewItem)
                 Success = New List(Of ListViewItem)

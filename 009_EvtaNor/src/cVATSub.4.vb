@@ -211,7 +211,7 @@ Partial Public Class cVATSub
     ''' No body is passed, so SendDataApp sends a GET.
     ''' </summary>
     Protected Function GetValidVRN(VRN As String, RVRN As String) As ResponseStat
-        Dim UsrOrgURL As String = get_ValidVRN(VRN, RVRN)
+        Dim UsrOrgURL As String = ValidVRN(VRN, RVRN)
         Dim ResStr As ResponseStat = SendDataApp(UsrOrgURL, "")
 
         Return ResStr
@@ -235,13 +235,13 @@ Partial Public Class cVATSub
     ''' instead of a JSON body.
     ''' </summary>
     Protected Function AuthoriseInv(InvID As String, Accept As Boolean) As ResponseStat
-        Dim UsrOrgURL As String = get_AuthoriseInitation(InvID)
+        Dim UsrOrgURL As String = AuthoriseInitation(InvID)
         Dim ResStr As ResponseStat = SendDataNoAuth(UsrOrgURL, Accept)
 
         Return ResStr
     End Function
     Protected Function TestFraudPrevHdrs(API As String) As ResponseStat
-        Dim UsrOrgURL As String = get_ValidateFraudPrevHdrs(API)
+        Dim UsrOrgURL As String = ValidateFraudPrevHdrs(API)
         Dim ResStr As ResponseStat = SendDataApp(UsrOrgURL, "")
 
         Return ResStr

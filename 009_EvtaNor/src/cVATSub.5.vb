@@ -2,7 +2,6 @@ Imports LandaVio
 Imports Newtonsoft.Json.Linq
 Imports VELROLIXProxySet
 Imports Newtonsoft.Json
-Imports System.Web
 Imports System.Windows.Forms
 
 Partial Public Class cVATSub
@@ -224,7 +223,7 @@ Partial Public Class cVATSub
         Return PKL
     End Function
 
-    Protected Function SubRetErrMsg(Msg As String(), R As API_VATRetData, ErrMsg As String, Code As String) As String
+    Protected Function SubRetErrMsg(Msg As String(), R As API_VATRetData, Optional ErrMsg As String = "", Optional Code As String = "") As String
         Dim RVal As String
         Dim MsgBoxTxt As String
         Dim E As String
@@ -320,7 +319,7 @@ Partial Public Class cVATSub
     End Sub
 
 
-    Protected Function SubAgentAuthErrMsg(Msg As String(), R As API_AuthAgent, ErrMsg As String, Code As String) As String
+    Protected Function SubAgentAuthErrMsg(Msg As String(), R As API_AuthAgent, Optional ErrMsg As String = "", Optional Code As String = "") As String
         Dim RVal As String
         Dim MsgBoxTxt As String
         Dim E As String
@@ -376,7 +375,7 @@ Partial Public Class cVATSub
     ''' <summary>
     ''' This always shows a message box, whatever m_Verbose says, and never adds to Failed.
     ''' </summary>
-    Protected Sub AppErrMsg(Msg As String(), ErrMsg As String, Code As String, IsWE As Boolean)
+    Protected Sub AppErrMsg(Msg As String(), ErrMsg As String, Code As String, Optional IsWE As Boolean = False)
         Dim MsgBoxTxt As String
         Dim MsgTtlBoxTxt As String
         Dim S As String
@@ -490,7 +489,7 @@ Partial Public Class cVATSub
     ''' Rows built here have no period-end column, so they line up with lists that show only
     ''' company, VRN and message.
     ''' </summary>
-    Protected Sub BaseErrMsg(Msg As String(), R As API_Base, ErrMsg As String, Code As String)
+    Protected Sub BaseErrMsg(Msg As String(), R As API_Base, Optional ErrMsg As String = "", Optional Code As String = "")
         Dim E As String
 
         If Not Msg Is Nothing Then

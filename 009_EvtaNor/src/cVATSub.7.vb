@@ -44,7 +44,6 @@ Partial Public Class cVATSub
 
 #Region "Public Vars"
 
-    Public Property IsAPI As Boolean
 #End Region
 
 #Region "Events"
@@ -134,6 +133,11 @@ Partial Public Class cVATSub
     Protected ReadOnly Property URL As String
         Get
             If m_IsTest Then
+                ' The user setting VATPRO/TestSettings/SandboxURL can point the sandbox elsewhere.
+                Dim XD As New System.Xml.XmlDocument
+                If Dir(m_USF) <> "" Then XD.Load(m_USF)
+                Dim N As System.Xml.XmlNode = XD.SelectSingleNode("VATPRO/TestSettings/SandboxURL")
+                If N IsNot Nothing AndAlso N.InnerText <> "" Then Return N.InnerText
                 Return "https://test-api.service.hmrc.gov.uk"
             Else
                 Return "https://api.service.hmrc.gov.uk"
@@ -808,8 +812,7 @@ Partial Public Class cVATSub
 
     Protected Sub SetSPEndP()
         Try
-            ' This checks the IsAPI property set by callers. The constructor's fIsAPI goes to
-            ' m_IsAPI instead.
+            ' This checks the IsAPI property, which the constructor's fIsAPI also sets.
             If IsAPI Then
                 ' TLS 1.2 is ORed into the process-wide protocols, so protocols already enabled
                 ' stay on. Any failure is swallowed and leaves the setting unchanged.

@@ -2,6 +2,7 @@ Imports System.IO
 Imports System.Net
 Imports System.Xml
 Imports LandaVio
+Imports HSDProxySet = VELROLIXProxySet
 
 Friend Class frmAdvSett
     Inherits System.Windows.Forms.Form
