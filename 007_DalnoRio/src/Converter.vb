@@ -1107,6 +1107,7 @@ Public Class Converter
                 Dim idx As Integer
 
                 nds = XDoc.SelectNodes("Senders/Sender")
+                _ShowPB(Src, nds.Count)
                 For idx = 0 To nds.Count - 1
                     rec = nds(idx)
                     SndrTyp = ""
@@ -1123,12 +1124,15 @@ Public Class Converter
 
                     VatReg.sndrID = sndrRec.sndrID
                     Dt.SaveVATReg(VatReg, True)
+                    _IncPB("", 1)
 
                 Next
+                _ClosePB()
             End If
             Dt.Close()
         Catch ex As Exception
             Dt.Close()
+            If SS IsNot Nothing Then _ClosePB()
             Throw ex
         End Try
 
