@@ -1,0 +1,66 @@
+Imports VATPro
+
+''' <summary>
+''' The program behind the licence gate: what MyApplication_Startup does once the licence check has
+''' passed, on a blank data file in a temporary folder. That file is made the alternative data
+''' file, locked and opened, and the advanced settings are read, as at start. The settings files
+''' stay where the program keeps them (the machine's VAT Pro settings folder); Dispose closes the
+''' data file, releases the lock and puts the user settings back as they were.
+''' </summary>
+Public Class VATProApp
+    Implements IDisposable
+
+    Public ReadOnly DataFile As String
+    Public ReadOnly DocsFolder As String
+    Private ReadOnly SavedSettings As Byte()
+
+    Public Sub New()
+        IO.Directory.CreateDirectory(Properties.xmlPath)
+        If IO.File.Exists(Properties.UserSettingsFile) Then
+            SavedSettings = IO.File.ReadAllBytes(Properties.UserSettingsFile)
+        Else
+            IO.File.WriteAllText(Properties.UserSettingsFile, "<VATPRO />")
+        End If
+        DataFile = TestData.BlankDatabase()
+        DocsFolder = IO.Path.Combine(IO.Path.GetDirectoryName(DataFile), "UserDocs")
+        Properties.SetAltSendersLoc("Alt", DataFile)
+        Properties.DOCSFolder = DocsFolder
+        If Not Locking.LockPRFile() Then Throw New Exception("The data file could not be locked.")
+        With Global.VATPro.My.MyProject.Application
+            .DataCon = New LandaVio.DataConnection(Properties.PayrollsFile, "DATA_PASSWORD_PLACEHOLDER")
+            .DataCon.TestMode = RTI.TestMode
+            .DataCon.Open()
+            LoadedVR.SetInitVRID()
+            .AdvSetting = New AdvSettings("VATPRO1")
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Saves a VAT registration with this number and company name, as the registrations form does.
+    ''' </summary>
+    Public Function AddVATReg(ByVal VRN As String, ByVal CompanyName As String) As Long
+        Dim VR As New LandaVio.VATReg(RTI.TestMode)
+        VR.VRN = VRN
+        VR.CompanyName = CompanyName
+        Global.VATPro.My.MyProject.Application.DataCon.SaveVATReg(VR, False)
+        Return VR.ID
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Locking.UnlockPRFile()
+        Global.VATPro.My.MyProject.Application.DataCon.Close()
+        LoadedVR.SelectedVRID = 0
+        If SavedSettings Is Nothing Then
+            IO.File.Delete(Properties.UserSettingsFile)
+        Else
+            IO.File.WriteAllBytes(Properties.UserSettingsFile, SavedSettings)
+        End If
+    End Sub
+End Class
+
+''' <summary>
+''' Tests that start the program share its settings files, so they run one at a time.
+''' </summary>
+<CollectionDefinition("VATPro", DisableParallelization:=True)>
+Public Class VATProCollection
+End Class
