@@ -35,7 +35,7 @@ Friend Class frmReqAuth
         Try
             Dim cAPI As New EvtaNor.cVATSub(My.Application.DataCon, SToB(SERVSTAT), Nothing, True, UserSettingsFile, xmlPath, SerNo, PinNo, LicNo,
                                             Width, Height, My.Application.Info.ProductName, My.Application.Info.Version.ToString, False)
-            cAPI.AgntID = {New EvtaNor.AgentIDS(Agent_SndrID, cLongS(C.Ref))}
+            cAPI.AgntID = {New AgentIDS(Agent_SndrID, cLongS(C.Ref))}
             If cAPI.SubmitAgentAuth() Then Close()
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "   Error Occurred")
