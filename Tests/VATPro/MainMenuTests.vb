@@ -1,6 +1,5 @@
 Imports VATPro
 
-<Collection("VATPro")>
 Public Class MainMenuTests
 
     ' Job 1: the main menu opens behind the gate; what it offers follows the registration count.

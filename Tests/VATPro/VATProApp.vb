@@ -57,10 +57,3 @@ Public Class VATProApp
         End If
     End Sub
 End Class
-
-''' <summary>
-''' Tests that start the program share its settings files, so they run one at a time.
-''' </summary>
-<CollectionDefinition("VATPro", DisableParallelization:=True)>
-Public Class VATProCollection
-End Class
