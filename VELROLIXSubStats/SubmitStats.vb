@@ -10,13 +10,21 @@ Public Class SubmitStats
     ''' <summary>
     ''' True when the server took the document (a 2xx answer). A missing address, a refusal or a
     ''' failed connection give False; ShowErrors also reports it, ShowSuccess reports a success.
-    ''' The proxy, when one is set, comes from the user settings file.
+    ''' The proxy is the one chosen in the user settings file.
     ''' </summary>
     Public Shared Function SubmitXML(ByVal XMLPath As String, ByVal XMLStr As String, ByVal ShowErrors As Boolean, ByVal ShowSuccess As Boolean, ByVal UserSettingsFile As String) As Boolean
         Try
             Dim URL As String = StatServer(XMLPath)
             If URL = "" Then Throw New Exception("No statistics server is set.")
             Dim Req As HttpWebRequest = CType(WebRequest.Create(URL), HttpWebRequest)
+            Select Case VELROLIXProxySet.Settings.ProxyOption(UserSettingsFile)
+                Case VELROLIXProxySet.Settings.ProxyOptions.DisableProxy
+                    Req.Proxy = Nothing
+                Case VELROLIXProxySet.Settings.ProxyOptions.UserWebProxy
+                    Req.Proxy = New WebProxy(VELROLIXProxySet.DefaultProxys.GetProxyServerName(), CInt(Val(VELROLIXProxySet.DefaultProxys.GetProxyServerPort())))
+                Case VELROLIXProxySet.Settings.ProxyOptions.UserOtherProxy
+                    Req.Proxy = New WebProxy(VELROLIXProxySet.Settings.ProxyServer(UserSettingsFile), CInt(Val(VELROLIXProxySet.Settings.ProxyPort(UserSettingsFile))))
+            End Select
             Req.Method = "POST"
             Req.ContentType = "text/xml; charset=utf-8"
             Dim Body As Byte() = Encoding.UTF8.GetBytes(XMLStr)
