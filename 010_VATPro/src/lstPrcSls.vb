@@ -395,8 +395,8 @@ Friend Class lstPrcSls
                 lvItem.SubItems(3).Text = r.purchaseDesc
                 lvItem.SubItems(4).Text = LandaVio.GlobalProcs.FormatCurrPS(r.netAmt)
                 lvItem.SubItems(5).Text = LandaVio.GlobalProcs.FormatCurrPS(r.RecVAT)
-
-                lvItem.SubItems(6).Text = LandaVio.GlobalProcs.FormatCurrPS(r.grossAmt)
+                lvItem.SubItems(6).Text = LandaVio.GlobalProcs.FormatCurrPS(r.NonRecVAT)
+                lvItem.SubItems(7).Text = LandaVio.GlobalProcs.FormatCurrPS(r.grossAmt)
             Else
                 lvItem.SubItems(2).Text = LandaVio.GlobalProcs.FormatDt(r.invDate)
                 lvItem.SubItems(3).Text = LandaVio.GlobalProcs.FormatDt(r.PaytDate)
@@ -404,8 +404,8 @@ Friend Class lstPrcSls
                 lvItem.SubItems(5).Text = r.purchaseDesc
                 lvItem.SubItems(6).Text = LandaVio.GlobalProcs.FormatCurrPS(r.netAmt)
                 lvItem.SubItems(7).Text = LandaVio.GlobalProcs.FormatCurrPS(r.RecVAT)
-
-                lvItem.SubItems(8).Text = LandaVio.GlobalProcs.FormatCurrPS(r.grossAmt)
+                lvItem.SubItems(8).Text = LandaVio.GlobalProcs.FormatCurrPS(r.NonRecVAT)
+                lvItem.SubItems(9).Text = LandaVio.GlobalProcs.FormatCurrPS(r.grossAmt)
 
             End If
 

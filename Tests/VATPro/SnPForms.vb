@@ -1,0 +1,102 @@
+Imports System.Reflection
+
+''' <summary>
+''' Works the program's windows as a user would: answers the modal windows a piece of work opens,
+''' in the order given, and clicks, types and double-clicks in them.
+''' </summary>
+Public Module SnPForms
+
+    ''' <summary>What to do with the next modal window whose type is named Name.</summary>
+    Public Function Answer(Name As String, Act As Action(Of Form)) As Tuple(Of String, Action(Of Form))
+        Return Tuple.Create(Name, Act)
+    End Function
+
+    ''' <summary>Answer that presses the button showing Text (a message box's "Yes", "OK" etc.).</summary>
+    Public Function Press(Name As String, Text As String) As Tuple(Of String, Action(Of Form))
+        Return Answer(Name, Sub(F) Click(F, Text))
+    End Function
+
+    ''' <summary>Answers the file dialog by typing the file's path and pressing Open or Save.</summary>
+    Public Function ChooseFile(Path As String) As Tuple(Of String, Action(Of Form))
+        Return Answer("DialogForm", Sub(F)
+                                        All(Of ComboBox)(F).First(Function(C) C.GetType() Is GetType(ComboBox) AndAlso C.DropDownStyle = ComboBoxStyle.DropDown).Text = Path
+                                        All(Of Button)(F).First(Function(B) B.Text = "Open" OrElse B.Text = "Save").PerformClick()
+                                    End Sub)
+    End Function
+
+    ''' <summary>
+    ''' Runs Work, answering each modal window it opens with the next step whose name fits; returns
+    ''' the texts of message boxes met on the way. A window left unanswered for 20 seconds is closed
+    ''' and fails the test, as does a step never used.
+    ''' </summary>
+    Public Function Run(Work As Action, ParamArray Steps() As Tuple(Of String, Action(Of Form))) As List(Of String)
+        Dim Todo As New Queue(Of Tuple(Of String, Action(Of Form)))(Steps)
+        Dim Seen As New HashSet(Of Form)
+        Dim Msgs As New List(Of String)
+        Dim Stuck As Form = Nothing, Since As Date = Now, Unanswered As String = Nothing
+        Dim T As New Timer With {.Interval = 50}
+        AddHandler T.Tick, Sub()
+                               Dim F As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(X) X.Visible AndAlso X.Modal AndAlso Not Seen.Contains(X))
+                               If F Is Nothing Then Exit Sub
+                               If Todo.Count > 0 AndAlso F.GetType().Name = Todo.Peek().Item1 Then
+                                   Seen.Add(F)
+                                   If F.GetType().Name.Contains("MessageBox") Then Msgs.Add(String.Join(" ", All(Of Label)(F).Select(Function(L) L.Text)) & F.Text)
+                                   Dim S As Action(Of Form) = Todo.Dequeue().Item2
+                                   F.BeginInvoke(Sub() S(F))
+                               ElseIf F IsNot Stuck Then
+                                   Stuck = F : Since = Now
+                               ElseIf (Now - Since).TotalSeconds > 20 Then
+                                   Unanswered = F.GetType().Name & " " & F.Text
+                                   Seen.Add(F)
+                                   F.Close()
+                               End If
+                           End Sub
+        T.Start()
+        Try
+            Work()
+        Finally
+            T.Stop()
+        End Try
+        Assert.Null(Unanswered)
+        Assert.Empty(Todo.Select(Function(S) S.Item1))
+        Return Msgs
+    End Function
+
+    ''' <summary>Every control of type C in Parent, at any depth.</summary>
+    Public Function All(Of C As Control)(Parent As Control) As List(Of C)
+        Dim L As New List(Of C)
+        For Each X As Control In Parent.Controls
+            If TypeOf X Is C Then L.Add(DirectCast(X, C))
+            L.AddRange(All(Of C)(X))
+        Next
+        Return L
+    End Function
+
+    ''' <summary>Presses the button showing Text (ignoring an access key's "&amp;").</summary>
+    Public Sub Click(F As Control, Text As String)
+        All(Of Button)(F).First(Function(B) B.Text.Replace("&", "") = Text).PerformClick()
+    End Sub
+
+    ''' <summary>Points at the item with the mouse and double-clicks it, as the list's users do.</summary>
+    Public Sub DoubleClick(Lv As ListView, Item As ListViewItem)
+        Dim P As Point = Item.Bounds.Location + New Size(3, 3)
+        Raise(Lv, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, P.X, P.Y, 0))
+        Raise(Lv, "OnDoubleClick", EventArgs.Empty)
+    End Sub
+
+    ''' <summary>Types Text into the box and leaves it, so its validation runs.</summary>
+    Public Sub Type(Box As Control, Text As String)
+        Box.Text = Text
+        Raise(Box, "OnValidated", EventArgs.Empty)
+    End Sub
+
+    Private Sub Raise(C As Control, Handler As String, E As EventArgs)
+        GetType(Control).GetMethod(Handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(C, {E})
+    End Sub
+
+    ''' <summary>The texts of a list's rows, cells joined by "|".</summary>
+    Public Function Rows(Lv As ListView) As List(Of String)
+        Return Lv.Items.Cast(Of ListViewItem).Select(Function(I) String.Join("|", I.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(S) S.Text))).ToList()
+    End Function
+
+End Module
