@@ -196,24 +196,7 @@ Partial Class MyApplication
                     ' released just before.
                     e.Cancel = True
                 ElseIf BackUp Then
-                    Dim B As New AlnoDor.cBackUp
-                    B.AppDataPath = Properties.AppDataPath
-                    B.UserSettings = Properties.UserSettingsFile
-                    B.AppName = Application.Info.ProductName
-                    Dim Ans As MsgBoxResult = MsgBox("This will create a copy of the sender data and submission files in [" & B.NextLocation & "].", MsgBoxStyle.OkCancel Or MsgBoxStyle.Information Or MsgBoxStyle.DefaultButton2, "   Create Backup")
-                    If Ans = MsgBoxResult.Ok Then
-                        ' The connection stays closed while the backup runs and is reopened
-                        ' afterwards, whether the backup succeeded or not.
-                        Application.DataCon.Close()
-                        If B.BackUpProcess Then
-                            MsgBox("Backup [" & B.Location & "] has successfully been created", MsgBoxStyle.Information, "   Create Backup")
-                        Else
-                            MsgBox("Failed to create Backup.", MsgBoxStyle.Exclamation, "   Create Backup")
-                        End If
-                        Application.DataCon.Open()
-                    End If
-                    UnlockPRFile("")
-                    e.Cancel = True
+                    BackUpOnly(e)
                 End If
             Else
                 e.Cancel = True
@@ -221,6 +204,30 @@ Partial Class MyApplication
         Else
             e.Cancel = True
         End If
+    End Sub
+
+    ''' <summary>
+    ''' The /b run: asks, backs up and ends the start without the main menu.
+    ''' </summary>
+    Friend Sub BackUpOnly(ByVal e As Microsoft.VisualBasic.ApplicationServices.StartupEventArgs)
+        Dim B As New AlnoDor.cBackUp
+        B.AppDataPath = Properties.AppDataPath
+        B.UserSettings = Properties.UserSettingsFile
+        B.AppName = Application.Info.ProductName
+        Dim Ans As MsgBoxResult = MsgBox("This will create a copy of the sender data and submission files in [" & B.NextLocation & "].", MsgBoxStyle.OkCancel Or MsgBoxStyle.Information Or MsgBoxStyle.DefaultButton2, "   Create Backup")
+        If Ans = MsgBoxResult.Ok Then
+            ' The connection stays closed while the backup runs and is reopened
+            ' afterwards, whether the backup succeeded or not.
+            Application.DataCon.Close()
+            If B.BackUpProcess Then
+                MsgBox("Backup [" & B.Location & "] has successfully been created", MsgBoxStyle.Information, "   Create Backup")
+            Else
+                MsgBox("Failed to create Backup.", MsgBoxStyle.Exclamation, "   Create Backup")
+            End If
+            Application.DataCon.Open()
+        End If
+        UnlockPRFile("")
+        e.Cancel = True
     End Sub
 
     Private Sub MyApplication_UnhandledException(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.UnhandledExceptionEventArgs) Handles Me.UnhandledException
