@@ -26,7 +26,7 @@ Public Module SnPForms
 
     ''' <summary>
     ''' Runs Work, answering each modal window it opens with the next step whose name fits; returns
-    ''' the texts of message boxes met on the way. A window left unanswered for 20 seconds is closed
+    ''' the titles and texts of the message boxes met on the way. A window left unanswered for 20 seconds is closed
     ''' and fails the test, as does a step never used.
     ''' </summary>
     Public Function Run(Work As Action, ParamArray Steps() As Tuple(Of String, Action(Of Form))) As List(Of String)
@@ -40,7 +40,7 @@ Public Module SnPForms
                                If F Is Nothing Then Exit Sub
                                If Todo.Count > 0 AndAlso F.GetType().Name = Todo.Peek().Item1 Then
                                    Seen.Add(F)
-                                   If F.GetType().Name.Contains("MessageBox") Then Msgs.Add(String.Join(" ", All(Of Label)(F).Select(Function(L) L.Text)) & F.Text)
+                                   If F.GetType().Name.Contains("MessageBox") Then Msgs.Add(F.Text & ": " & CStr(F.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F)))
                                    Dim S As Action(Of Form) = Todo.Dequeue().Item2
                                    F.BeginInvoke(Sub() S(F))
                                ElseIf F IsNot Stuck Then

@@ -13,6 +13,7 @@ Public Class VATProApp
     Public ReadOnly DataFile As String
     Public ReadOnly DocsFolder As String
     Private ReadOnly SavedSettings As Byte()
+    Private ReadOnly SavedMappings As Byte()
 
     Public Sub New()
         IO.Directory.CreateDirectory(Properties.xmlPath)
@@ -21,6 +22,9 @@ Public Class VATProApp
         Else
             IO.File.WriteAllText(Properties.UserSettingsFile, "<VATPRO />")
         End If
+        ' Column-mapping profiles start empty, as installed, and are put back afterwards.
+        If IO.File.Exists(Properties.xmlPath & "Mappings.xml") Then SavedMappings = IO.File.ReadAllBytes(Properties.xmlPath & "Mappings.xml")
+        IO.File.WriteAllText(Properties.xmlPath & "Mappings.xml", "<mappings />")
         DataFile = TestData.BlankDatabase()
         DocsFolder = IO.Path.Combine(IO.Path.GetDirectoryName(DataFile), "UserDocs")
         Properties.SetAltSendersLoc("Alt", DataFile)
@@ -50,6 +54,7 @@ Public Class VATProApp
         Locking.UnlockPRFile()
         Global.VATPro.My.MyProject.Application.DataCon.Close()
         LoadedVR.SelectedVRID = 0
+        If SavedMappings IsNot Nothing Then IO.File.WriteAllBytes(Properties.xmlPath & "Mappings.xml", SavedMappings)
         If SavedSettings Is Nothing Then
             IO.File.Delete(Properties.UserSettingsFile)
         Else

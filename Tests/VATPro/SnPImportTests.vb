@@ -1,0 +1,121 @@
+Imports VATPro
+Imports NPOI.SS.UserModel
+
+''' <summary>
+''' Importing purchases and sales from spreadsheets and CSV files through the Purchases and Sales
+''' screen: column mapping, validation, duplicates.
+''' </summary>
+Public Class SnPImportTests
+
+    Private Shared ReadOnly Property Con As LandaVio.DataConnection
+        Get
+            Return Global.VATPro.My.MyProject.Application.DataCon
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Writes the rows to a new .xls, .xlsx or .csv file named Name in a temporary folder: the
+    ''' first row holds the headers; in workbooks, yyyy-MM-dd texts go in as dates and numbers as
+    ''' numbers.
+    ''' </summary>
+    Friend Shared Function MakeFile(Name As String, ParamArray Rows()() As String) As String
+        Dim D As String = IO.Path.Combine(IO.Path.GetTempPath(), "VATProTests", Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(D)
+        Dim F As String = IO.Path.Combine(D, Name)
+        If Name.EndsWith(".csv") Then
+            IO.File.WriteAllLines(F, Rows.Select(Function(R) String.Join(",", R)))
+            Return F
+        End If
+        Dim WB As IWorkbook = If(Name.EndsWith(".xls"), New NPOI.HSSF.UserModel.HSSFWorkbook(), CType(New NPOI.XSSF.UserModel.XSSFWorkbook(), IWorkbook))
+        Dim DS As ICellStyle = WB.CreateCellStyle()
+        DS.DataFormat = WB.CreateDataFormat().GetFormat("dd/mm/yyyy")
+        Dim WS As ISheet = WB.CreateSheet("Sheet1")
+        For R As Integer = 0 To Rows.Length - 1
+            Dim Row As IRow = WS.CreateRow(R)
+            For C As Integer = 0 To Rows(R).Length - 1
+                Dim V As String = Rows(R)(C), Dt As Date, N As Double
+                If V = "" Then Continue For
+                Dim Cell As ICell = Row.CreateCell(C)
+                If R > 0 AndAlso Date.TryParseExact(V, "yyyy-MM-dd", Nothing, Globalization.DateTimeStyles.None, Dt) Then
+                    Cell.SetCellValue(Dt) : Cell.CellStyle = DS
+                ElseIf R > 0 AndAlso Double.TryParse(V, N) AndAlso C > 1 Then
+                    Cell.SetCellValue(N)
+                Else
+                    Cell.SetCellValue(V)
+                End If
+            Next
+        Next
+        Using S As New IO.FileStream(F, IO.FileMode.Create)
+            WB.Write(S)
+        End Using
+        Return F
+    End Function
+
+    Friend Shared ReadOnly PurchaseHeaders As String() = {"VAT Reg No", "Invoice Number", "Description", "Inv Date", "Net Amount", "VAT Amount", "Gross Amount"}
+
+    ''' <summary>Imports the file through the screen's Import button, answering the windows with Steps.</summary>
+    Friend Shared Function Import(F As lstPrcSls, File As String, ParamArray Steps() As Tuple(Of String, Action(Of Form))) As List(Of String)
+        Return Run(Sub() F.ImpPurchasesBtn.PerformClick(), {ChooseFile(File)}.Concat(Steps).ToArray())
+    End Function
+
+    ''' <summary>Links the spreadsheet header to the field in the column-mapping window.</summary>
+    Friend Shared Sub Link(D As Form, Field As String, Header As String)
+        Dim H As frmColHdrs = D
+        H.lvPairings.Items.Cast(Of ListViewItem).Single(Function(I) I.Text = Field).Focused = True
+        H.lstH.SelectedIndex = H.lstH.Items.Cast(Of Object).ToList().FindIndex(Function(I) I.ToString() = Header)
+        Click(H, "Assign")
+    End Sub
+
+    ' Job 9: purchases come in from an .xlsx file whose date column the user links by hand and
+    ' saves as the default mapping; .xls and .csv files with the same headers then come in at once.
+    <Fact>
+    Public Sub ImportPurchases_FromXlsxXlsAndCsv_ThroughASavedColumnMapping()
+        Using App As New VATProApp
+            LoadedVR.SelectedVRID = App.AddVATReg("123456782", "Alpha Ltd")
+            LoadedVR.SelectedVRN = "123456782"
+            App.AddVATReg("987654321", "Beta Ltd")
+            Dim F As New lstPrcSls
+            F.Show()
+            F.Init()
+
+            Dim Msgs As List(Of String) = Import(F, MakeFile("Bank.xlsx", PurchaseHeaders,
+                    {"123456782", "X-1", "Paper", "2026-01-05", "100", "20", "120"},
+                    {"987654321", "X-2", "Ink", "2026-01-06", "50.5", "10.1", "60.6"},
+                    {"", "X-3", "Desk", "2026-02-07", "200", "40", "240"}),
+                Answer("frmColHdrs", Sub(D)
+                                         Link(D, "InvDate", "Inv Date")
+                                         Click(D, "OK")
+                                     End Sub),
+                Answer("frmCapMap", Sub(D)
+                                        Dim M As frmCapMap = D
+                                        M.ProfileName.Text = "Bank"
+                                        M.chkDef.Checked = True
+                                        Click(M, "Yes")
+                                    End Sub),
+                Press("MessageBoxForm", "OK"))
+            Assert.Contains("3 records have been imported", Msgs.Single())
+            Assert.Contains("Field=""INVDATE"" Src=""Inv Date""", IO.File.ReadAllText(Properties.xmlPath & "Mappings.xml"))
+
+            Assert.Contains("2 records", Import(F, MakeFile("Bank.xls", PurchaseHeaders,
+                    {"123456782", "Y-1", "Chair", "2026-03-01", "10", "2", "12"},
+                    {"123456782", "Y-2", "Lamp", "2026-03-02", "30", "6", "36"}),
+                Press("MessageBoxForm", "OK")).Single())
+            Assert.Contains("2 records", Import(F, MakeFile("Bank.csv", PurchaseHeaders,
+                    {"123 456 782", "Z-1", "Fees", "2026-04-01", """£1,000.00""", "200.00", "1200.00"},
+                    {"123456782", "Z-2", "Post", "2026-04-03", "5", "1", "6"}),
+                Press("MessageBoxForm", "OK")).Single())
+
+            Assert.Equal({"03/04/2026||Z-2|Post|£5.00|£1.00|£0.00|£6.00",
+                          "01/04/2026||Z-1|Fees|£1,000.00|£200.00|£0.00|£1,200.00",
+                          "02/03/2026||Y-2|Lamp|£30.00|£6.00|£0.00|£36.00",
+                          "01/03/2026||Y-1|Chair|£10.00|£2.00|£0.00|£12.00",
+                          "07/02/2026||X-3|Desk|£200.00|£40.00|£0.00|£240.00",
+                          "05/01/2026||X-1|Paper|£100.00|£20.00|£0.00|£120.00"}, Rows(F.lvPurchases))
+            LoadedVR.SelectedVRID = 0
+            F.Init()
+            Assert.Contains("Beta Ltd|987 6543 21|06/01/2026||X-2|Ink|£50.50|£10.10|£0.00|£60.60", Rows(F.lvPurchases))
+            F.Close()
+        End Using
+    End Sub
+
+End Class
