@@ -118,4 +118,64 @@ Public Class SnPImportTests
         End Using
     End Sub
 
+    ' A row with a bad date or amount is listed with its line and the fault, and nothing of the
+    ' file is saved; the import window stays open for another file.
+    <Fact>
+    Public Sub ImportRows_WithABadDateOrAmount_AreListedAndNothingIsSaved()
+        Using App As New VATProApp
+            LoadedVR.SelectedVRID = App.AddVATReg("123456782", "Alpha Ltd")
+            LoadedVR.SelectedVRN = "123456782"
+            Dim F As New lstPrcSls
+            F.Show()
+            F.Init()
+            Dim Listed As List(Of String) = Nothing
+            Import(F, MakeFile("Bad.csv", {"VAT Reg No", "Invoice Number", "Description", "Invoice Date", "Net Amount", "VAT Amount", "Gross Amount"},
+                    {"123456782", "B-1", "Paper", "2026-01-05", "100", "20", "120"},
+                    {"123456782", "B-2", "Ink", "2026-13-45", "50", "10", "60"},
+                    {"123456782", "B-3", "Desk", "2026-02-07", "2O0", "40", "1.234"},
+                    {"555555555", "B-4", "Lamp", "2026-02-08", "10", "2", "12"}),
+                Answer("frmExc", Sub(D)
+                                     Listed = Rows(DirectCast(D, frmExc).lvExcs)
+                                     Click(D, "OK")
+                                 End Sub),
+                Answer("SnPMenu", Sub(D) D.Close()))
+            Assert.Equal({"3|Missing or Invalid [Invoice Date]", "4|Missing or Invalid [Net Amount]",
+                          "4|Missing or Invalid [Gross Amount]", "5|[VAT Reg No] does not exist"}, Listed)
+            F.Init()
+            Assert.Empty(F.lvPurchases.Items)
+            F.Close()
+        End Using
+    End Sub
+
+    ' Sales come in from the Sales tab; importing a sale already imported shows it in the duplicate
+    ' window, and Skip leaves it out while the rest come in.
+    <Fact>
+    Public Sub ImportSales_ADuplicateInvoice_IsShownAndSkipped()
+        Using App As New VATProApp
+            LoadedVR.SelectedVRID = App.AddVATReg("123456782", "Alpha Ltd")
+            LoadedVR.SelectedVRN = "123456782"
+            Dim F As New lstPrcSls
+            F.Show()
+            F.Init()
+            F.TabControl1.SelectedTab = F.SalesTab
+            Dim H As String() = {"Invoice Number", "Description", "Invoice Date", "Payment Date", "Net", "VAT", "Gross"}
+            Assert.Contains("2 records", Import(F, MakeFile("Sales.xlsx", H,
+                    {"S-1", "Goods", "2026-01-05", "2026-01-20", "100", "20", "120"},
+                    {"S-2", "Service", "2026-01-06", "", "50", "10", "60"}),
+                Press("MessageBoxForm", "OK")).Single())
+            Dim Shown As String = Nothing
+            Assert.Contains("1 record has", Import(F, MakeFile("Sales.csv", H,
+                    {"S-2", "Service", "2026-01-06", "", "50", "10", "60"},
+                    {"S-3", "Repair", "2026-01-09", "", "25", "5", "30"}),
+                Answer("frmDupMsg", Sub(D)
+                                        Shown = DirectCast(D, frmDupMsg).Label1.Text
+                                        Click(D, "Skip Import for this record only")
+                                    End Sub),
+                Press("MessageBoxForm", "OK")).Single())
+            Assert.Contains("Invoice No: S-2", Shown)
+            Assert.Equal({"S-3", "S-2", "S-1"}, F.lvSales.Items.Cast(Of ListViewItem).Select(Function(I) I.SubItems(2).Text))
+            F.Close()
+        End Using
+    End Sub
+
 End Class
