@@ -51,6 +51,8 @@ Partial Class scrPurchases
         Me.ColumnHeader5 = CType(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader6 = CType(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader7 = CType(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
+        Me.ColumnHeader9 = CType(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
+        Me.ColumnHeader10 = CType(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
         Me.GroupBox1.SuspendLayout
         Me.GroupBox2.SuspendLayout
         Me.SuspendLayout
@@ -235,7 +237,7 @@ Partial Class scrPurchases
         '
         'lvPurchases
         '
-        Me.lvPurchases.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader1, Me.ColumnHeader2, Me.ColumnHeader8, Me.ColumnHeader3, Me.ColumnHeader4, Me.ColumnHeader5, Me.ColumnHeader6, Me.ColumnHeader7})
+        Me.lvPurchases.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader1, Me.ColumnHeader2, Me.ColumnHeader3, Me.ColumnHeader9, Me.ColumnHeader8, Me.ColumnHeader4, Me.ColumnHeader5, Me.ColumnHeader6, Me.ColumnHeader10, Me.ColumnHeader7})
         Me.lvPurchases.DataRangeCol = -1
         Me.lvPurchases.FullRowSelect = true
         Me.lvPurchases.GridLines = true
@@ -265,7 +267,7 @@ Partial Class scrPurchases
         '
         'ColumnHeader3
         '
-        Me.ColumnHeader3.Text = "VAT Date"
+        Me.ColumnHeader3.Text = "Payment Date"
         Me.ColumnHeader3.Width = 71
         '
         'ColumnHeader4
@@ -290,6 +292,17 @@ Partial Class scrPurchases
         Me.ColumnHeader7.Text = "Gross Amount"
         Me.ColumnHeader7.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.ColumnHeader7.Width = 84
+        '
+        'ColumnHeader9
+        '
+        Me.ColumnHeader9.Text = "Invoice Date"
+        Me.ColumnHeader9.Width = 71
+        '
+        'ColumnHeader10
+        '
+        Me.ColumnHeader10.Text = "Non Recoverable VAT"
+        Me.ColumnHeader10.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.ColumnHeader10.Width = 84
         '
         'scrPurchases
         '
@@ -329,6 +342,8 @@ End Sub
     Friend WithEvents ColumnHeader5 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader6 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader7 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader9 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader10 As System.Windows.Forms.ColumnHeader
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     Friend WithEvents findInvDesc As System.Windows.Forms.TextBox
     Friend WithEvents findInvNo As System.Windows.Forms.TextBox

@@ -116,15 +116,17 @@ Friend Class scrPurchases
     Private Sub UpdateItm(ByVal lv As ListView, ByVal r As LandaVio.Purchases, ByVal CN As String, ByVal VRN As String)
         Dim ky As String = CStr(r.purchaseID)
         If lv.Items.ContainsKey(ky) Then
-            ' Sub-item indexes 2 to 7 follow the column order from invoice number to gross amount.
+            ' Sub-item indexes 2 to 9 follow the column order from payment date to gross amount.
             ' Company name and VRN are left as they were.
             With lv.Items(ky)
-                .SubItems(2).Text = r.InvoiceNo
+                .SubItems(2).Text = FormatDt(r.PaytDate)
                 .SubItems(3).Text = FormatDt(r.invDate)
-                .SubItems(4).Text = r.purchaseDesc
-                .SubItems(5).Text = FormatCurrPS(r.netAmt)
-                .SubItems(6).Text = FormatCurrPS(r.RecVAT)
-                .SubItems(7).Text = FormatCurrPS(r.grossAmt)
+                .SubItems(4).Text = r.InvoiceNo
+                .SubItems(5).Text = r.purchaseDesc
+                .SubItems(6).Text = FormatCurrPS(r.netAmt)
+                .SubItems(7).Text = FormatCurrPS(r.RecVAT)
+                .SubItems(8).Text = FormatCurrPS(r.NonRecVAT)
+                .SubItems(9).Text = FormatCurrPS(r.grossAmt)
             End With
         Else
             ' Add New Item
@@ -133,11 +135,13 @@ Friend Class scrPurchases
             itm.Tag = ky
             itm.Text = CN
             itm.SubItems.Add(VRN)
-            itm.SubItems.Add(CStr(r.InvoiceNo))
+            itm.SubItems.Add(FormatDt(r.PaytDate))
             itm.SubItems.Add(CStr(FormatDt(r.invDate)))
+            itm.SubItems.Add(CStr(r.InvoiceNo))
             itm.SubItems.Add(CStr(r.purchaseDesc))
             itm.SubItems.Add(CStr(FormatCurrPS(r.netAmt)))
             itm.SubItems.Add(FormatCurrPS(r.RecVAT))
+            itm.SubItems.Add(FormatCurrPS(r.NonRecVAT))
             itm.SubItems.Add(FormatCurrPS(r.grossAmt))
 
             lv.Items.Add(itm)
@@ -159,9 +163,9 @@ Friend Class scrPurchases
     End Sub
 
     Private Sub ExpToExcBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExpToExcBtn.Click
-        ' One format per column, in column order. Index 3 is the VAT date and 5 to 7 are the
-        ' amounts. These must stay aligned if columns change.
-        Dim formats() As String = {"", "", "", "d", "", "£#,##0.00", "£#,##0.00", "£#,##0.00"}
+        ' One format per column, in column order. Indexes 2 and 3 are the dates and 6 to 9 are
+        ' the amounts. These must stay aligned if columns change.
+        Dim formats() As String = {"", "", "d", "d", "", "", "£#,##0.00", "£#,##0.00", "£#,##0.00", "£#,##0.00"}
         Export.exportToExcel(lvPurchases, formats)
     End Sub
 

@@ -50,6 +50,7 @@ Partial Class scrSales
         Me.ColumnHeader5 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader6 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader7 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
+        Me.ColumnHeader9 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.GroupBox1.SuspendLayout()
         Me.GroupBox2.SuspendLayout()
         Me.SuspendLayout()
@@ -235,7 +236,7 @@ Partial Class scrSales
         '
         'lvSales
         '
-        Me.lvSales.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader1, Me.ColumnHeader2, Me.ColumnHeader8, Me.ColumnHeader3, Me.ColumnHeader4, Me.ColumnHeader5, Me.ColumnHeader6, Me.ColumnHeader7})
+        Me.lvSales.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader1, Me.ColumnHeader2, Me.ColumnHeader3, Me.ColumnHeader9, Me.ColumnHeader8, Me.ColumnHeader4, Me.ColumnHeader5, Me.ColumnHeader6, Me.ColumnHeader7})
         Me.lvSales.DataRangeCol = -1
         Me.lvSales.FullRowSelect = True
         Me.lvSales.GridLines = True
@@ -265,7 +266,7 @@ Partial Class scrSales
         '
         'ColumnHeader3
         '
-        Me.ColumnHeader3.Text = "VAT Date"
+        Me.ColumnHeader3.Text = "Payment Date"
         Me.ColumnHeader3.Width = 71
         '
         'ColumnHeader4
@@ -290,6 +291,11 @@ Partial Class scrSales
         Me.ColumnHeader7.Text = "Gross Amount"
         Me.ColumnHeader7.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.ColumnHeader7.Width = 84
+        '
+        'ColumnHeader9
+        '
+        Me.ColumnHeader9.Text = "Invoice Date"
+        Me.ColumnHeader9.Width = 71
         '
         'scrSales
         '
@@ -329,6 +335,7 @@ Partial Class scrSales
     Friend WithEvents ColumnHeader5 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader6 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader7 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader9 As System.Windows.Forms.ColumnHeader
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     Friend WithEvents findInvDesc As System.Windows.Forms.TextBox
     Friend WithEvents findInvNo As System.Windows.Forms.TextBox

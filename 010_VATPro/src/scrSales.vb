@@ -108,15 +108,17 @@ Friend Class scrSales
         Dim key As String
         key = CStr(r.salesID)
         If lv.Items.ContainsKey(key) Then
-            ' SubItems indices 2 to 7 follow the column order in the designer, where the invoice
-            ' number column is third. Columns 0 and 1, company and VRN, are not refreshed here.
+            ' SubItems indices 2 to 8 follow the column order in the designer, the order
+            ' PopulateSalesLv fills: payment date, invoice date, invoice number and so on. Columns
+            ' 0 and 1, company and VRN, are not refreshed here.
             With lv.Items(key)
-                .SubItems(2).Text = r.InvoiceNo
+                .SubItems(2).Text = GlobalProcs.FormatDt(r.PaytDate)
                 .SubItems(3).Text = GlobalProcs.FormatDt(r.invDate)
-                .SubItems(4).Text = r.salesDesc
-                .SubItems(5).Text = GlobalProcs.FormatCurrPS(r.netAmt)
-                .SubItems(6).Text = GlobalProcs.FormatCurrPS(r.vatAmt)
-                .SubItems(7).Text = GlobalProcs.FormatCurrPS(r.grossAmt)
+                .SubItems(4).Text = r.InvoiceNo
+                .SubItems(5).Text = r.salesDesc
+                .SubItems(6).Text = GlobalProcs.FormatCurrPS(r.netAmt)
+                .SubItems(7).Text = GlobalProcs.FormatCurrPS(r.vatAmt)
+                .SubItems(8).Text = GlobalProcs.FormatCurrPS(r.grossAmt)
             End With
         Else
             Dim lvi As ListViewItem
@@ -125,8 +127,9 @@ Friend Class scrSales
             lvi.Tag = key
             lvi.Text = CN
             lvi.SubItems.Add(VRN)
-            lvi.SubItems.Add(r.InvoiceNo)
+            lvi.SubItems.Add(GlobalProcs.FormatDt(r.PaytDate))
             lvi.SubItems.Add(GlobalProcs.FormatDt(r.invDate))
+            lvi.SubItems.Add(r.InvoiceNo)
             lvi.SubItems.Add(r.salesDesc)
             lvi.SubItems.Add(GlobalProcs.FormatCurrPS(r.netAmt))
             lvi.SubItems.Add(GlobalProcs.FormatCurrPS(r.vatAmt))
@@ -148,9 +151,9 @@ Friend Class scrSales
         VR_curY = e.Y
     End Sub
     Private Sub ExpToExcBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExpToExcBtn.Click
-        ' Give one format per list column, in order: column 3 is the date and columns 5 to 7 are
-        ' currency.
-        Export.exportToExcel(lvSales, New String() {"", "", "", "d", "", "£#,##0.00", "£#,##0.00", "£#,##0.00"})
+        ' Give one format per list column, in order: columns 2 and 3 are dates and columns 6 to 8
+        ' are currency.
+        Export.exportToExcel(lvSales, New String() {"", "", "d", "d", "", "", "£#,##0.00", "£#,##0.00", "£#,##0.00"})
     End Sub
 
     Private Sub ImpSalesBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ImpSalesBtn.Click

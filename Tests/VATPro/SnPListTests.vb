@@ -98,4 +98,65 @@ Public Class SnPListTests
         End Using
     End Sub
 
+    ' Job 15: the hidden Purchases screen, opened as its button would, lists by the filters, adds a
+    ' purchase and edits it through the invoice form, and exports what it lists; the Sales screen
+    ' lists and exports in the same columns.
+    <Fact>
+    Public Sub HiddenPurchasesAndSalesScreens_ListFilterAddEditAndExport()
+        Using App As New VATProApp
+            Dim A As Long = App.AddVATReg("123456782", "Alpha Ltd")
+            Dim B As Long = App.AddVATReg("987654321", "Beta Ltd")
+            AddPurchase(A, "P-1", "2026-01-05", 100D, 20D, "Paper")
+            AddPurchase(B, "P-2", "2026-02-10", 50D, 10D, "Ink")
+            AddPurchase(A, "P-3", "2026-03-01", 10D, 2D, "Ink cartridges")
+            AddSale(A, "S-1", "2026-01-15", 200D, 40D)
+
+            Dim F As New lstPurchases
+            F.Show()
+            Dim S As scrPurchases = F.ScrPurchases1
+            Assert.True(S.chkUnsub.Checked)
+            Assert.Equal(3, S.lvPurchases.Items.Count)
+            Type(S.fromDt, "1/2/2026")
+            S.findInvDesc.Text = "ink"
+            S.ListBtn.PerformClick()
+            Assert.Equal({"Alpha Ltd|123 4567 82||01/03/2026|P-3|Ink cartridges|£10.00|£2.00|£0.00|£12.00",
+                          "Beta Ltd|987 6543 21||10/02/2026|P-2|Ink|£50.00|£10.00|£0.00|£60.00"}, Rows(S.lvPurchases))
+
+            Run(Sub() S.AddPurchaseBtn.PerformClick(),
+                Answer("Purchases", Sub(D)
+                                        Dim E As Purchases = D
+                                        E.cboVatRegs.SelectedIndex = E.cboVatRegs.Items.Cast(Of Object).ToList().FindIndex(Function(I) I.ToString() = "Beta Ltd")
+                                        E.InvoiceNo.Text = "P-4" : E.invDesc.Text = "Ink"
+                                        Type(E.invDate, "2026-03-20") : Type(E.PaytDate, "25/03/2026")
+                                        Type(E.netAmt, "5") : Type(E.RecVAT, "1") : Type(E.grossAmt, "6")
+                                        Click(E, "Save")
+                                    End Sub))
+            Dim Added As ListViewItem = S.lvPurchases.Items.Cast(Of ListViewItem).Single(Function(I) I.SubItems(4).Text = "P-4")
+            Assert.Equal("Beta Ltd|987 6543 21|25/03/2026|20/03/2026|P-4|Ink|£5.00|£1.00|£0.00|£6.00", Rows(S.lvPurchases).Last())
+            Added.Selected = True
+            Run(Sub() S.ViewPurchaseBtn.PerformClick(),
+                Answer("Purchases", Sub(D)
+                                        DirectCast(D, Purchases).invDesc.Text = "Toner"
+                                        Click(D, "Save")
+                                    End Sub))
+            Assert.Equal("Toner", Added.SubItems(5).Text)
+            Assert.Equal("Toner", Con.GetPurchases(CLng(Added.Tag)).purchaseDesc)
+
+            Dim Out As String = ExportFolder()
+            S.ExpToExcBtn.PerformClick()
+            Dim X As List(Of String) = ExportedRows(Out)
+            Assert.Equal("Company Name|VAT Reg No|Payment Date|Invoice Date|Invoice Number|Description|Net Amount|VAT Amount|Non Recoverable VAT|Gross Amount", X(0))
+            Assert.Equal("Beta Ltd|987 6543 21|25/03/2026|20/03/2026|P-4|Toner|£5.00|£1.00|£0.00|£6.00", X.Last())
+            F.Close()
+
+            Dim G As New lstSales
+            G.Show()
+            Assert.Equal({"Alpha Ltd|123 4567 82||15/01/2026|S-1|Goods|£200.00|£40.00|£240.00"}, Rows(G.ScrSales1.lvSales))
+            Out = ExportFolder()
+            G.ScrSales1.ExpToExcBtn.PerformClick()
+            Assert.Equal("Alpha Ltd|123 4567 82||15/01/2026|S-1|Goods|£200.00|£40.00|£240.00", ExportedRows(Out)(1))
+            G.Close()
+        End Using
+    End Sub
+
 End Class
