@@ -372,8 +372,8 @@ Class RefsCol
         Select Case Typ
             Case "VAT"
                 If (Properties.DATACOLS OrElse Properties.CELLNAME) OrElse Properties.NOT1ST Then
-                    TN = "VAT Return Import.xls"
-                Else : TN = "VAT-Template.xls"
+                    TN = "VAT Return Import.xlsx"
+                Else : TN = "VAT Return.xlsx"
                 End If
             Case "EC" : TN = "EC Sales List.xls"
             Case "PURC" : TN = "VAT Purchases.xlsx"

@@ -267,7 +267,7 @@ Public Class Range
         Next
         If WholeColumns AndAlso Not WholeRows Then
             For c As Integer = C1 To C2
-                WS.Sheet.SetDefaultColumnStyle(c - 1, wb.DerivedStyle(WS.Sheet.GetColumnStyle(c - 1), Fmt, Bold))
+                WS.Sheet.SetDefaultColumnStyle(c - 1, wb.DerivedStyle(WS.ColumnStyle(c), Fmt, Bold))
             Next
         ElseIf WholeRows AndAlso Not WholeColumns Then
             For r As Integer = R1 To R2

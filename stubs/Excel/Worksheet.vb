@@ -193,9 +193,18 @@ Public Class Worksheet
         Dim cl As ICell = rw.GetCell(c - 1)
         If cl Is Nothing Then
             cl = rw.CreateCell(c - 1)
-            Dim st As ICellStyle = If(rw.IsFormatted, rw.RowStyle, Sheet.GetColumnStyle(c - 1))
+            Dim st As ICellStyle = If(rw.IsFormatted, rw.RowStyle, ColumnStyle(c))
             If st IsNot Nothing Then cl.CellStyle = st
         End If
         Return cl
+    End Function
+
+    ''' <summary>Column c's own format, or Nothing; NPOI throws for an .xlsx column sized but not formatted.</summary>
+    Friend Function ColumnStyle(c As Integer) As ICellStyle
+        Try
+            Return Sheet.GetColumnStyle(c - 1)
+        Catch ex As InvalidOperationException
+            Return Nothing
+        End Try
     End Function
 End Class
