@@ -90,8 +90,9 @@ Public Class cDataImportV1
 		End Try
 	End Sub
 	Protected Sub MoveFile(SrcF As String, destDir As String)
-		' With no backslash, InStrRev returns 0 and Mid takes the whole string.
-		Dim p1 As Integer = InStrRev(SrcF, "\")
+		' The name follows the last backslash or, in a path of this system, its separator; with
+		' neither, InStrRev returns 0 and Mid takes the whole string.
+		Dim p1 As Integer = Math.Max(InStrRev(SrcF, "\"), InStrRev(SrcF, IO.Path.DirectorySeparatorChar))
 		Dim destf As String = destDir & Mid(SrcF, p1 + 1)
 		My.Computer.FileSystem.MoveFile(SrcF, destf, True)
 	End Sub
