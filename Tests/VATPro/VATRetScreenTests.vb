@@ -1,0 +1,99 @@
+Imports VATPro
+
+''' <summary>
+''' The VAT Returns screen (VAT Processing → VAT Returns) as the user works it.
+''' </summary>
+Public Class VATRetScreenTests
+
+    Friend Shared Function AddReturn(ByVal vrID As Long, ByVal PeriodEnd As Date, ByVal Due As Date, ByVal Sales As Decimal, ByVal Purchases As Decimal) As LandaVio.VATReturn
+        Dim R As New LandaVio.VATReturn
+        R.InitNew()
+        R.vatRegistrationID = CStr(vrID)
+        R.periodStartDate = Format(PeriodEnd.AddDays(1).AddMonths(-3), "yyyy-MM-dd")
+        R.periodEndDate = Format(PeriodEnd, "yyyy-MM-dd")
+        R.returnDueDate = Format(Due, "yyyy-MM-dd")
+        R.calcVatTots = "False"
+        R.VATSales = Sales : R.VATTotal = Sales : R.VATPurchases = Purchases : R.VATNet = Math.Abs(Sales - Purchases)
+        R.totalSales = Sales * 5 : R.totalPurchases = Purchases * 5
+        Global.VATPro.My.MyProject.Application.DataCon.SaveVATRet(R, False)
+        Return R
+    End Function
+
+    Private Shared Function Listed(ByVal S As scrVATRets) As String
+        S.ListBtn.PerformClick()
+        Return String.Join(" ", S.lvVATRets.Items.Cast(Of ListViewItem).Select(Function(I) I.SubItems(2).Text).OrderBy(Function(X) X))
+    End Function
+
+    ' Job: list returns with the screen's filters (due dates, unsubmitted, submitted today, due
+    ' this month).
+    <Fact>
+    Public Sub VATReturns_ListedWithTheScreensFilters()
+        Using App As New VATProApp
+            Dim vrID As Long = App.AddVATReg("123456782", "First Ltd")
+            Dim ThisMonth As Date = New Date(Now.Year, Now.Month, 1)
+            AddReturn(vrID, ThisMonth.AddMonths(-1).AddDays(-1), ThisMonth.AddDays(6), 100D, 40D)
+            AddReturn(vrID, #3/31/2020#, #5/7/2020#, 200D, 50D)
+            Dim Sent As LandaVio.VATReturn = AddReturn(vrID, #6/30/2020#, #8/7/2020#, 10D, 80D)
+            Global.VATPro.My.MyProject.Application.DataCon.API_SaveVATRet(New LandaVio.API_VATRetData With {.retID = Sent.vatRetID, .PeriodKey = "20A2"})
+
+            Dim F As New lstVATRets
+            F.Show()
+            Dim S As scrVATRets = F.ScrVATRets1
+            Dim Latest As String = Format(ThisMonth.AddMonths(-1).AddDays(-1), "dd/MM/yyyy")
+            Assert.Equal("31/03/2020 " & Latest, String.Join(" ", S.lvVATRets.Items.Cast(Of ListViewItem).Select(Function(I) I.SubItems(2).Text).OrderBy(Function(X) X)))
+            Assert.Equal({"123 4567 82", "First Ltd", "31/03/2020", "07/05/2020", "£150.00", ""},
+                         S.lvVATRets.Items.Cast(Of ListViewItem).Single(Function(I) I.SubItems(2).Text = "31/03/2020").SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(X) X.Text))
+            S.ClearBtn.PerformClick()
+            Assert.Equal("30/06/2020 31/03/2020 " & Latest, Listed(S))
+            S.fromDt.Text = "01/06/2020" : S.toDt.Text = "31/12/2020"
+            Assert.Equal("30/06/2020", Listed(S))
+            Assert.Equal("", S.lvVATRets.Items(0).SubItems(4).Text)
+            Assert.Equal("£70.00", S.lvVATRets.Items(0).SubItems(5).Text)
+            S.ClearBtn.PerformClick()
+            S.chkSubToday.Checked = True
+            Assert.Equal("30/06/2020", Listed(S))
+            S.ClearBtn.PerformClick()
+            S.chkDueMonth.Checked = True
+            Assert.Equal(Latest, Listed(S))
+            F.Close()
+        End Using
+    End Sub
+
+    ' Job: a return made by hand (New VAT Return, then its boxes), edited, and deleted.
+    <Fact>
+    Public Sub VATReturn_CreatedByHand_EditedAndDeleted()
+        Using App As New VATProApp
+            App.AddVATReg("123456782", "First Ltd")
+            Dim F As New lstVATRets
+            F.Show()
+            Dim S As scrVATRets = F.ScrVATRets1
+            Call New VATRetDialogs().Form(Of newvatRet)(Sub(N)
+                                                           N.periodStartDate.Text = "01/01/2024" : N.periodEndDate.Text = "31/03/2024" : N.returnDueDate.Text = "07/05/2024"
+                                                           N.OKBtn.PerformClick()
+                                                       End Sub).Form(Of vatRet)(Sub(V)
+                                                                                   Assert.Equal("123 4567 82", V.vrn.Text)
+                                                                                   V.VATSales.Text = "1000.00" : V.VATPurchases.Text = "400.00"
+                                                                                   V.totalSales.Text = "5000" : V.totalPurchase.Text = "2000"
+                                                                                   V.SaveBtn.PerformClick()
+                                                                               End Sub).Run(Sub() S.NewRetBtn.PerformClick())
+            Assert.Equal({"31/03/2024", "07/05/2024", "£600.00", ""}, S.lvVATRets.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem).Skip(2).Select(Function(X) X.Text))
+
+            S.lvVATRets.Items(0).Selected = True
+            Call New VATRetDialogs().Form(Of vatRet)(Sub(V)
+                                                        Assert.Equal("1000.00", V.VATTotal.Text)
+                                                        V.VATPurchases.Text = "1200.00"
+                                                        V.SaveBtn.PerformClick()
+                                                    End Sub).Run(Sub() S.ViewRetBtn.PerformClick())
+            Assert.Equal({"", "£200.00"}, S.lvVATRets.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem).Skip(4).Select(Function(X) X.Text))
+            Dim R As LandaVio.VATReturn = Global.VATPro.My.MyProject.Application.DataCon.GetVatRet(CLng(S.lvVATRets.Items(0).Tag))
+            Assert.Equal({1000D, 1200D, 200D, 5000D, 2000D}, {R.VATTotal, R.VATPurchases, R.VATNet, R.totalSales, R.totalPurchases})
+
+            S.lvVATRets.Items(0).Selected = True
+            Dim D As VATRetDialogs = New VATRetDialogs().Form(Of vatRet)(Sub(V) V.DeleteBtn.PerformClick()).Answer("Yes")
+            D.Run(Sub() S.ViewRetBtn.PerformClick())
+            Assert.Equal({"Delete this VAT return?"}, D.Messages)
+            Assert.Empty(S.lvVATRets.Items)
+            F.Close()
+        End Using
+    End Sub
+End Class
