@@ -67,31 +67,35 @@ Public Class VATRetScreenTests
             Dim F As New lstVATRets
             F.Show()
             Dim S As scrVATRets = F.ScrVATRets1
-            Call New VATRetDialogs().Form(Of newvatRet)(Sub(N)
-                                                           N.periodStartDate.Text = "01/01/2024" : N.periodEndDate.Text = "31/03/2024" : N.returnDueDate.Text = "07/05/2024"
-                                                           N.OKBtn.PerformClick()
-                                                       End Sub).Form(Of vatRet)(Sub(V)
-                                                                                   Assert.Equal("123 4567 82", V.vrn.Text)
-                                                                                   V.VATSales.Text = "1000.00" : V.VATPurchases.Text = "400.00"
-                                                                                   V.totalSales.Text = "5000" : V.totalPurchase.Text = "2000"
-                                                                                   V.SaveBtn.PerformClick()
-                                                                               End Sub).Run(Sub() S.NewRetBtn.PerformClick())
-            Assert.Equal({"31/03/2024", "07/05/2024", "£600.00", ""}, S.lvVATRets.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem).Skip(2).Select(Function(X) X.Text))
+            Run(Sub() S.NewRetBtn.PerformClick(),
+                Answer("newvatRet", Sub(D)
+                                        Dim N As newvatRet = D
+                                        Type(N.periodStartDate, "1/1/2024") : Type(N.periodEndDate, "31/3/2024") : Type(N.returnDueDate, "7/5/2024")
+                                        Click(N, "OK")
+                                    End Sub),
+                Answer("vatRet", Sub(D)
+                                     Dim V As vatRet = D
+                                     Assert.Equal("123 4567 82", V.vrn.Text)
+                                     V.VATSales.Text = "1000.00" : V.VATPurchases.Text = "400.00" : V.totalSales.Text = "5000" : V.totalPurchase.Text = "2000"
+                                     Click(V, "Save")
+                                 End Sub))
+            Assert.Equal({"123 4567 82|First Ltd|31/03/2024|07/05/2024|£600.00|"}, Rows(S.lvVATRets))
 
             S.lvVATRets.Items(0).Selected = True
-            Call New VATRetDialogs().Form(Of vatRet)(Sub(V)
-                                                        Assert.Equal("1000.00", V.VATTotal.Text)
-                                                        V.VATPurchases.Text = "1200.00"
-                                                        V.SaveBtn.PerformClick()
-                                                    End Sub).Run(Sub() S.ViewRetBtn.PerformClick())
-            Assert.Equal({"", "£200.00"}, S.lvVATRets.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem).Skip(4).Select(Function(X) X.Text))
+            Run(Sub() S.ViewRetBtn.PerformClick(),
+                Answer("vatRet", Sub(D)
+                                     Dim V As vatRet = D
+                                     Assert.Equal("1000.00", V.VATTotal.Text)
+                                     V.VATPurchases.Text = "1200.00"
+                                     Click(V, "Save")
+                                 End Sub))
+            Assert.Equal({"123 4567 82|First Ltd|31/03/2024|07/05/2024||£200.00"}, Rows(S.lvVATRets))
             Dim R As LandaVio.VATReturn = Global.VATPro.My.MyProject.Application.DataCon.GetVatRet(CLng(S.lvVATRets.Items(0).Tag))
             Assert.Equal({1000D, 1200D, 200D, 5000D, 2000D}, {R.VATTotal, R.VATPurchases, R.VATNet, R.totalSales, R.totalPurchases})
 
             S.lvVATRets.Items(0).Selected = True
-            Dim D As VATRetDialogs = New VATRetDialogs().Form(Of vatRet)(Sub(V) V.DeleteBtn.PerformClick()).Answer("Yes")
-            D.Run(Sub() S.ViewRetBtn.PerformClick())
-            Assert.Equal({"Delete this VAT return?"}, D.Messages)
+            Assert.Equal({"   Delete: Delete this VAT return?"},
+                         Run(Sub() DoubleClick(S.lvVATRets, S.lvVATRets.Items(0)), Press("vatRet", "Delete"), Press("MessageBoxForm", "Yes")))
             Assert.Empty(S.lvVATRets.Items)
             F.Close()
         End Using
