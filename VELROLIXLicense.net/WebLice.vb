@@ -130,6 +130,7 @@ Public Module WebLice
     Private Sub ShowMsg(ByVal Lbl As Object, ByVal Txt As String)
         If Lbl IsNot Nothing Then
             Lbl.Text = Txt
+            Lbl.Visible = True
             Application.DoEvents()
         End If
     End Sub
