@@ -29,7 +29,7 @@ Public Module WebLice
                                            ByRef ExpDate As String, ByVal UserSettingsFile As String) As Boolean
         FullLic = ""
         ExpDate = ""
-        Dim App As XmlNode = Ask(WebAdd, "TEST", FullVer, Pin, AppRef, serNo, LicNo, FullLicNo, ErrMsg, ErrNo, "Payload", PayLoad)
+        Dim App As XmlNode = Ask(WebAdd, UserSettingsFile, "TEST", FullVer, Pin, AppRef, serNo, LicNo, FullLicNo, ErrMsg, ErrNo, "Payload", PayLoad)
         If App Is Nothing Then Return False
         FullLic = Value(App, "FullLicence")
         ExpDate = Value(App, "NewExpDate")
@@ -48,7 +48,7 @@ Public Module WebLice
                                    ByVal UserSettingsFile As String) As Boolean
         ShowMsg(Lbl, "Requesting the license expiry date")
         ExpDate = ""
-        Dim App As XmlNode = Ask(WebAdd, "EXPDATE", FullVer, Pin, AppRef, serNo, LicNo, FullLicNo, ErrMsg, ErrNo)
+        Dim App As XmlNode = Ask(WebAdd, UserSettingsFile, "EXPDATE", FullVer, Pin, AppRef, serNo, LicNo, FullLicNo, ErrMsg, ErrNo)
         Dim Ok As Boolean = App IsNot Nothing
         If Ok Then
             ExpDate = Value(App, "NewExpDate")
@@ -71,13 +71,16 @@ Public Module WebLice
         ShowMsg(MsgTxtBox, "Contacting the license server")
         Dim ErrMsg As String = ""
         Dim ErrNo As Long
-        Dim App As XmlNode = Ask(WebAdd, "REVOKE", Version, PN, AppRef, SN, LicNo, "", ErrMsg, ErrNo, "RevokeCode", RevokeCode)
+        Dim App As XmlNode = Ask(WebAdd, UserSettingsFile, "REVOKE", Version, PN, AppRef, SN, LicNo, "", ErrMsg, ErrNo, "RevokeCode", RevokeCode)
         ShowMsg(MsgTxtBox, If(App Is Nothing, ErrMsg, "License revoked"))
         Return App IsNot Nothing
     End Function
 
-    ''' <summary>Posts one request; returns the answer's Root/App, or Nothing with the reason in ErrMsg/ErrNo.</summary>
-    Private Function Ask(ByVal WebAdd As String, ByVal Opt As String, ByVal Vers As String, ByVal Pin As String,
+    ''' <summary>
+    ''' Posts one request through the proxy chosen in the user settings file; returns the answer's
+    ''' Root/App, or Nothing with the reason in ErrMsg/ErrNo.
+    ''' </summary>
+    Private Function Ask(ByVal WebAdd As String, ByVal UserSettingsFile As String, ByVal Opt As String, ByVal Vers As String, ByVal Pin As String,
                          ByVal AppRef As String, ByVal Serial As String, ByVal LicNo As String, ByVal FullLicNo As String,
                          ByRef ErrMsg As String, ByRef ErrNo As Long,
                          Optional ByVal ExtraName As String = "", Optional ByVal Extra As String = "") As XmlNode
@@ -94,6 +97,14 @@ Public Module WebLice
 
             ServicePointManager.Expect100Continue = False
             Dim Req As HttpWebRequest = CType(WebRequest.Create(WebAdd), HttpWebRequest)
+            Select Case VELROLIXProxySet.Settings.ProxyOption(UserSettingsFile)
+                Case VELROLIXProxySet.Settings.ProxyOptions.DisableProxy
+                    Req.Proxy = Nothing
+                Case VELROLIXProxySet.Settings.ProxyOptions.UserWebProxy
+                    Req.Proxy = New WebProxy(VELROLIXProxySet.DefaultProxys.GetProxyServerName(), CInt(Val(VELROLIXProxySet.DefaultProxys.GetProxyServerPort())))
+                Case VELROLIXProxySet.Settings.ProxyOptions.UserOtherProxy
+                    Req.Proxy = New WebProxy(VELROLIXProxySet.Settings.ProxyServer(UserSettingsFile), CInt(Val(VELROLIXProxySet.Settings.ProxyPort(UserSettingsFile))))
+            End Select
             Req.Method = "POST"
             Req.ContentType = "application/xml"
             Using W As New StreamWriter(Req.GetRequestStream())
