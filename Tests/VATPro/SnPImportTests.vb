@@ -51,6 +51,36 @@ Public Class SnPImportTests
         Return F
     End Function
 
+    ''' <summary>A workbook (.xls or .xlsx, by Name) with the sheets given as name and rows, as MakeFile writes them.</summary>
+    Friend Shared Function MakeBook(Name As String, ParamArray Sheets() As Tuple(Of String, String()())) As String
+        Dim F As String = MakeFile(Name, {""})
+        Dim WB As IWorkbook = WorkbookFactory.Create(New IO.MemoryStream(IO.File.ReadAllBytes(F)))
+        WB.RemoveSheetAt(0)
+        For Each S As Tuple(Of String, String()()) In Sheets
+            Dim One As ISheet = WorkbookFactory.Create(New IO.MemoryStream(IO.File.ReadAllBytes(MakeFile(Name, S.Item2)))).GetSheetAt(0)
+            Dim WS As ISheet = WB.CreateSheet(S.Item1)
+            For Each R As IRow In One
+                Dim Row As IRow = WS.CreateRow(R.RowNum)
+                For Each C As ICell In R
+                    Dim Cell As ICell = Row.CreateCell(C.ColumnIndex)
+                    If C.CellType = CellType.String Then
+                        Cell.SetCellValue(C.StringCellValue)
+                    ElseIf DateUtil.IsCellDateFormatted(C) Then
+                        Cell.SetCellValue(C.DateCellValue)
+                        Cell.CellStyle = WB.CreateCellStyle()
+                        Cell.CellStyle.DataFormat = WB.CreateDataFormat().GetFormat("dd/mm/yyyy")
+                    Else
+                        Cell.SetCellValue(C.NumericCellValue)
+                    End If
+                Next
+            Next
+        Next
+        Using S As New IO.FileStream(F, IO.FileMode.Create)
+            WB.Write(S)
+        End Using
+        Return F
+    End Function
+
     Friend Shared ReadOnly PurchaseHeaders As String() = {"VAT Reg No", "Invoice Number", "Description", "Inv Date", "Net Amount", "VAT Amount", "Gross Amount"}
 
     ''' <summary>Imports the file through the screen's Import button, answering the windows with Steps.</summary>
@@ -174,6 +204,69 @@ Public Class SnPImportTests
                 Press("MessageBoxForm", "OK")).Single())
             Assert.Contains("Invoice No: S-2", Shown)
             Assert.Equal({"S-3", "S-2", "S-1"}, F.lvSales.Items.Cast(Of ListViewItem).Select(Function(I) I.SubItems(2).Text))
+            F.Close()
+        End Using
+    End Sub
+
+    ' A workbook with several sheets: the user picks the one to import. With "search for tabs"
+    ' on, the Sales and Purchases tabs of one workbook come in together.
+    <Fact>
+    Public Sub ImportWorkbook_PicksTheSheet_OrBothTabsBySearchingTabNames()
+        Using App As New VATProApp
+            LoadedVR.SelectedVRID = App.AddVATReg("123456782", "Alpha Ltd")
+            LoadedVR.SelectedVRN = "123456782"
+            Dim F As New lstPrcSls
+            F.Show()
+            F.Init()
+            Dim H As String() = {"Invoice Number", "Invoice Date", "Net", "VAT", "Gross"}
+            Dim Book As String = MakeBook("Year.xlsx",
+                Tuple.Create("Notes", New String()() {New String() {"Nothing here"}}),
+                Tuple.Create("Sales", New String()() {H, New String() {"S-1", "2026-01-05", "100", "20", "120"}}),
+                Tuple.Create("Purchases", New String()() {H, New String() {"P-1", "2026-01-06", "10", "2", "12"}, New String() {"P-2", "2026-01-07", "5", "1", "6"}}))
+            Dim Sheets As List(Of String) = Nothing
+            Assert.Contains("2 records", Import(F, Book,
+                Answer("SelectWorkSheet", Sub(D)
+                                              Dim W As SelectWorkSheet = D
+                                              Sheets = W.ListBox1.Items.Cast(Of Object).Select(Function(I) I.ToString()).ToList()
+                                              W.ListBox1.SelectedIndex = Sheets.IndexOf("Purchases")
+                                              Click(W, "OK")
+                                          End Sub),
+                Press("MessageBoxForm", "OK")).Single())
+            Assert.Equal({"Notes", "Purchases", "Sales"}, Sheets)
+
+            Con.SetProcFuncEnabled("SRCHFORTAB", True)
+            Assert.Contains("3 records", Import(F, MakeBook("Next.xls",
+                Tuple.Create("sales ", New String()() {H, New String() {"S-2", "2026-02-05", "100", "20", "120"}}),
+                Tuple.Create("PURCHASES", New String()() {H, New String() {"P-3", "2026-02-06", "10", "2", "12"}, New String() {"P-4", "2026-02-07", "5", "1", "6"}, New String() {"Total", "", "15", "3", "18"}})),
+                Press("MessageBoxForm", "OK")).Single())
+            F.Init()
+            Assert.Equal({"P-4", "P-3", "P-2", "P-1"}, F.lvPurchases.Items.Cast(Of ListViewItem).Select(Function(I) I.SubItems(2).Text))
+            Assert.Equal({"S-2"}, F.lvSales.Items.Cast(Of ListViewItem).Select(Function(I) I.SubItems(2).Text))
+            F.Close()
+        End Using
+    End Sub
+
+    ' With "no invoice numbers" on, rows without one get the next number of their registration,
+    ' written into the file imported, and the next import carries on from there.
+    <Fact>
+    Public Sub ImportWithoutInvoiceNumbers_NumbersRowsOnFromTheRegistrationsLast()
+        Using App As New VATProApp
+            LoadedVR.SelectedVRID = App.AddVATReg("123456782", "Alpha Ltd")
+            LoadedVR.SelectedVRN = "123456782"
+            Con.SetProcFuncEnabled("NOINVNO", True)
+            Dim F As New lstPrcSls
+            F.Show()
+            F.Init()
+            Dim H As String() = {"Invoice Number", "Invoice Date", "Net", "VAT", "Gross"}
+            Dim Book As String = MakeFile("Bank.xlsx", H, {"", "2026-01-05", "100", "20", "120"}, {"K-9", "2026-01-06", "10", "2", "12"}, {"", "2026-01-07", "5", "1", "6"})
+            Import(F, Book, Press("MessageBoxForm", "OK"))
+            Dim Csv As String = MakeFile("Bank.csv", H, {"", "2026-02-05", "7", "1.40", "8.40"})
+            Import(F, Csv, Press("MessageBoxForm", "OK"))
+            Dim Y As String = Format(Now, "yy")
+            Assert.Equal({"MIP" & Y & "00003", "MIP" & Y & "00002", "K-9", "MIP" & Y & "00001"}, F.lvPurchases.Items.Cast(Of ListViewItem).Select(Function(I) I.SubItems(2).Text))
+            Dim WB As Microsoft.Office.Interop.Excel.Workbook = New Microsoft.Office.Interop.Excel.Application().Workbooks.Open(Book)
+            Assert.Equal("MIP" & Y & "00002", CStr(CType(WB.Worksheets(1), Microsoft.Office.Interop.Excel.Worksheet).Cells(4, 1).Text))
+            Assert.StartsWith("MIP" & Y & "00003,", IO.File.ReadAllLines(Csv)(1))
             F.Close()
         End Using
     End Sub
