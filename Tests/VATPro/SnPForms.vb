@@ -26,8 +26,8 @@ Public Module SnPForms
 
     ''' <summary>
     ''' Runs Work, answering each modal window it opens with the next step whose name fits; returns
-    ''' the titles and texts of the message boxes met on the way. A window left unanswered for 20 seconds is closed
-    ''' and fails the test, as does a step never used.
+    ''' the titles and texts of the message boxes met on the way. A window left unanswered for 20
+    ''' seconds is closed and fails the test, as do a step that throws and a step never used.
     ''' </summary>
     Public Function Run(Work As Action, ParamArray Steps() As Tuple(Of String, Action(Of Form))) As List(Of String)
         Dim Todo As New Queue(Of Tuple(Of String, Action(Of Form)))(Steps)
@@ -42,11 +42,17 @@ Public Module SnPForms
                                    Seen.Add(F)
                                    If F.GetType().Name.Contains("MessageBox") Then Msgs.Add(F.Text & ": " & CStr(F.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F)))
                                    Dim S As Action(Of Form) = Todo.Dequeue().Item2
-                                   F.BeginInvoke(Sub() S(F))
+                                   F.BeginInvoke(Sub()
+                                                     Try
+                                                         S(F)
+                                                     Catch ex As Exception
+                                                         Unanswered = If(Unanswered, F.GetType().Name & ": " & ex.ToString())
+                                                     End Try
+                                                 End Sub)
                                ElseIf F IsNot Stuck Then
                                    Stuck = F : Since = Now
                                ElseIf (Now - Since).TotalSeconds > 20 Then
-                                   Unanswered = F.GetType().Name & " " & F.Text
+                                   Unanswered = If(Unanswered, F.GetType().Name & " " & F.Text & " left open")
                                    Seen.Add(F)
                                    F.Close()
                                End If
@@ -57,7 +63,7 @@ Public Module SnPForms
         Finally
             T.Stop()
         End Try
-        Assert.Null(Unanswered)
+        Assert.True(Unanswered Is Nothing, Unanswered & " after: " & String.Join("; ", Msgs))
         Assert.Empty(Todo.Select(Function(S) S.Item1))
         Return Msgs
     End Function

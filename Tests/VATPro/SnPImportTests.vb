@@ -271,4 +271,81 @@ Public Class SnPImportTests
         End Using
     End Sub
 
+    ' Under cash accounting an unpaid sale is left out. A sale imported unpaid and then again with
+    ' its payment date is offered for update, and only its payment date changes.
+    <Fact>
+    Public Sub ImportSales_UnpaidLeftOutUnderCashAccounting_PaymentDateUpdatesAnUnpaidSale()
+        Using App As New VATProApp
+            Dim Cash As LandaVio.VATReg = Con.GetVATReg(App.AddVATReg("123456782", "Cash Ltd"))
+            Cash.cashAcc = "True"
+            Con.SaveVATReg(Cash, False)
+            App.AddVATReg("987654321", "Accrual Ltd")
+            Dim F As New lstPrcSls
+            F.Show()
+            F.Init()
+            F.TabControl1.SelectedTab = F.SalesTab
+            Dim H As String() = {"VAT Reg No", "Invoice Number", "Invoice Date", "Payment Date", "Net", "VAT", "Gross"}
+            Assert.Contains("2 records", Import(F, MakeFile("Sales.csv", H,
+                    {"123456782", "C-1", "2026-01-05", "", "100", "20", "120"},
+                    {"123456782", "C-2", "2026-01-06", "2026-01-20", "10", "2", "12"},
+                    {"987654321", "A-1", "2026-01-07", "", "50", "10", "60"}),
+                Press("MessageBoxForm", "OK")).Single())
+            Assert.Equal({"A-1", "C-2"}, F.lvSales.Items.Cast(Of ListViewItem).Select(Function(I) I.SubItems(4).Text))
+
+            Assert.Contains("1 record has", Import(F, MakeFile("Paid.csv", H,
+                    {"987654321", "A-1", "2026-01-07", "2026-02-01", "50", "10", "60"}),
+                Press("frmUpdatePDMsg", "Update existing record with paid date from import file"),
+                Press("MessageBoxForm", "OK")).Single())
+            Assert.Equal("Accrual Ltd|987 6543 21|07/01/2026|01/02/2026|A-1||£50.00|£10.00|£60.00", Rows(F.lvSales).First())
+            F.Close()
+        End Using
+    End Sub
+
+    ' Two saved mappings and no default: the user loads one in the mapping window. A mapping edited
+    ' in Edit Column Mappings and made the default is used by the next import without asking.
+    <Fact>
+    Public Sub ColumnMappings_LoadedWhenNoneIsDefault_EditedAndMadeDefault()
+        Using App As New VATProApp
+            LoadedVR.SelectedVRID = App.AddVATReg("123456782", "Alpha Ltd")
+            LoadedVR.SelectedVRN = "123456782"
+            IO.File.WriteAllText(Properties.xmlPath & "Mappings.xml",
+                "<mappings><section Type=""Purchases""><Profile Name=""Bank""><Map Field=""INVDATE"" Src=""Dated"" /></Profile>" &
+                "<Profile Name=""Shop""><Map Field=""INVOICENUMBER"" Src=""Invoice Number"" /><Map Field=""INVDATE"" Src=""Day"" /><Map Field=""NETAMOUNT"" Src=""Goods"" />" &
+                "<Map Field=""RECVAT"" Src=""VAT"" /><Map Field=""GROSSAMOUNT"" Src=""Gross"" /></Profile></section></mappings>")
+            Dim F As New lstPrcSls
+            F.Show()
+            F.Init()
+            Dim Offered As List(Of String) = Nothing
+            Assert.Contains("1 record has", Import(F, MakeFile("Shop.csv", {"Invoice Number", "Day", "Goods", "VAT", "Gross"}, {"T-1", "2026-01-05", "100", "20", "120"}),
+                Answer("frmColHdrs", Sub(D)
+                                         Click(D, "Load Mapping")
+                                         Click(D, "OK")
+                                     End Sub),
+                Answer("frmSelMpProf", Sub(D)
+                                           Dim S As frmSelMpProf = D
+                                           Offered = S.lstH.Items.Cast(Of Object).Select(Function(I) I.ToString()).ToList()
+                                           S.lstH.SelectedIndex = Offered.IndexOf("Shop")
+                                           Click(S, "OK")
+                                       End Sub),
+                Press("MessageBoxForm", "OK")).Single())
+            Assert.Equal({"Bank", "Shop"}, Offered)
+
+            Run(Sub() AddInsLoad.ShowColsMap(),
+                Answer("frmEditMp", Sub(D)
+                                        Dim E As frmEditMp = D
+                                        E.optP.Checked = True
+                                        E.lstH.SelectedIndex = 0
+                                        E.lvPairings.Items("NetAmount").Selected = True
+                                        E.txtSS.Text = "Cost"
+                                        Click(E, "Save")
+                                        Click(E, "Set as default")
+                                        E.Close()
+                                    End Sub))
+            Assert.Contains("1 record has", Import(F, MakeFile("Bank.csv", {"Invoice Number", "Dated", "Cost", "VAT", "Gross"}, {"T-2", "2026-01-06", "10", "2", "12"}),
+                Press("MessageBoxForm", "OK")).Single())
+            Assert.Equal("06/01/2026||T-2||£10.00|£2.00|£0.00|£12.00", Rows(F.lvPurchases).First())
+            F.Close()
+        End Using
+    End Sub
+
 End Class
