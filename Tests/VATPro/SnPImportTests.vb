@@ -149,7 +149,7 @@ Public Class SnPImportTests
     End Sub
 
     ' A row with a bad date or amount is listed with its line and the fault, and nothing of the
-    ' file is saved; the import window stays open for another file.
+    ' file is saved; the list goes to a spreadsheet; the import window stays open for another file.
     <Fact>
     Public Sub ImportRows_WithABadDateOrAmount_AreListedAndNothingIsSaved()
         Using App As New VATProApp
@@ -159,6 +159,7 @@ Public Class SnPImportTests
             F.Show()
             F.Init()
             Dim Listed As List(Of String) = Nothing
+            Dim Out As String = SnPListTests.ExportFolder()
             Import(F, MakeFile("Bad.csv", {"VAT Reg No", "Invoice Number", "Description", "Invoice Date", "Net Amount", "VAT Amount", "Gross Amount"},
                     {"123456782", "B-1", "Paper", "2026-01-05", "100", "20", "120"},
                     {"123456782", "B-2", "Ink", "2026-13-45", "50", "10", "60"},
@@ -166,11 +167,13 @@ Public Class SnPImportTests
                     {"555555555", "B-4", "Lamp", "2026-02-08", "10", "2", "12"}),
                 Answer("frmExc", Sub(D)
                                      Listed = Rows(DirectCast(D, frmExc).lvExcs)
+                                     Click(D, "Export To Excel")
                                      Click(D, "OK")
                                  End Sub),
                 Answer("SnPMenu", Sub(D) D.Close()))
             Assert.Equal({"3|Missing or Invalid [Invoice Date]", "4|Missing or Invalid [Net Amount]",
                           "4|Missing or Invalid [Gross Amount]", "5|[VAT Reg No] does not exist"}, Listed)
+            Assert.Equal(Listed, SnPListTests.ExportedRows(Out).Skip(1))
             F.Init()
             Assert.Empty(F.lvPurchases.Items)
             F.Close()
@@ -344,6 +347,32 @@ Public Class SnPImportTests
             Assert.Contains("1 record has", Import(F, MakeFile("Bank.csv", {"Invoice Number", "Dated", "Cost", "VAT", "Gross"}, {"T-2", "2026-01-06", "10", "2", "12"}),
                 Press("MessageBoxForm", "OK")).Single())
             Assert.Equal("06/01/2026||T-2||£10.00|£2.00|£0.00|£12.00", Rows(F.lvPurchases).First())
+            F.Close()
+        End Using
+    End Sub
+
+    ' With "search for data" on, one sheet holds a sales block and a purchases block, each found by
+    ' its title; a block ends at its first row without a date.
+    <Fact>
+    Public Sub ImportSheet_SearchingForData_ReadsTheSalesAndPurchasesBlocks()
+        Using App As New VATProApp
+            LoadedVR.SelectedVRID = App.AddVATReg("123456782", "Alpha Ltd")
+            LoadedVR.SelectedVRN = "123456782"
+            Con.SetProcFuncEnabled("SRCHFORDATA", True)
+            Dim F As New lstPrcSls
+            F.Show()
+            F.Init()
+            Dim H As String() = {"Invoice Number", "Invoice Date", "Net", "VAT", "Gross"}
+            Assert.Contains("3 records", Import(F, MakeFile("DayBook.xlsx", {"Sales day book"}, H,
+                    {"S-1", "2026-01-05", "100", "20", "120"},
+                    {"S-2", "2026-01-06", "10", "2", "12"},
+                    {""}, {"Purchases day book"}, {""}, H,
+                    {"P-1", "2026-01-07", "5", "1", "6"},
+                    {"Total", "", "5", "1", "6"}),
+                Press("MessageBoxForm", "OK")).Single())
+            F.Init()
+            Assert.Equal({"P-1"}, F.lvPurchases.Items.Cast(Of ListViewItem).Select(Function(I) I.SubItems(2).Text))
+            Assert.Equal({"S-2", "S-1"}, F.lvSales.Items.Cast(Of ListViewItem).Select(Function(I) I.SubItems(2).Text))
             F.Close()
         End Using
     End Sub
