@@ -53,7 +53,7 @@ Public Class VATProApp
     Public Sub Dispose() Implements IDisposable.Dispose
         Locking.UnlockPRFile()
         Global.VATPro.My.MyProject.Application.DataCon.Close()
-        LoadedVR.SelectedVRID = 0
+        LoadedVR.SelectedVRID = 0 : LoadedVR.SelectedVRN = "" : LoadedVR.SelectedName = ""
         If SavedMappings IsNot Nothing Then IO.File.WriteAllBytes(Properties.xmlPath & "Mappings.xml", SavedMappings)
         If SavedSettings Is Nothing Then
             IO.File.Delete(Properties.UserSettingsFile)
