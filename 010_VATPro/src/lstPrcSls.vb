@@ -387,6 +387,10 @@ Friend Class lstPrcSls
 
         If lv.Items.ContainsKey(ky) = True Then
             Dim lvItem As ListViewItem = lv.Items(ky)
+            ' The Code column, there with transaction codes, is taken out while the others are
+            ' set and put back after the invoice number.
+            Dim CI As Integer = If(LoadedVR.SelectedVRID > 0, 3, 5)
+            If Properties.DB_UseTxnCode Then lvItem.SubItems.RemoveAt(CI)
 
             If LoadedVR.SelectedVRID > 0 Then
                 lvItem.Text = LandaVio.GlobalProcs.FormatDt(r.invDate)
@@ -408,6 +412,7 @@ Friend Class lstPrcSls
                 lvItem.SubItems(9).Text = LandaVio.GlobalProcs.FormatCurrPS(r.grossAmt)
 
             End If
+            If Properties.DB_UseTxnCode Then lvItem.SubItems.Insert(CI, New ListViewItem.ListViewSubItem(lvItem, r.TxnCode))
 
 
             lvItem = Nothing
@@ -476,6 +481,8 @@ Friend Class lstPrcSls
         If lv.Items.ContainsKey(ky) = True Then
 
             Dim lvItem As ListViewItem = lv.Items(ky)
+            Dim CI As Integer = If(LoadedVR.SelectedVRID > 0, 3, 5)
+            If Properties.DB_UseTxnCode Then lvItem.SubItems.RemoveAt(CI)
 
             If LoadedVR.SelectedVRID > 0 Then
                 lvItem.Text = LandaVio.GlobalProcs.FormatDt(r.invDate)
@@ -497,6 +504,7 @@ Friend Class lstPrcSls
                 lvItem.SubItems(8).Text = LandaVio.GlobalProcs.FormatCurrPS(r.grossAmt)
 
             End If
+            If Properties.DB_UseTxnCode Then lvItem.SubItems.Insert(CI, New ListViewItem.ListViewSubItem(lvItem, r.TxnCode))
 
             lvItem = Nothing
         Else

@@ -43,7 +43,8 @@ Public Class SnPTemplateTests
     End Sub
 
     ' The purchases template, and with transaction codes on the sales one with codes, filled in
-    ' and imported: every header is known, so no mapping is asked for.
+    ' and imported: every header is known, so no mapping is asked for. An imported sale's code is
+    ' then changed in its form.
     <Fact>
     Public Sub ImportTemplates_FilledIn_NeedNoColumnMapping()
         Using App As New VATProApp
@@ -62,6 +63,13 @@ Public Class SnPTemplateTests
                     {"", "S-1", "Goods", "2026-01-05", "", "SRS", "100", "20", "120", ""}),
                 Press("MessageBoxForm", "OK")).Single())
             Assert.Equal({"05/01/2026||S-1|SRS|Goods|£100.00|£20.00|£120.00"}, Rows(F.lvSales))
+            Run(Sub() DoubleClick(F.lvSales, F.lvSales.Items(0)),
+                Answer("Sales", Sub(D)
+                                    Dim E As Sales = D
+                                    E.TxnCode.Text = "ZRS" : E.vatAmt.Text = "0" : E.grossAmt.Text = "100"
+                                    Click(E, "Save")
+                                End Sub))
+            Assert.Equal({"05/01/2026||S-1|ZRS|Goods|£100.00|£0.00|£100.00"}, Rows(F.lvSales))
             Assert.Equal("True", Con.GetPurchases(CLng(F.lvPurchases.Items(0).Tag)).toECMbrState)
             F.Close()
         End Using
