@@ -31,6 +31,8 @@ Public Class Workbook
             For i As Integer = 1 To Math.Max(1, App.SheetsInNewWorkbook)
                 m_Book.CreateSheet("Sheet" & i)
             Next
+        ElseIf Path.GetExtension(File).ToUpperInvariant() = ".XML" Then
+            m_Book = XmlTable(IOPath(File))
         Else
             ' Read into memory, so the file is not held open and can be moved or rewritten.
             Using ms As New MemoryStream(IO.File.ReadAllBytes(IOPath(File)))
@@ -45,6 +47,32 @@ Public Class Workbook
         End If
         m_Sheets = New Sheets(Me)
     End Sub
+
+    ''' <summary>
+    ''' An XML data file opens as Excel lays it out as a table: one sheet named after the file, a
+    ''' column for each attribute and each element holding text (headed by its name), its values down
+    ''' the rows below.
+    ''' </summary>
+    Private Shared Function XmlTable(File As String) As IWorkbook
+        Dim book As New NPOI.XSSF.UserModel.XSSFWorkbook()
+        Dim sh As ISheet = book.CreateSheet(Path.GetFileNameWithoutExtension(File))
+        Dim cols As New List(Of String)
+        Dim rows As New List(Of Integer)
+        For Each e As XElement In XDocument.Load(File).Descendants().Where(Function(x) Not x.HasElements)
+            For Each v In e.Attributes().Where(Function(a) Not a.IsNamespaceDeclaration).Select(Function(a) Tuple.Create(a.Name.LocalName, a.Value)).Concat({Tuple.Create(e.Name.LocalName, e.Value)})
+                Dim c As Integer = cols.IndexOf(v.Item1)
+                If c < 0 Then
+                    c = cols.Count : cols.Add(v.Item1) : rows.Add(0)
+                    Dim h As IRow = If(sh.GetRow(0), sh.CreateRow(0))
+                    h.CreateCell(c).SetCellValue(v.Item1)
+                End If
+                rows(c) += 1
+                Dim r As IRow = If(sh.GetRow(rows(c)), sh.CreateRow(rows(c)))
+                r.CreateCell(c).SetCellValue(v.Item2)
+            Next
+        Next
+        Return book
+    End Function
 
     ''' <summary>Excel's paths use backslashes; this is the same path for the local file system.</summary>
     Friend Shared Function IOPath(F As String) As String
