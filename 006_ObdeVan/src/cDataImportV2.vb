@@ -84,8 +84,8 @@ Friend Class cDataImportV2
 				' -5.
 				VR.totalSales = System.Math.Truncate(Bx6)
 				VR.totalPurchases = System.Math.Truncate(Bx7)
-				VR.totalSupplies = 0
-				VR.totalAquisitions = 0
+				VR.totalSupplies = System.Math.Truncate(Bx8)
+				VR.totalAquisitions = System.Math.Truncate(Bx9)
 
 				Datacon.SaveVATRet(VR, True)
 				VRCount += 1

@@ -72,8 +72,8 @@ Friend Class cDataImportV3
                 ' becomes -5.
                 VR.totalSales = Decimal.Truncate(Bx6)
                 VR.totalPurchases = Decimal.Truncate(Bx7)
-                VR.totalSupplies = 0
-                VR.totalAquisitions = 0
+                VR.totalSupplies = Decimal.Truncate(Bx8)
+                VR.totalAquisitions = Decimal.Truncate(Bx9)
 
                 ' Save VAT Data.
                 Datacon.SaveVATRet(VR, True)
