@@ -8,7 +8,6 @@ Imports ObdeVan
 ''' add-in codes, processing functions, transaction codes and the add-in imports (opened as the
 ''' add-ins dialog opens them once an add-in is active).
 ''' </summary>
-<Collection("Windows")>
 Public Class AddInTests
 
     Private Function OpenBlank() As DataConnection

@@ -35,11 +35,3 @@ Public Class UserAnswers
         Tmr.Dispose()
     End Sub
 End Class
-
-''' <summary>
-''' Tests that show windows: Mono's WinForms keeps one list of open windows and modal loops for all
-''' threads, so these run by themselves, after the tests that run in parallel.
-''' </summary>
-<CollectionDefinition("Windows", DisableParallelization:=True)>
-Public Class WindowsCollection
-End Class
