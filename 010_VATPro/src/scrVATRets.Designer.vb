@@ -38,6 +38,7 @@ Partial Class scrVATRets
         Me.NewRetBtn = New System.Windows.Forms.Button()
         Me.ViewRetBtn = New System.Windows.Forms.Button()
         Me.ImpRetBtn = New System.Windows.Forms.Button()
+        Me.SubmitBtn = New System.Windows.Forms.Button()
         Me.lvVATRets = New HSDVATControls.SortedLV()
         Me.ColumnHeader1 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader2 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
@@ -202,13 +203,22 @@ Partial Class scrVATRets
         Me.ImpRetBtn.Text = "Import VAT Returns"
         Me.ImpRetBtn.UseVisualStyleBackColor = True
         '
+        'SubmitBtn
+        '
+        Me.SubmitBtn.Location = New System.Drawing.Point(639, 287)
+        Me.SubmitBtn.Name = "SubmitBtn"
+        Me.SubmitBtn.Size = New System.Drawing.Size(95, 34)
+        Me.SubmitBtn.TabIndex = 17
+        Me.SubmitBtn.Text = "Submit VAT Returns"
+        Me.SubmitBtn.UseVisualStyleBackColor = True
+        '
         'lvVATRets
         '
         Me.lvVATRets.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader1, Me.ColumnHeader2, Me.ColumnHeader3, Me.ColumnHeader4, Me.ColumnHeader5, Me.ColumnHeader6})
         Me.lvVATRets.FullRowSelect = True
         Me.lvVATRets.HideSelection = False
         Me.lvVATRets.Location = New System.Drawing.Point(0, 167)
-        Me.lvVATRets.MultiSelect = False
+        Me.lvVATRets.MultiSelect = True
         Me.lvVATRets.Name = "lvVATRets"
         Me.lvVATRets.Size = New System.Drawing.Size(633, 390)
         Me.lvVATRets.TabIndex = 16
@@ -254,6 +264,7 @@ Partial Class scrVATRets
         Me.Controls.Add(Me.NewRetBtn)
         Me.Controls.Add(Me.ViewRetBtn)
         Me.Controls.Add(Me.ImpRetBtn)
+        Me.Controls.Add(Me.SubmitBtn)
         Me.Controls.Add(Me.lvVATRets)
         Me.Name = "scrVATRets"
         Me.GroupBox1.ResumeLayout(False)
@@ -280,6 +291,7 @@ Partial Class scrVATRets
     Friend WithEvents NewRetBtn As System.Windows.Forms.Button
     Friend WithEvents ViewRetBtn As System.Windows.Forms.Button
     Friend WithEvents ImpRetBtn As System.Windows.Forms.Button
+    Friend WithEvents SubmitBtn As System.Windows.Forms.Button
     Friend WithEvents lvVATRets As HSDVATControls.SortedLV
     Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader

@@ -2,7 +2,7 @@ Imports LandaVio
 
 ''' <summary>
 ''' The VAT Returns screen: the returns of the selected registration with the screen's filters,
-''' and new, view and import.
+''' and new, view, import and submission to HMRC.
 ''' </summary>
 Friend Class scrVATRets
     Private Sub SetVRLbl()
@@ -108,5 +108,42 @@ Friend Class scrVATRets
         ' The menu's Refs are copied back however the dialog closes.
         mainMenu.VATRefs = frm.Refs
         If frm.ImportRan Then PopLV()
+    End Sub
+
+    ''' <summary>
+    ''' Sends the selected returns to HMRC once the declaration is accepted, on a worker thread as
+    ''' the main menu runs the other HMRC calls; Finish shows what HMRC answered.
+    ''' </summary>
+    Private Sub SubmitBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SubmitBtn.Click
+        If lvVATRets.SelectedItems.Count = 0 Then
+            MsgBox("Please select the VAT Returns to be submitted.", MsgBoxStyle.Information, "   Submit VAT Returns")
+            Exit Sub
+        End If
+        If Not AcceptDec() Then Exit Sub
+        Dim IDs As New List(Of Long)
+        For Each itm As ListViewItem In lvVATRets.SelectedItems
+            IDs.Add(GlobalProcs.cLongS(itm.Tag))
+        Next
+        Dim VAT As New EvtaNor.cVATSub(My.Application.DataCon, RTI.SToB(SERVSTAT), IDs.ToArray, False, UserSettingsFile, xmlPath, SerNo, PinNo, LicNo,
+                                     ParentForm.Width, ParentForm.Height, My.Application.Info.ProductName, My.Application.Info.Version.ToString, False)
+        AddHandler VAT.Finish, New EvtaNor.cVATSub.FinishEventHandler(AddressOf Finish)
+        Dim Thread As New System.Threading.Thread(AddressOf VAT.SubmitReturns)
+        Thread.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Raised on the worker thread when the submission ends: shows the returns sent and those
+    ''' refused, then lists the returns again.
+    ''' </summary>
+    Private Sub Finish(ByVal API As EvtaNor.cVATSub, ByVal Proc As EvtaNor.cVATSub.Process, ByVal RV As Boolean)
+        If Me.InvokeRequired Then
+            Me.Invoke(New Constants.dlg_Finish(AddressOf Finish), New Object() {API, Proc, RV})
+        Else
+            Dim prmpt As New frmVATRetRpt
+            prmpt.lvSucc.Items.AddRange(API.Success.ToArray)
+            prmpt.lvFailed.Items.AddRange(API.Failed.ToArray)
+            prmpt.ShowDialog()
+            PopLV()
+        End If
     End Sub
 End Class
