@@ -67,14 +67,13 @@ Public Class AddInTests
     Public Sub AddInsDialog_ListsTheAddInsWithNoneInstalled_AndOpensNone()
         Dim Con = OpenBlank()
         Con.PutAddIn("QWERTY-12345")
-        Using F As New AddIns With {.Con = Con, .PIN = "1234567"}, U As New UserAnswers
+        Using F As New AddIns With {.Con = Con, .PIN = "1234567"}
             F.Show()
             Assert.Equal(3, F.lvAddIns.Items.Count)
             Assert.All(F.lvAddIns.Items.Cast(Of ListViewItem), Sub(I) Assert.Equal("Not installed", I.SubItems(1).Text))
             F.lvAddIns.Items(0).Selected = True
-            F.RunBtn.PerformClick()
-            Assert.Equal({"This add-in is not installed. Please enter its Add-In Code first."}, U.Messages)
-            Assert.Equal(1, Application.OpenForms.OfType(Of Form).Count(Function(O) O.Visible))
+            Assert.Equal({"   Add-In Not Installed: This add-in is not installed. Please enter its Add-In Code first."},
+                         Run(Sub() Click(F, "Open Add-In"), Press("MessageBoxForm", "OK")))
         End Using
         Assert.False(AddInChecker.RunAddInInstead(Con, "1234567"))
         Con.Close()
@@ -83,16 +82,18 @@ Public Class AddInTests
     <Fact>
     Public Sub AddInCode_MadeUp_IsRefusedAndNothingIsInstalled()
         Dim Con = OpenBlank()
-        Using F As New AddIns With {.Con = Con, .PIN = "1234567"}, U As New UserAnswers
-            U.Answer(Of capAIRef)(Sub(D)
-                                      D.txtCode.Text = "ABCD-EFGH-IJKL-MNOP"
-                                      D.OKBtn.PerformClick()
-                                      Assert.False(D.IsNewCode)
-                                      D.CancelBtn.PerformClick()
-                                  End Sub)
+        Using F As New AddIns With {.Con = Con, .PIN = "1234567"}
             F.Show()
-            F.CodeBtn.PerformClick()
-            Assert.Equal({"The Add-In Code that has been entered is not valid"}, U.Messages)
+            Assert.Equal({"   Invalid Value: The Add-In Code that has been entered is not valid"},
+                Run(Sub() Click(F, "Enter Add-In Code"),
+                    Answer("capAIRef", Sub(D)
+                                           Dim C As capAIRef = D
+                                           C.txtCode.Text = "ABCD-EFGH-IJKL-MNOP"
+                                           Click(C, "OK")
+                                           Assert.False(C.IsNewCode)
+                                           Click(C, "Cancel")
+                                       End Sub),
+                    Press("MessageBoxForm", "OK")))
             Assert.All(F.lvAddIns.Items.Cast(Of ListViewItem), Sub(I) Assert.Equal("Not installed", I.SubItems(1).Text))
         End Using
         Assert.Empty(Con.ListtAddIn())
@@ -102,14 +103,12 @@ Public Class AddInTests
 
     <Fact>
     Public Sub ProcessingFunctions_TickedAndUnticked_KeepPairsExclusive_AndImportOptionsAreSaved()
-        Dim Con = OpenBlank()
         Dim X As String = TempDir()
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Addins.xml"), Path.Combine(X, "Addins.xml"))
-        ' The options live in the data folder's UserSettings.xml, kept as it was.
-        Directory.CreateDirectory(Path.GetDirectoryName(Properties.UserSettingsFile.Replace("\", "/")))
-        Dim Saved As String = If(File.Exists(Properties.UserSettingsFile), File.ReadAllText(Properties.UserSettingsFile), Nothing)
-        Try
-            Using F As New frmAddInFunct With {.Con = Con, .XML_Path = X}, U As New UserAnswers
+        ' The options are kept in the data folder's user settings, which the program's set-up puts back.
+        Using App As New VATProApp
+            Dim Con As DataConnection = Global.VATPro.My.MyProject.Application.DataCon
+            Using F As New frmAddInFunct With {.Con = Con, .XML_Path = X}
                 F.Show()
                 Dim Item = Function(K As String) F.SortedLV1.Items(K)
                 Assert.Equal(10, F.SortedLV1.Items.Count)
@@ -136,9 +135,8 @@ Public Class AddInTests
                 F.chkIDF.Checked = True
                 F.optCSV.Checked = True
                 F.DateFormat.Text = "DDD/MM/YYYY"
-                F.CloseBtn.PerformClick()
+                Assert.Single(Run(Sub() Click(F, "Close"), Press("MessageBoxForm", "OK")))
                 Assert.True(F.Visible)
-                Assert.Equal(1, U.Messages.Count)
                 F.DateFormat.Text = "dd.mm.yyyy"
                 F.CloseBtn.PerformClick()
                 Assert.False(F.Visible)
@@ -146,16 +144,13 @@ Public Class AddInTests
             Assert.True(Properties.IgnoreFormat)
             Assert.Equal("DD.MM.YYYY", Properties.DateFormat)
             Assert.Equal("CSV", Properties.DefaultIFT)
-        Finally
-            If Saved Is Nothing Then File.Delete(Properties.UserSettingsFile) Else File.WriteAllText(Properties.UserSettingsFile, Saved)
-        End Try
-        Con.Close()
+        End Using
     End Sub
 
     <Fact>
     Public Sub TransactionCodes_AreListed_AnAlternativeCodeUpdated_AndExported()
         Dim Con = OpenBlank()
-        Dim Out As String = TempDir()
+        Dim Out As String = SnPListTests.ExportFolder()
         Using F As New frmTxnCodes With {.DataCon = Con}
             F.Show()
             Assert.True(F.lvTxnCodes.Items.Count > 0)
@@ -169,16 +164,11 @@ Public Class AddInTests
             Assert.Equal("ALT-9", Itm.SubItems(4).Text)
             Assert.Equal("ALT-9", Con.GetTxnCode(CLng(Itm.Tag)).tcAltRef)
 
-            Environment.SetEnvironmentVariable("VATPRO_EXCEL_OUT", Out)
             F.S_ExpToExcBtn.PerformClick()
-            Dim WB As IWorkbook
-            Using FS As New FileStream(Directory.GetFiles(Out).Single, FileMode.Open)
-                WB = WorkbookFactory.Create(FS)
-            End Using
-            Dim Sh As ISheet = WB.GetSheetAt(0)
-            Assert.Equal(F.lvTxnCodes.Columns(0).Text, Sh.GetRow(0).GetCell(0).StringCellValue)
-            Assert.Equal(F.lvTxnCodes.Items.Count + 1, Sh.PhysicalNumberOfRows)
-            Assert.Equal({Itm.Text, "ALT-9"}, {Sh.GetRow(2).GetCell(0).StringCellValue, Sh.GetRow(2).GetCell(4).StringCellValue})
+            Dim Exported As List(Of String) = SnPListTests.ExportedRows(Out)
+            Assert.Equal(String.Join("|", F.lvTxnCodes.Columns.Cast(Of ColumnHeader).Select(Function(C) C.Text)), Exported(0))
+            Assert.Equal(Rows(F.lvTxnCodes), Exported.Skip(1))
+            Assert.EndsWith("|ALT-9", Exported(2))
         End Using
         Con.Close()
     End Sub
@@ -204,9 +194,9 @@ Public Class AddInTests
         MakeWorkbook(Path.Combine(D2, "mar.xlsx"), Sheet("Report", Period, Row(8, "2OUTPUT-EXEMPT", 10, 70, 11, 5, 13, 70), Row(2, "END OF REPORT")))
         File.WriteAllText(Path.Combine(D2, "notes.txt"), "not a spreadsheet")
 
-        Using F As New frmDateImpV1 With {.Con = Con}, U As New UserAnswers
-            F.ShowDialog()
-            Assert.Equal({"3 files have been imported."}, U.Messages)
+        Using F As New frmDateImpV1 With {.Con = Con}
+            Assert.Equal({"   Process Complete: 3 files have been imported."},
+                         Run(Sub() F.ShowDialog(), Answer("frmDateImpV1", Sub(D) Return), Press("MessageBoxForm", "OK")))
         End Using
         Dim lv As New ListView
         Con.PopulateSalesLv(lv, 0, "", "", False, False, "", "", True, True, False, False)
@@ -246,7 +236,7 @@ Public Class AddInTests
         MakeVATReport(Path.Combine(D, "vat.xlsx"))
         MakeWorkbook(Path.Combine(D, "intrastat.xls"), Sheet("Notes", Row(1, "Grand Total", 3, 1)),
                      Sheet("CC5100", Row(1, "Intrastat arrivals"), Row(2, "Grand total", 4, 750.6)))
-        Using F As New frmDataImportV2, U As New UserAnswers
+        Using F As New frmDataImportV2
             F.InitForm(Con, A)
             F.Show()
             F.periodStartDate.Text = "01/01/2024"
@@ -254,8 +244,7 @@ Public Class AddInTests
             F.returnDueDate.Text = "07/05/2024"
             F.ucfVATRep.Folder = Path.Combine(D, "vat.xlsx")
             F.ucfEUA.Folder = Path.Combine(D, "intrastat.xls")
-            F.OKBtn.PerformClick()
-            Assert.Equal({"The selected files have been imported"}, U.Messages)
+            Assert.Equal({"   Process Complete: The selected files have been imported"}, Run(Sub() Click(F, "OK"), Press("MessageBoxForm", "OK")))
         End Using
         Dim R As VATReturn = OnlyReturn(Con, A)
         Assert.Equal({1000D, 0D, 1000D, 400D, 600D, 5300D, 2000D, 300D, 750D}, Boxes(R))
@@ -272,7 +261,7 @@ Public Class AddInTests
             Row(7, "AZ", 13, -150, 21, -750), Row(5, "ESE", 7, "D0", 13, 80, 21, 400), Row(7, "C2", 13, -20)))
         MakeWorkbook(Path.Combine(D, "intra.xlsx"), Sheet("Summary"), Sheet("cc1000", Row(2, "Grand Total", 5, 100)),
                      Sheet("CC2000", Row(1, "Grand Total", 4, 200)), Sheet("CC3000", Row(3, "grand total", 5, 30.5)))
-        Using F As New frmDataImportV3, U As New UserAnswers
+        Using F As New frmDataImportV3
             F.InitForm(Con, A)
             F.Show()
             F.periodStartDate.Text = "01/01/2024"
@@ -286,11 +275,45 @@ Public Class AddInTests
                 W.cboWS.SelectedIndex = i
                 i += 1
             Next
-            F.OKBtn.PerformClick()
-            Assert.Equal({"The selected files have been imported"}, U.Messages)
+            Assert.Equal({"   Process Complete: The selected files have been imported"}, Run(Sub() Click(F, "OK"), Press("MessageBoxForm", "OK")))
         End Using
         Assert.Equal({750D, 0D, 750D, 400D, 350D, 170D, 80D, 20D, 330D}, Boxes(OnlyReturn(Con, A)))
         Con.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ColumnMappingProfiles_AreCreatedListedSetAsDefaultAndDeleted()
+        Using App As New VATProApp, F As New frmAddInFunct With {.Con = Global.VATPro.My.MyProject.Application.DataCon,
+                                                                    .XML_Path = Global.VATPro.Properties.xmlPath, .ColMap = AddressOf Global.VATPro.AddInsLoad.ShowColsMap}
+            F.Show()
+            Dim NewProfile = Function(Name As String, IsDef As Boolean) Answer("frmCapMap", Sub(D)
+                                                                                              Dim M As Global.VATPro.frmCapMap = D
+                                                                                              M.ProfileName.Text = Name
+                                                                                              M.chkDef.Checked = IsDef
+                                                                                              Click(M, "OK")
+                                                                                          End Sub)
+            Run(Sub() Click(F, "Edit Column Mappings"),
+                Answer("frmEditMp", Sub(D)
+                                        Dim E As Global.VATPro.frmEditMp = D
+                                        Dim Names = Function() E.lstH.Items.Cast(Of Object).Select(Function(I) I.ToString).ToArray
+                                        E.optS.Checked = True
+                                        Click(E, "New")
+                                        Click(E, "New")
+                                        Assert.Equal({"Till (Default)", "Web"}, Names())
+                                        E.lstH.SelectedIndex = 1
+                                        Click(E, "Set as default")
+                                        Assert.Equal({"Till", "Web (Default)"}, Names())
+                                        E.lstH.SelectedIndex = 0
+                                        Click(E, "Delete")
+                                        Assert.Equal({"Web (Default)"}, Names())
+                                        E.optP.Checked = True
+                                        Assert.Empty(Names())
+                                        Click(E, "Close")
+                                    End Sub),
+                NewProfile("Till", True), NewProfile("Web", False), Press("MessageBoxForm", "Yes"))
+            Assert.Equal("<mappings><section Type=""Sales"" Default=""Web""><Profile Name=""Web"" /></section></mappings>",
+                         XElement.Load(Global.VATPro.Properties.xmlPath & "Mappings.xml").ToString(SaveOptions.DisableFormatting))
+        End Using
     End Sub
 
 End Class
