@@ -148,10 +148,11 @@ Public Class AddInTests
     End Sub
 
     <Fact>
-    Public Sub TransactionCodes_AreListed_AnAlternativeCodeUpdated_AndExported()
-        Dim Con = OpenBlank()
+    Public Sub TransactionCodes_AreListed_AnAlternativeCodeUpdated_ExportedAndPrinted()
         Dim Out As String = SnPListTests.ExportFolder()
-        Using F As New frmTxnCodes With {.DataCon = Con}
+        ' Printing reads and writes the print settings among the user settings, which the set-up puts back.
+        Using App As New VATProApp, F As New frmTxnCodes With {.DataCon = Global.VATPro.My.MyProject.Application.DataCon}
+            Dim Con As DataConnection = F.DataCon
             F.Show()
             Assert.True(F.lvTxnCodes.Items.Count > 0)
             Assert.True(F.lvTxnCodesPur.Items.Count > 0)
@@ -169,8 +170,14 @@ Public Class AddInTests
             Assert.Equal(String.Join("|", F.lvTxnCodes.Columns.Cast(Of ColumnHeader).Select(Function(C) C.Text)), Exported(0))
             Assert.Equal(Rows(F.lvTxnCodes), Exported.Skip(1))
             Assert.EndsWith("|ALT-9", Exported(2))
+
+            Dim Before As Date = Now.AddSeconds(-1)
+            F.S_PrintBtn.PerformClick()
+            Dim Pdf As String = Directory.GetFiles(Path.Combine(Properties.AppDataPath, "Printouts"), "SalesTxnCodes*.pdf").Single(Function(P) File.GetLastWriteTime(P) >= Before)
+            Dim Printed As String = File.ReadAllText(Pdf, Text.Encoding.GetEncoding(1252))
+            Assert.Contains("(Sales Transaction Codes) Tj", Printed)
+            Assert.Contains("(ALT-9) Tj", Printed)
         End Using
-        Con.Close()
     End Sub
 
     ''' <summary>Each row of the list: registration, date, description and amounts.</summary>
