@@ -149,7 +149,8 @@ Public Class SnPImportTests
     End Sub
 
     ' A row with a bad date or amount is listed with its line and the fault, and nothing of the
-    ' file is saved; the list goes to a spreadsheet; the import window stays open for another file.
+    ' file is saved; the list goes to a spreadsheet; the import window stays open, and once the
+    ' file is put right Import Data brings it in.
     <Fact>
     Public Sub ImportRows_WithABadDateOrAmount_AreListedAndNothingIsSaved()
         Using App As New VATProApp
@@ -158,24 +159,36 @@ Public Class SnPImportTests
             Dim F As New lstPrcSls
             F.Show()
             F.Init()
-            Dim Listed As List(Of String) = Nothing
+            ' As at the program's start, no document is tracked for purchase imports yet.
+            Global.VATPro.My.MyProject.Forms.mainMenu.PurcRefs = New RefsCol
+            Dim Listed As List(Of String) = Nothing, SavedBefore As Integer = -1
             Dim Out As String = SnPListTests.ExportFolder()
-            Import(F, MakeFile("Bad.csv", {"VAT Reg No", "Invoice Number", "Description", "Invoice Date", "Net Amount", "VAT Amount", "Gross Amount"},
+            Dim H As String() = {"VAT Reg No", "Invoice Number", "Description", "Invoice Date", "Net Amount", "VAT Amount", "Gross Amount"}
+            Dim Bad As String = MakeFile("Bad.csv", H,
                     {"123456782", "B-1", "Paper", "2026-01-05", "100", "20", "120"},
                     {"123456782", "B-2", "Ink", "2026-13-45", "50", "10", "60"},
                     {"123456782", "B-3", "Desk", "2026-02-07", "2O0", "40", "1.234"},
-                    {"555555555", "B-4", "Lamp", "2026-02-08", "10", "2", "12"}),
+                    {"555555555", "B-4", "Lamp", "2026-02-08", "10", "2", "12"})
+            Dim Msgs As List(Of String) = Import(F, Bad,
                 Answer("frmExc", Sub(D)
                                      Listed = Rows(DirectCast(D, frmExc).lvExcs)
                                      Click(D, "Export To Excel")
                                      Click(D, "OK")
                                  End Sub),
-                Answer("SnPMenu", Sub(D) D.Close()))
+                Answer("SnPMenu", Sub(D)
+                                      F.Init()
+                                      SavedBefore = F.lvPurchases.Items.Count
+                                      IO.File.Copy(MakeFile("Good.csv", H,
+                                          {"123456782", "B-2", "Ink", "2026-12-15", "50", "10", "60"},
+                                          {"123456782", "B-3", "Desk", "2026-02-07", "200", "40", "240"}), Bad, True)
+                                      Click(D, "Import Data")
+                                  End Sub),
+                Press("MessageBoxForm", "OK"))
             Assert.Equal({"3|Missing or Invalid [Invoice Date]", "4|Missing or Invalid [Net Amount]",
                           "4|Missing or Invalid [Gross Amount]", "5|[VAT Reg No] does not exist"}, Listed)
             Assert.Equal(Listed, SnPListTests.ExportedRows(Out).Skip(1))
-            F.Init()
-            Assert.Empty(F.lvPurchases.Items)
+            Assert.Equal(0, SavedBefore)
+            Assert.Contains("2 records", Msgs.Single())
             F.Close()
         End Using
     End Sub
