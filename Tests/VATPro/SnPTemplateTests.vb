@@ -81,4 +81,26 @@ Public Class SnPTemplateTests
         End Get
     End Property
 
+    ' Open Template in the registrations import copies the template into the documents folder
+    ' for the user to fill in; Import Data then brings in what was entered there.
+    <Fact>
+    Public Sub OpenTemplate_CopiesItToTheDocumentsFolder_AndImportDataReadsTheUsersEntries()
+        Using App As New VATProApp
+            Dim F As New OTSnPMenu(SnPMenu._MenuTyp.Reg)
+            F.Refs = New RefsCol
+            F.Show()
+            F.OpenTmpBtn.PerformClick()
+            Dim Copy As String = IO.Path.Combine(App.DocsFolder, "REG-" & Format(Today, "yyyyMMdd") & ".xls")
+            Dim WB As XL.Workbook = New XL.Application().Workbooks.Open(Copy)
+            Dim WS As XL.Worksheet = WB.Worksheets(1)
+            Assert.Equal("Company Name", CStr(WS.Cells(1, 1).Text))
+            WS.Cells(2, 1) = "Delta Ltd"
+            WS.Cells(2, 12) = "'123456782"
+            WB.Save()
+            Dim Msgs As List(Of String) = Run(Sub() F.CloseBtn.PerformClick(), Press("MessageBoxForm", "OK"))
+            Assert.Contains("1 record has been inserted", Msgs.Single())
+            Assert.Equal(1L, Con.GetNoVatRegRecs())
+        End Using
+    End Sub
+
 End Class
