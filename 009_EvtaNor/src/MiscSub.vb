@@ -25,11 +25,12 @@ Public Module MiscSub
     End Function
 
     ''' <summary>
-    ''' An agent's request to act for a client, identified by VRN and proven by its registration date.
+    ''' An agent's request to act for a client, identified by VRN (nine digits, leading zeros kept)
+    ''' and proven by its registration date.
     ''' </summary>
     Public Function BuildJSONForAgentAut(ByVal R As API_AuthAgent) As String
         Return ToJSON(New AgentClientBody With {.service = {R.Service}, .clientType = R.clientType, .clientIdType = R.clientIdType,
-            .clientId = CStr(R.clientID), .knownFact = R.knownFact})
+            .clientId = Format(R.clientID, "000000000"), .knownFact = R.knownFact})
     End Function
 
     ''' <summary>

@@ -921,9 +921,8 @@ Partial Public Class cVATSub
         writer.Close()
 
         Try
-            requestStream = request.GetResponse().GetResponseStream()
-
-            GetAppAccToken = GetAccessTokenFromString(New StreamReader(requestStream).ReadToEnd())
+            ' The answer is closed once read, which frees its connection for the next request.
+            GetAppAccToken = GetAccessTokenFromString(GetResponseBody(request.GetResponse()))
 
         Catch ex2 As WebException
             Throw New Exception(ex2.Status & ":" & ex2.Message)
