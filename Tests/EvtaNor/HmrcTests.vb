@@ -11,17 +11,25 @@ Public Class HmrcTests
 
     Private ReadOnly Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "VATProTests", Guid.NewGuid().ToString("N"))
     Private ReadOnly USF As String = IO.Path.Combine(Folder, "usersettings.xml")
-    Private ReadOnly Con As New DataConnection(TestData.BlankDatabase(), "DATA_PASSWORD_PLACEHOLDER")
+    Private ReadOnly Con As DataConnection
+    Friend Shared ReadOnly SandboxURL As String = "http://127.0.0.1:" & If(Environment.GetEnvironmentVariable("STANDIN_PORT"), "8790")
 
     Public Sub New()
+        Me.New(New DataConnection(TestData.BlankDatabase(), "DATA_PASSWORD_PLACEHOLDER"))
+        Con.Open()
+    End Sub
+
+    ''' <summary>
+    ''' The helpers below on a data connection already open (the program's, for the screens' tests).
+    ''' </summary>
+    Friend Sub New(ByVal Con As DataConnection)
+        Me.Con = Con
         IO.Directory.CreateDirectory(Folder)
-        IO.File.WriteAllText(USF, "<VATPRO><TestSettings><ServerStatus>1</ServerStatus><SandboxURL>http://127.0.0.1:" &
-                             If(Environment.GetEnvironmentVariable("STANDIN_PORT"), "8790") & "</SandboxURL></TestSettings></VATPRO>")
+        IO.File.WriteAllText(USF, "<VATPRO><TestSettings><ServerStatus>1</ServerStatus><SandboxURL>" & SandboxURL & "</SandboxURL></TestSettings></VATPRO>")
         ' As the program's start does: the sign-in window's browser engine, and the user's Windows
         ' identity (My.User) for the fraud-prevention headers.
         Environment.SetEnvironmentVariable("MONO_BROWSER_ENGINE", "webkit")
         AppDomain.CurrentDomain.SetPrincipalPolicy(Security.Principal.PrincipalPolicy.WindowsPrincipal)
-        Con.Open()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -39,7 +47,7 @@ Public Class HmrcTests
     ''' A sandbox organisation, saved as a registration of a new sender (an agent when ARN is
     ''' given); returns the registration's id, and the sender's in SndrID.
     ''' </summary>
-    Private Function NewClient(ByRef SndrID As Long, Optional ByVal ARN As String = "") As VATReg
+    Friend Function NewClient(ByRef SndrID As Long, Optional ByVal ARN As String = "") As VATReg
         Dim U As NewUser = Client(Nothing).CreateTestUSer()
         Assert.Matches("^\d{9}$", U.VRN)
         Dim S As SenderRec = Con.GetSenderRec(0, False)
@@ -56,7 +64,7 @@ Public Class HmrcTests
     ''' Signs the sender in as frmSndrs does: the sign-in window shows HMRC's page, which answers
     ''' with a code; the user closes the window.
     ''' </summary>
-    Private Sub SignIn(ByVal SndrID As Long)
+    Friend Sub SignIn(ByVal SndrID As Long)
         Dim Started As Date = Now
         Using T As New Timer With {.Interval = 100}
             AddHandler T.Tick, Sub()
@@ -69,7 +77,7 @@ Public Class HmrcTests
         End Using
     End Sub
 
-    Private Function NewReturn(ByVal Reg As VATReg, ByVal Period As VATProTypes.Obligation, ByVal Sales As Decimal, ByVal Purchases As Decimal,
+    Friend Function NewReturn(ByVal Reg As VATReg, ByVal Period As VATProTypes.Obligation, ByVal Sales As Decimal, ByVal Purchases As Decimal,
                                Optional ByVal Total As Decimal? = Nothing) As Long
         Dim R As New VATReturn With {.vatRegistrationID = CStr(Reg.ID), .calcVatTots = "False", .periodStartDate = Format(Period.Start, "yyyy-MM-dd"),
             .periodEndDate = Format(Period.End, "yyyy-MM-dd"), .returnDueDate = Format(Period.Due, "yyyy-MM-dd"), .VATSales = Sales, .VATAquisitions = 0,
@@ -78,7 +86,7 @@ Public Class HmrcTests
         Return R.vatRetID
     End Function
 
-    Private Function Obligations(ByVal Reg As VATReg, ByVal Status As String, Optional ByVal FromDt As Date = Nothing, Optional ByVal ToDt As Date = Nothing) As VATProTypes.Obligation()
+    Friend Function Obligations(ByVal Reg As VATReg, ByVal Status As String, Optional ByVal FromDt As Date = Nothing, Optional ByVal ToDt As Date = Nothing) As VATProTypes.Obligation()
         Dim C As cVATSub = Client({Reg.ID})
         C.Stat = Status
         C.StartDt = FromDt : C.HasStartDt = FromDt <> Nothing

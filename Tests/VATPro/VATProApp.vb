@@ -30,6 +30,8 @@ Public Class VATProApp
         Properties.SetAltSendersLoc("Alt", DataFile)
         Properties.DOCSFolder = DocsFolder
         If Not Locking.LockPRFile() Then Throw New Exception("The data file could not be locked.")
+        ' The licence numbers the HMRC calls send (hashed) are left blank, as the check starts them.
+        Licensing.LicNo = "" : Licensing.SerNo = "" : Licensing.PinNo = ""
         With Global.VATPro.My.MyProject.Application
             .DataCon = New LandaVio.DataConnection(Properties.PayrollsFile, "DATA_PASSWORD_PLACEHOLDER")
             .DataCon.TestMode = RTI.TestMode

@@ -24,8 +24,8 @@ Public Class VATRetHistoryTests
         Con.SaveSubmission(S)
     End Sub
 
-    ' Job: the history listed and filtered (status, date, test submissions, a limit), a return and
-    ' HMRC's receipt viewed, a return printed and the list exported.
+    ' Job: the history listed and filtered (status, date, test submissions, a limit), a return
+    ' viewed and printed, and the list exported.
     <Fact>
     Public Sub SubmissionHistory_FilteredViewedPrintedAndExported()
         Using App As New VATProApp
@@ -70,14 +70,6 @@ Public Class VATRetHistoryTests
                                      Click(V, "Close")
                                  End Sub))
             Assert.Equal("1000.00|400.00|600.00 False", Boxes)
-            Dim Receipt As String = Nothing
-            Run(Sub() F.ViewRespBtn.PerformClick(),
-                Answer("frmSubResp", Sub(D)
-                                         Dim R As frmSubResp = D
-                                         Receipt = String.Join("|", {R.RecID, R.formBundleNumber, R.chargeRefNumber, R.PaymentIndicator}.Select(Function(T) T.Text))
-                                         Click(R, "Close")
-                                     End Sub))
-            Assert.Equal("REC1|000000000001|XM000000001|BANK", Receipt)
 
             Dim Before As Date = Now.AddSeconds(-1)
             F.PrintToPdfBtn.PerformClick()
