@@ -150,7 +150,7 @@ Public Class cVELROLIXVatPro
             If TestMode Then
                 SERVSTAT = "1"
             End If
-            DataCon = New DataConnection(PayrollsFile, "DB_PASSWORD_PLACEHOLDER")
+            DataCon = New DataConnection(PayrollsFile, "DATA_PASSWORD_PLACEHOLDER")
             DataCon.TestMode = TestMode
             DataCon.Open()
             m_IsLicencsed = True
