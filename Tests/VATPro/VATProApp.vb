@@ -16,6 +16,8 @@ Public Class VATProApp
     Private ReadOnly SavedMappings As Byte()
 
     Public Sub New()
+        ' The application framework runs the program as the Windows user (its lock records the name).
+        Threading.Thread.CurrentPrincipal = New Security.Principal.WindowsPrincipal(Security.Principal.WindowsIdentity.GetCurrent())
         IO.Directory.CreateDirectory(Properties.xmlPath)
         If IO.File.Exists(Properties.UserSettingsFile) Then
             SavedSettings = IO.File.ReadAllBytes(Properties.UserSettingsFile)
