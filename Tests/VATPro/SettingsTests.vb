@@ -47,7 +47,7 @@ Public Class SettingsTests
         End Using
     End Sub
 
-    ' Job 25: Advanced Settings (on this unlicensed machine after the refused expiry-date request) refuses a password shorter than 3 characters, then keeps the admin
+    ' Job 25: Advanced Settings refuses a password shorter than 3 characters, then keeps the admin
     ' and submission passwords and the sandbox switch; the admin password is then asked for before
     ' VAT Registrations opens, and a wrong one is refused.
     <Fact>
@@ -55,7 +55,12 @@ Public Class SettingsTests
         Using App As New VATProApp
             Dim F As New frmSetup
             F.Show()
-            Dim Msgs As List(Of String) = Run(Sub() F.AdvancedSettingBtn.PerformClick(), Press("MessageBoxForm", "OK"),
+            ' Opening, the window asks the licence server for the licence's expiry date; on this
+            ' unlicensed machine that may be refused with a message, which is answered.
+            Dim Refused As New Timer With {.Interval = 50}
+            AddHandler Refused.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(X) X.Text.Contains("License Validation")).ToList().ForEach(Sub(B) Click(B, "OK"))
+            Refused.Start()
+            Dim Msgs As List(Of String) = Run(Sub() F.AdvancedSettingBtn.PerformClick(),
                 Answer("frmAdvSett", Sub(D)
                                          Dim A As frmAdvSett = D
                                          A.chkAdminPassword.Checked = True : A.AdminPwd.Text = "ad"
@@ -66,7 +71,8 @@ Public Class SettingsTests
                                          A.CloseBtn.PerformClick()
                                      End Sub),
                 Press("MessageBoxForm", "OK"))
-            Assert.Equal("   Invalid Password: Please enter an [Administrator Password] with a minimum length of 3 characters.", Msgs.Last())
+            Refused.Stop()
+            Assert.Equal({"   Invalid Password: Please enter an [Administrator Password] with a minimum length of 3 characters."}, Msgs)
             Dim AS1 As AdvSettings = Global.VATPro.My.MyProject.Application.AdvSetting
             Assert.Equal({"adm1", "sub1", "1"}, {AS1.AdminPassword, AS1.SubmissionPassword, Properties.SERVSTAT})
             F.Close()
