@@ -5,7 +5,7 @@ Module MiscFunctions
     Public Function UpgradeDB(ByVal FullDB As Boolean) As Boolean
         UpgradeDB = False
 
-        Dim rt As New DalnoRio.Converter(AppDataPath, TestMode, "CONVERTER_KEY_PLACEHOLDER")
+        Dim rt As New DalnoRio.Converter(AppDataPath, TestMode, "DATA_PASSWORD_PLACEHOLDER")
 
         If Not (FullDB) Then
             If rt.BeginDBOnly Then UpgradeDB = True
