@@ -55,6 +55,16 @@ Public Class VATRetScreenTests
             S.ClearBtn.PerformClick()
             S.chkDueMonth.Checked = True
             Assert.Equal(Latest, Listed(S))
+            ' A period ended before April 2021 is shown with the boxes' EC wording.
+            S.ClearBtn.PerformClick()
+            Listed(S)
+            S.lvVATRets.Items.Cast(Of ListViewItem).Single(Function(I) I.SubItems(2).Text = "31/03/2020").Selected = True
+            Dim Box2 As String = Nothing
+            Run(Sub() S.ViewRetBtn.PerformClick(), Answer("vatRet", Sub(D)
+                                                                       Box2 = CType(D, vatRet).Label8.Text
+                                                                       Click(D, "Close")
+                                                                   End Sub))
+            Assert.Equal("Box 2 - VAT due in the period on acquisitions from other member states of the EC", Box2)
             F.Close()
         End Using
     End Sub
