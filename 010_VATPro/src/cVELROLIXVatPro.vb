@@ -910,8 +910,8 @@ Public Class cVELROLIXVatPro
                 End If
             End If
         Catch ex As Exception
-            ErrCode = CODE_SUBRET
-            ErrDesc = DESC_LISTSNDR
+            ErrCode = CODE_GETRET
+            ErrDesc = DESC_GETRET
         End Try
     End Function
 

@@ -62,9 +62,9 @@ Public Class HmrcTests
 
     ''' <summary>
     ''' Signs the sender in as frmSndrs does: the sign-in window shows HMRC's page, which answers
-    ''' with a code; the user closes the window.
+    ''' with a code; the user closes the window. Authorise, when given, is the call that signs in.
     ''' </summary>
-    Friend Sub SignIn(ByVal SndrID As Long)
+    Friend Sub SignIn(ByVal SndrID As Long, Optional ByVal Authorise As Func(Of Boolean) = Nothing)
         Dim Started As Date = Now
         Using T As New Timer With {.Interval = 100}
             AddHandler T.Tick, Sub()
@@ -73,7 +73,7 @@ Public Class HmrcTests
                                    Next
                                End Sub
             T.Start()
-            Assert.True(Client(Nothing).Authorise(SndrID, False))
+            Assert.True(If(Authorise, Function() Client(Nothing).Authorise(SndrID, False))())
         End Using
     End Sub
 

@@ -6,7 +6,7 @@ Imports VATPro
 Public Class VATRetSubmitTests
 
     ''' <summary>The program's user settings point it at the sandbox stand-in.</summary>
-    Private Shared Sub UseSandbox()
+    Friend Shared Sub UseSandbox()
         Dim X As New Xml.XmlDocument
         X.Load(Properties.UserSettingsFile)
         Dim T As Xml.XmlNode = If(X.SelectSingleNode("VATPRO/TestSettings"), X.DocumentElement.AppendChild(X.CreateElement("TestSettings")))
