@@ -58,7 +58,7 @@ Public Class SettingsTests
             ' Opening, the window asks the licence server for the licence's expiry date; on this
             ' unlicensed machine that may be refused with a message, which is answered.
             Dim Refused As New Timer With {.Interval = 50}
-            AddHandler Refused.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(X) X.Text.Contains("License Validation")).ToList().ForEach(Sub(B) Click(B, "OK"))
+            AddHandler Refused.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType().Name = "MessageBoxForm" AndAlso X.Text.Contains("License Validation")).ToList().ForEach(Sub(B) B.Close())
             Refused.Start()
             Dim Msgs As List(Of String) = Run(Sub() F.AdvancedSettingBtn.PerformClick(),
                 Answer("frmAdvSett", Sub(D)
