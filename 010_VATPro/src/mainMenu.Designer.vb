@@ -169,6 +169,7 @@ Partial Class mainMenu
         'RetrieveDataFromHMRCToolStripMenuItem
         '
         Me.RetrieveDataFromHMRCToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ObligationsToolStripMenuItem, Me.VATReturnsToolStripMenuItem, Me.VATLiabilitiesToolStripMenuItem, Me.VATPaymentsToolStripMenuItem, Me.VATNumberCheckToolStripMenuItem})
+        Me.RetrieveDataFromHMRCToolStripMenuItem.DropDownItems.Add("VAT P&enalties", Nothing, AddressOf VATPenaltiesToolStripMenuItem_Click)
         Me.RetrieveDataFromHMRCToolStripMenuItem.Name = "RetrieveDataFromHMRCToolStripMenuItem"
         Me.RetrieveDataFromHMRCToolStripMenuItem.Size = New System.Drawing.Size(129, 20)
         Me.RetrieveDataFromHMRCToolStripMenuItem.Text = "HMRC Data &Retrieval"
@@ -262,6 +263,7 @@ Partial Class mainMenu
         'ToolsToolStripMenuItem
         '
         Me.ToolsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.VATRegAndSenderRecordsQuickStartToolStripMenuItem, Me.ToolStripSeparator1, Me.RemoveImportedDataToolStripMenuItem, Me.ToolStripSeparator2, Me.BackupToolStripMenuItem, Me.RestoreFromBackupToolStripMenuItem, Me.ToolStripSeparator3, Me.RevokeLicenseToolStripMenuItem, Me.TestHeadersToolStripMenuItem})
+        Me.ToolsToolStripMenuItem.DropDownItems.Add("Test &Agent Authorisation", Nothing, AddressOf TestAgentAuthToolStripMenuItem_Click)
         Me.ToolsToolStripMenuItem.Name = "ToolsToolStripMenuItem"
         Me.ToolsToolStripMenuItem.Size = New System.Drawing.Size(46, 20)
         Me.ToolsToolStripMenuItem.Text = "&Tools"

@@ -189,7 +189,7 @@ Public Class HmrcTests
         Assert.True(C.ListPenalties())
         Assert.Equal(1, C.PenaltiesRec.summary_activePenaltyPoints)
         Dim LPP As VATProTypes.Penalties.latePaymentPenalty_Details = C.PenaltiesRec.latePaymentPenalty.Single()
-        Assert.Equal(6D, LPP.penaltyAmountAccruing)
+        Assert.Equal(6D, LPP.penaltyAmountPosted)
         C.vrID = Reg.ID
         C.pcr = LPP.principalChargeReference
         C.GetFinancialDets()

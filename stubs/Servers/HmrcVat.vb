@@ -106,7 +106,7 @@ Partial Public Class HmrcSandbox
             Case "penalties GET"
                 Json(Ctx, 200, Penalties(O))
             Case "financial-details GET"
-                Dim R As VatRet = O.Returns.Values.FirstOrDefault(Function(X) X.ChargeRef <> "" AndAlso X.ChargeRef = Arg)
+                Dim R As VatRet = O.Returns.Values.SelectMany(Function(X) {X, PenaltyCharge(X)}).FirstOrDefault(Function(X) X IsNot Nothing AndAlso X.ChargeRef <> "" AndAlso X.ChargeRef = Arg)
                 If R Is Nothing Then NotFound(Ctx) Else Json(Ctx, 200, FinancialDetails(R))
             Case Else
                 Fail(Ctx, 404, "MATCHING_RESOURCE_NOT_FOUND", "A resource with the name in the request can not be found in the API")
@@ -209,8 +209,8 @@ Partial Public Class HmrcSandbox
 
     ''' <summary>
     ''' A late-submission point for each return received after its due date (a charge of £200 at
-    ''' the threshold of 4 points), and a late-payment penalty (2% so far) on each charge still
-    ''' outstanding after its due date.
+    ''' the threshold of 4 points), and a late-payment penalty (2%) on each charge still
+    ''' outstanding after its due date, accruing until it is charged.
     ''' </summary>
     Private Function Penalties(O As Org) As JObject
         Dim Late = O.Returns.Values.Where(Function(R) R.IsLate).OrderBy(Function(R) R.Start).ToList
@@ -234,28 +234,42 @@ Partial Public Class HmrcSandbox
         Next
         Dim LPP As New JArray
         For Each R In Unpaid
-            LPP.Add(New JObject From {{"principalChargeReference", R.ChargeRef}, {"penaltyCategory", "LPP1"}, {"penaltyStatus", "A"},
-                {"penaltyAmountAccruing", Money(R.Owed * 0.02D)}, {"penaltyAmountPosted", Money(0)}, {"penaltyAmountPaid", Money(0)}, {"penaltyAmountOutstanding", Money(0)},
+            Dim C As VatRet = PenaltyCharge(R)
+            Dim Posted As Decimal = If(C Is Nothing, 0D, C.Owed)
+            Dim J As New JObject From {{"principalChargeReference", R.ChargeRef}, {"penaltyCategory", "LPP1"}, {"penaltyStatus", If(C Is Nothing, "A", "P")},
+                {"penaltyAmountAccruing", Money(R.Owed * 0.02D - Posted)}, {"penaltyAmountPosted", Money(Posted)}, {"penaltyAmountPaid", Money(0)}, {"penaltyAmountOutstanding", Money(Posted)},
                 {"latePaymentPenalty1LowerRateCalculationAmount", Money(R.Owed)}, {"latePaymentPenalty1LowerRatePercentage", 2.0},
                 {"latePaymentPenalty1HigherRateCalculationAmount", Money(R.Owed)}, {"latePaymentPenalty1HigherRatePercentage", 2.0},
-                {"latePaymentPenalty2Days", "31"}, {"latePaymentPenalty2Percentage", 4.0}, {"penaltyChargeCreationDate", IsoDate(Today)},
-                {"communicationsDate", IsoDate(Today)}, {"penaltyChargeDueDate", IsoDate(Today.AddDays(30))}, {"appealInformation", New JArray},
+                {"latePaymentPenalty2Days", "31"}, {"latePaymentPenalty2Percentage", 4.0}, {"penaltyChargeCreationDate", IsoDate(If(C?.Received, Today))},
+                {"communicationsDate", IsoDate(If(C?.Received, Today))}, {"penaltyChargeDueDate", IsoDate(If(C?.Due, Today.AddDays(30)))}, {"appealInformation", New JArray},
                 {"principalChargeDocNumber", R.FormBundle}, {"principalChargeMainTransaction", "4700"}, {"principalChargeSubTransaction", "1174"},
                 {"principalChargeBillingFrom", IsoDate(R.Start)}, {"principalChargeBillingTo", IsoDate(R.End)}, {"principalChargeDueDate", IsoDate(R.Due)},
-                {"principalChargeLatestClearing", Nothing}, {"timeToPay", New JArray}})
+                {"principalChargeLatestClearing", Nothing}, {"timeToPay", New JArray}}
+            If C IsNot Nothing Then J("penaltyChargeReference") = C.ChargeRef
+            LPP.Add(J)
         Next
         Dim Points As Integer = Late.Count
         Return New JObject From {
             {"totalisations", New JObject From {{"lateSubmissionPenaltyTotalValue", Money(200 * Math.Max(0, Points - 3))},
-                {"penalisedPrincipalTotal", Money(Unpaid.Sum(Function(R) R.Owed))}, {"latePaymentPenaltyPostedTotal", Money(0)},
-                {"latePaymentPenaltyEstimateTotal", Money(Unpaid.Sum(Function(R) R.Owed * 0.02D))}}},
+                {"penalisedPrincipalTotal", Money(Unpaid.Sum(Function(R) R.Owed))}, {"latePaymentPenaltyPostedTotal", Money(Unpaid.Sum(Function(R) If(PenaltyCharge(R)?.Owed, 0D)))},
+                {"latePaymentPenaltyEstimateTotal", Money(Unpaid.Sum(Function(R) R.Owed * 0.02D - If(PenaltyCharge(R)?.Owed, 0D)))}}},
             {"lateSubmissionPenalty", New JObject From {{"summary", New JObject From {{"activePenaltyPoints", Points}, {"inactivePenaltyPoints", 0},
                 {"regimeThreshold", 4}, {"penaltyChargeAmount", Money(200 * Math.Max(0, Points - 3))}}}, {"details", LSP}}},
             {"latePaymentPenalty", New JObject From {{"details", LPP}}}}
     End Function
 
     ''' <summary>
-    ''' The charge of a return: what it came to, what is cleared and what is outstanding, with the
+    ''' The late-payment penalty of a return's charge left unpaid, once it is charged: 30 days after
+    ''' the VAT fell due, under its own reference, due 30 days later.
+    ''' </summary>
+    Private Function PenaltyCharge(R As VatRet) As VatRet
+        If R.Owed <= 0 OrElse R.Paid OrElse (Today - R.Due).TotalDays <= 30 Then Return Nothing
+        Return New VatRet With {.ChargeRef = "XL" & R.FormBundle, .Owed = Decimal.Round(R.Owed * 0.02D, 2), .Start = R.Start, .End = R.End, .Key = R.Key,
+            .Received = R.Due.AddDays(30), .Due = R.Due.AddDays(60), .PaymentIndicator = "BANK"}
+    End Function
+
+    ''' <summary>
+    ''' The charge of a return or of its penalty: what it came to, what is cleared and what is outstanding, with the
     ''' interest running on it since its due date (7.75% a year).
     ''' </summary>
     Private Function FinancialDetails(R As VatRet) As JObject
@@ -270,7 +284,7 @@ Partial Public Class HmrcSandbox
             {"documentDetails", New JArray(New JObject From {{"postingDate", IsoDate(R.Received)}, {"issueDate", IsoDate(R.Received)},
                 {"documentTotalAmount", Money(R.Owed)}, {"documentClearedAmount", Money(R.Owed - Outstanding)}, {"documentOutstandingAmount", Money(Outstanding)},
                 {"documentInterestTotals", New JObject From {{"interestPostedAmount", Money(0)}, {"interestAccruingAmount", Money(Interest)}}},
-                {"lineItemDetails", New JArray(New JObject From {{"chargeDescription", "VAT Return"}, {"periodFromDate", IsoDate(R.Start)}, {"periodToDate", IsoDate(R.End)},
+                {"lineItemDetails", New JArray(New JObject From {{"chargeDescription", If(R.ChargeRef.StartsWith("XL"), "VAT Late Payment Penalty", "VAT Return")}, {"periodFromDate", IsoDate(R.Start)}, {"periodToDate", IsoDate(R.End)},
                     {"periodKey", R.Key}, {"netDueDate", IsoDate(R.Due)}, {"amount", Money(R.Owed)},
                     {"lineItemInterestDetails", New JObject From {{"interestKey", "01"}, {"interestStartDate", IsoDate(R.Due)}, {"currentInterestRate", 7.75},
                         {"interestPostedAmount", Money(0)}, {"interestAccruingAmount", Money(Interest)}}}})}})}}
