@@ -334,7 +334,7 @@ Partial Public Class cVATSub
                         Select Case rs.Code
                             Case 204
                                 CheckRelationShip = True
-                                ChkRelSuc(AuthAgent)
+                                ChkRelSuc(New API_AuthAgent With {.ARN = AuthAgent.ARN, .VRN = vrn, .knownFact = vrd})
                                 refresh = False
                             Case 401
                                 If refresh = False AndAlso ForceRefresh(state, AuthAgent) Then

@@ -220,4 +220,60 @@ Public Class HmrcRetrievalTests
         End Using
     End Sub
 
+    ' Job 21: a VAT number checked as requester (the result shown and printed), an unknown one
+    ' refused, then a batch of both into the report, exported and printed.
+    <Fact>
+    Public Sub VATNumberCheck_KnownUnknownAndBatch()
+        Using App As New VATProApp
+            VATRetSubmitTests.UseSandbox()
+            Dim H As New HmrcTests(Con)
+            Dim S0, S1 As Long
+            Dim Regs As LandaVio.VATReg() = {H.NewClient(S0), H.NewClient(S1)}
+            Dim F As mainMenu = Global.VATPro.My.MyProject.Forms.mainMenu
+            F.Show()
+            Dim Res As String = Nothing, Listed As List(Of String) = Nothing
+            Dim Out As String = SnPListTests.ExportFolder()
+            Dim Csv As String = IO.Path.Combine(IO.Path.GetDirectoryName(App.DataFile), "checks.csv")
+            Dim Msgs As List(Of String) = Run(Sub() F.VATNumberCheckToolStripMenuItem.PerformClick(),
+                Answer("frmCheckVRN", Sub(C)
+                                          Dim V As frmCheckVRN = C
+                                          V.txtVRNs.Text = Regs(1).VRN
+                                          V.chkReq.Checked = True
+                                          V.cboVatRegs.SelectedIndex = V.cboVatRegs.Items.Cast(Of LandaVio.Lists.ListFld).ToList.FindIndex(Function(L) L.Ref = CStr(Regs(0).ID))
+                                          Click(V, "Check")
+                                          V.txtVRNs.Text = "111111111"
+                                          Click(V, "Check")
+                                          V.txtVRNs.Text = Regs(1).VRN & vbCrLf & "111111111" & vbCrLf & Regs(0).VRN
+                                          Click(V, "Check")
+                                          Click(V, "Close")
+                                      End Sub),
+                Answer("frmChkVRNRes", Sub(C)
+                                           Dim R As frmChkVRNRes = C
+                                           Res = String.Join("|", R.trgtNumber.Text, R.trgtName.Text, R.trgtAddress.Text, R.trgtPostcode.Text, R.trgtCounrty.Text, R.requester.Text, R.reference.Text, R.procDate.Text)
+                                           Click(R, "Print")
+                                           Click(R, "Close")
+                                       End Sub),
+                Press("MessageBoxForm", "OK"),
+                Answer("frmCVRNRpt", Sub(C)
+                                         Dim R As frmCVRNRpt = C
+                                         Listed = Rows(R.lvSucc).Concat(Rows(R.lvFailed)).ToList
+                                         R.S_ExpToExcBtn.PerformClick()
+                                         R.S_ExpToCSVBtn.PerformClick()
+                                         Click(R, "Select All")
+                                         Click(R, "Print Selected Requests")
+                                         Click(R, "Close")
+                                     End Sub),
+                ChooseFile(Csv))
+            Assert.Equal({"   Error Occurred: targetVrn does not match a registered company"}, Msgs)
+            Assert.Matches("^" & Regs(1).VRN & "\|Company \d{4}\|1 High Street\r?\nLeeds\|LS1 1AA\|GB\|" & Regs(0).VRN & "\|[A-Z]{3}-[A-Z]{3}-[A-Z]{3}\|\d\d/\d\d/\d{4} \d\d:\d\d:\d\d$", Res)
+            Assert.Equal({Regs(1).VRN, Regs(0).VRN, "111111111|" & Regs(0).VRN & "|targetVrn does not match a registered company"}, Listed.Select(Function(L) If(L.StartsWith("1111"), L, L.Split("|"c)(0))))
+            Assert.Equal(Listed.Take(2).Select(Function(L) L.Split("|"c)(3)), {"LS1 1AA", "LS1 1AA"})
+            Dim Sheet As List(Of String) = SnPListTests.ExportedRows(Out)
+            Assert.Equal("Target VAT Number|Target Name|Address|Postcode|Country Code|Requested By|Consultation Number|Process Date", Sheet(0))
+            Assert.Equal(Sheet.Skip(1).Select(Function(L) """" & L.Replace("|", """,""") & """"), IO.File.ReadAllLines(Csv).Skip(1))
+            Assert.Equal(2, IO.Directory.GetFiles(IO.Path.Combine(Properties.AppDataPath, "Printouts"), "VAT Number Check " & Regs(1).VRN & "*.pdf").Length)
+            F.Close()
+        End Using
+    End Sub
+
 End Class

@@ -80,7 +80,7 @@ Partial Public Class HmrcSandbox
             End If
         ElseIf P.StartsWith("/organisations/vat/") OrElse P.StartsWith("/agents/") Then
             If Not AcceptOK(Ctx) OrElse Not Authorised(Ctx, True) Then Return True
-            LastHeaders(If(P.StartsWith("/agents/"), "agent-authorisation-api", "vat-api")) = Ctx.Request.Headers
+            LastHeaders(If(P.StartsWith("/agents/"), "agent-authorisation-api", "vat-mtd")) = Ctx.Request.Headers
             G = Regex.Match(P, "^/organisations/vat/([^/]+)/(obligations|returns|liabilities|payments|penalties|financial-details)(?:/(.+))?$")
             If G.Success Then
                 VatApi(Ctx, M, G.Groups(1).Value, G.Groups(2).Value, Uri.UnescapeDataString(G.Groups(3).Value.Replace("+", " ")))
