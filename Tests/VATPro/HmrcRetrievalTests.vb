@@ -132,6 +132,8 @@ Public Class HmrcRetrievalTests
                                              Listed = Rows(O.lvSucc).Select(Function(L) String.Join("|", L.Split("|"c).Take(5))).Concat(Rows(O.lvFailed)).ToList
                                              DoubleClick(O.lvSucc, O.lvSucc.Items(1))
                                              O.S_ExpToExcBtn.PerformClick()
+                                             Click(O, "Select All")
+                                             Click(O, "Print Selected VAT Returns")
                                              Click(O, "Close")
                                          End Sub),
                      Answer("vatRetSum", Sub(V)
@@ -144,8 +146,11 @@ Public Class HmrcRetrievalTests
             Dim Q As String() = {D(Open(0)(0).Start) & "|" & D(Open(0)(0).End), D(Open(0)(3).Start) & "|" & D(Open(0)(3).End)}
             Assert.Equal({Co(0) & Q(0) & "|£300.00", Co(0) & Q(1) & "|£700.00", Co(1) & Q(0) & "|£60.00"}, Listed)
             Assert.Equal(D(Open(0)(3).End) & "|£800.00|£0.00|£800.00|£100.00|£700.00|£4,000.00|£500.00|£0.00|£0.00", Boxes)
-            Dim Pdf As String = IO.Directory.GetFiles(IO.Path.Combine(Properties.AppDataPath, "Printouts"), "VAT Return " & Regs(0).VRN & "*.pdf").Single()
-            Assert.Contains("(£4,000.00) Tj", IO.File.ReadAllText(Pdf, System.Text.Encoding.GetEncoding(1252)))
+            ' The return viewed is printed from its window, and all three from the report.
+            Dim Pdfs As String() = IO.Directory.GetFiles(IO.Path.Combine(Properties.AppDataPath, "Printouts"), "VAT Return " & Regs(0).VRN & "*.pdf")
+            Assert.Equal(3, Pdfs.Length)
+            Assert.Equal(2, Pdfs.Where(Function(P) IO.File.ReadAllText(P, System.Text.Encoding.GetEncoding(1252)).Contains("(£4,000.00) Tj")).Count)
+            Assert.Single(IO.Directory.GetFiles(IO.Path.Combine(Properties.AppDataPath, "Printouts"), "VAT Return " & Regs(1).VRN & "*.pdf"))
             Dim Sheet As List(Of String) = SnPListTests.ExportedRows(Out)
             Assert.Equal({"Company Name", "£4,000.00"}, {Sheet(0).Split("|"c)(0), Sheet(2).Split("|"c)(9)})
 

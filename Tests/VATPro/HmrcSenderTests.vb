@@ -146,6 +146,96 @@ Public Class HmrcSenderTests
                          Seen.Select(Function(S) If(S.Contains(";") OrElse S.Split("|"c).Length > 4, String.Join(";", S.Split(";"c).Select(Function(R) R.Split("|"c)(4))), S)))
             Assert.StartsWith(Reg.VRN & "|" & Reg.CompanyName & "|", Seen(1))
             Assert.EndsWith("|" & Con.API_GetInvitationData(New LandaVio.AgentIDS(SndrID, Reg.ID)).InvitationID, Seen(6))
+
+            ' Job 45: the agent-authorisation test window (Tools → Test Agent Authorisation) lists the
+            ' agent's requests and checks the relationship.
+            Dim Harness As New List(Of String)
+            Run(Sub() F.ToolsToolStripMenuItem.DropDownItems.Cast(Of ToolStripItem).Single(Function(I) I.Text = "Test &Agent Authorisation").PerformClick(),
+                Answer("Form1", Sub(D)
+                                    Dim T As Form1 = D
+                                    T.cboVR.SelectedIndex = 0
+                                    For Each Act As String In {"List Auth Request", "Check Relationship"}
+                                        Click(T, Act)
+                                        WaitUntil(Function() T.lvSucc.Items.Count > 0)
+                                        Harness.Add(String.Join(";", Rows(T.lvSucc)))
+                                    Next
+                                    T.Close()
+                                End Sub))
+            Assert.Equal("Cancelled;Accepted", String.Join(";", Harness(0).Split(";"c).Select(Function(R) R.Split("|"c)(3))))
+            Assert.Equal(ARN & "|" & Reg.VRN & "|" & Reg.VatRegDate, Harness(1))
+            F.Close()
+        End Using
+    End Sub
+
+    ' Job 27: a sandbox test organisation and a test agent made from Advanced Settings; each new
+    ' user is shown and saved as a sender (the organisation with its registration).
+    <Fact>
+    Public Sub AdvancedSettings_TestOrganisationAndAgent()
+        Using App As New VATProApp
+            VATRetSubmitTests.UseSandbox()
+            Dim F As mainMenu = Global.VATPro.My.MyProject.Forms.mainMenu
+            F.Show()
+            Dim Shown As New List(Of String)
+            Dim Msgs As List(Of String) = Run(Sub() F.AdvancedSettingsToolStripMenuItem.PerformClick(),
+                Answer("frmAdvSett", Sub(D)
+                                         Dim A As frmAdvSett = D
+                                         Click(A, "Create Test Credentials")
+                                         Click(A, "Create Test Agent")
+                                         Click(A, "Close")
+                                     End Sub),
+                Answer("frmNewUser", Sub(D)
+                                         Shown.Add(D.Text & "|" & All(Of TextBox)(D).Single().Text)
+                                         Click(D, "Ok")
+                                     End Sub),
+                Answer("frmNewUser", Sub(D)
+                                         Shown.Add(D.Text & "|" & All(Of TextBox)(D).Single().Text)
+                                         Click(D, "Ok")
+                                     End Sub))
+            Assert.Empty(Msgs)
+            Dim VRN As String = Text.RegularExpressions.Regex.Match(Shown(0), "VAT Registration Number: (\d{9})$").Groups(1).Value
+            Dim ARN As String = Text.RegularExpressions.Regex.Match(Shown(1), "ARN: ([A-Z]ARN\d{7})\r?\n").Groups(1).Value
+            Assert.Matches("^   New Test User Created\|Sender ID: \d{12}\r?\nSender Password: [a-z]{12}\r?\nVAT Registration Number: \d{9}$", Shown(0))
+            Assert.Matches("^New Test Agent Created\|Sender ID: \d{12}\r?\nSender Password: [a-z]{12}\r?\nFull Name: .+\r?\nEmail: .+@.+\r?\nARN: [A-Z]ARN\d{7}\r?\nGroup Identifier: .+$", Shown(1))
+            Dim User As LandaVio.SenderRec = Con.GetSenderRec(Con.GetSndrIDForSenderName("test - " & VRN))
+            Dim Agent As LandaVio.SenderRec = Con.GetSenderRec(Con.GetSndrIDForSenderName("test - " & ARN))
+            Assert.Equal({"Agent", ARN}, {Agent.SenderType, Agent.ARN})
+            Dim Reg As LandaVio.VATReg = Con.GetVATReg(Con.API_GetvrIDs().Single())
+            Assert.Equal({VRN, "test - " & VRN, CStr(User.sndrID), Format(Date.Today.AddYears(-1), "yyyy-MM-dd")}, {Reg.VRN, Reg.CompanyName, Reg.sndrID, Reg.VatRegDate})
+            Assert.True(F.RetrieveDataFromHMRCToolStripMenuItem.Enabled)
+            F.Close()
+        End Using
+    End Sub
+
+    ' Job 44: the fraud-prevention headers tested (Tools → Test Headers, a hidden item, so its
+    ' window is opened as the item would): this request's headers, the feedback on the last VAT API
+    ' request, and an API never called refused.
+    <Fact>
+    Public Sub TestHeaders_ThisRequestAndTheLastVATRequest()
+        Using App As New VATProApp
+            VATRetSubmitTests.UseSandbox()
+            Dim H As New HmrcTests(Con)
+            Dim SndrID As Long
+            Dim Reg As LandaVio.VATReg = H.NewClient(SndrID)
+            H.SignIn(SndrID)
+            H.Obligations(Reg, "O")
+            Dim F As New frmCheckHdrs
+            F.Init()
+            F.Show()
+            Dim Results As New List(Of String)
+            Dim Msgs As List(Of String) = Run(Sub()
+                                                  Click(F, "Test Headers")
+                                                  Results.Add(F.txtRes.Text)
+                                                  F.optPrev.Checked = True
+                                                  Click(F, "Test Headers")
+                                                  Results.Add(F.cboAPIS.Text & " " & F.txtRes.Text)
+                                                  F.cboAPIS.SelectedIndex = 0
+                                                  Click(F, "Test Headers")
+                                                  Results.Add(F.txtRes.Text)
+                                              End Sub, Press("MessageBoxForm", "OK"))
+            Assert.Equal({"   Possible Internet Connection Issue: No requests to business-details-mtd have been received"}, Msgs)
+            Assert.Matches("^\{""specVersion"":""3.1"",""code"":""(VALID_HEADERS|POTENTIALLY_INVALID_HEADERS)""", Results(0))
+            Assert.Matches("^VAT \{""specVersion"":""3.1"",""code"":""(VALID_HEADERS|POTENTIALLY_INVALID_HEADERS)""", Results(1))
+            Assert.Equal("", Results(2))
             F.Close()
         End Using
     End Sub
