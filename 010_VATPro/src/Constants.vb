@@ -13,6 +13,7 @@ Module Constants
             Dim RV As String = ""
             Dim L As LicenseObject = New FileLicense
             L.AppRef = "VATPRO1"
+            L.SerialRegPath = APP_REF
             Dim LK As String = L.License("LicenseKey", "")
             L = Nothing
             If LK <> "" Then

@@ -110,7 +110,7 @@ Module Licensing
 
     End Function
 
-    Private Function GetLic(Optional ByVal IsAPI As Boolean = False,
+    Friend Function GetLic(Optional ByVal IsAPI As Boolean = False,
         Optional ByVal VersionNo As String = "") As IxneTo.cLicence
         Dim L As IxneTo.cLicence = New IxneTo.cLicence(IsAPI, "VAT Pro")
         Dim Ver As String

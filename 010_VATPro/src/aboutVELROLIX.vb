@@ -11,13 +11,13 @@ Friend Class aboutVELROLIX
         Dim l As New LinkLabel.Link
         l.Description = "support@vendor.example"
         l.Start = 0
-        ' The link covers the whole label text, so a click anywhere on it opens the link.
-        l.Length = Me.LinkLabel1.Text.Length
         l.Name = "enquiries"
         l.LinkData = "mailto:support@vendor.example"
         l.Enabled = True
         Me.LinkLabel1.Links.Clear()
         Me.LinkLabel1.Links.Add(l)
+        ' The link covers the whole label text, so a click anywhere on it opens the link.
+        l.Length = Me.LinkLabel1.Text.Length
 
         ' Any non-empty licence number replaces the "Unlicensed Product" text.
         If Licensing.LicNo > "" Then licensedToLbl.Text = Licensing.LicNo

@@ -166,7 +166,7 @@ Friend Class frmAdvSett
     Private Function GetFileLic() As IxneTo.FileLicense
         Dim FL As New IxneTo.FileLicense
         FL.AppRef = "VATPRO1"
-        FL.SerialRegPath = "SOFTWARE\Valvatec Software\" & AppKey
+        FL.SerialRegPath = APP_REF
         GetFileLic = FL
     End Function
 

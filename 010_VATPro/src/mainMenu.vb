@@ -570,7 +570,7 @@ Friend Class mainMenu
 #Region " Revoke License "
 
     Private Sub RevokeLicenseToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RevokeLicenseToolStripMenuItem.Click
-        Dim rvk As New LanraRex.RevokeAppClass
+        Dim rvk As New LanraRex.RevokeAppClass With {.CL = GetLic(), .PinNo = PinNo, .LicNo = LicNo, .SerNo = SerNo}
         ' The main form closes only when revocation reports success. A failed or declined revoke
         ' leaves the application running.
         If rvk.RevokeLicense Then

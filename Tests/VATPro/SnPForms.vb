@@ -47,6 +47,7 @@ Public Module SnPForms
                                                          S(F)
                                                      Catch ex As Exception
                                                          Unanswered = If(Unanswered, F.GetType().Name & ": " & ex.ToString())
+                                                         F.Close()
                                                      End Try
                                                  End Sub)
                                ElseIf F IsNot Stuck Then
