@@ -36,7 +36,12 @@ Public Module SnPForms
         Dim Stuck As Form = Nothing, Since As Date = Now, Unanswered As String = Nothing
         Dim T As New Timer With {.Interval = 50}
         AddHandler T.Tick, Sub()
-                               Dim F As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(X) X.Visible AndAlso X.Modal AndAlso Not Seen.Contains(X))
+                               Dim F As Form
+                               Try ' a worker thread's progress window may open or close meanwhile
+                                   F = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(X) X.Visible AndAlso X.Modal AndAlso Not Seen.Contains(X))
+                               Catch ex As InvalidOperationException
+                                   Exit Sub
+                               End Try
                                If F Is Nothing Then Exit Sub
                                If Todo.Count > 0 AndAlso F.GetType().Name = Todo.Peek().Item1 Then
                                    Seen.Add(F)
