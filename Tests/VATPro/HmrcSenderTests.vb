@@ -90,16 +90,17 @@ Public Class HmrcSenderTests
                                                    Seen.Add(R.vrn.Text & "|" & R.ClientType.Text)
                                                    Click(R, "Request")
                                                End Sub)
+            Dim Out As String = Nothing
             Dim Invitations = Function(Act As String) Answer("frmInvRpt", Sub(D)
                                                                              Dim R As frmInvRpt = D
                                                                              Seen.Add(String.Join(";", Rows(R.lvSucc)))
-                                                                             If Act <> "" Then
-                                                                                 R.lvSucc.Items(R.lvSucc.Items.Count - 1).Selected = True
-                                                                                 Dim Before As String = String.Join(";", Rows(R.lvSucc))
-                                                                                 Click(R, Act)
-                                                                                 WaitUntil(Function() String.Join(";", Rows(R.lvSucc)) <> Before)
-                                                                                 Seen.Add(String.Join(";", Rows(R.lvSucc)))
-                                                                             End If
+                                                                             R.lvSucc.Items(R.lvSucc.Items.Count - 1).Selected = True
+                                                                             Dim Before As String = String.Join(";", Rows(R.lvSucc))
+                                                                             Click(R, Act)
+                                                                             WaitUntil(Function() String.Join(";", Rows(R.lvSucc)) <> Before)
+                                                                             Seen.Add(String.Join(";", Rows(R.lvSucc)))
+                                                                             Out = SnPListTests.ExportFolder()
+                                                                             Click(R, "Export To Excel")
                                                                              Click(R, "Close")
                                                                              Listed = True
                                                                          End Sub)
@@ -145,6 +146,7 @@ Public Class HmrcSenderTests
             Assert.Equal({VRN & "|B", "Pending", "Cancelled", VRN & "|" & Format(CDate(Reg.VatRegDate), "dd/MM/yyyy"), VRN & "|B", "Cancelled;Pending", "Cancelled;Accepted", Seen(3)},
                          Seen.Select(Function(S) If(S.Contains(";") OrElse S.Split("|"c).Length > 4, String.Join(";", S.Split(";"c).Select(Function(R) R.Split("|"c)(4))), S)))
             Assert.StartsWith(Reg.VRN & "|" & Reg.CompanyName & "|", Seen(1))
+            Assert.Equal({"Status", "Cancelled", "Accepted"}, SnPListTests.ExportedRows(Out).Select(Function(R) R.Split("|"c)(4)))
             Assert.EndsWith("|" & Con.API_GetInvitationData(New LandaVio.AgentIDS(SndrID, Reg.ID)).InvitationID, Seen(6))
 
             ' Job 45: the agent-authorisation test window (Tools → Test Agent Authorisation) lists the
