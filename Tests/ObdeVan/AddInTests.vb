@@ -171,9 +171,7 @@ Public Class AddInTests
             Assert.Equal(Rows(F.lvTxnCodes), Exported.Skip(1))
             Assert.EndsWith("|ALT-9", Exported(2))
 
-            Dim Before As Date = Now.AddSeconds(-1)
-            F.S_PrintBtn.PerformClick()
-            Dim Pdf As String = Directory.GetFiles(Path.Combine(Properties.AppDataPath, "Printouts"), "SalesTxnCodes*.pdf").Single(Function(P) File.GetLastWriteTime(P) >= Before)
+            Dim Pdf As String = Assert.Single(TestData.Printed("SalesTxnCodes*.pdf", Sub() F.S_PrintBtn.PerformClick()))
             Dim Printed As String = File.ReadAllText(Pdf, Text.Encoding.GetEncoding(1252))
             Assert.Contains("(Sales Transaction Codes) Tj", Printed)
             Assert.Contains("(ALT-9) Tj", Printed)

@@ -113,10 +113,8 @@ Public Class ApiVATTests
                 Global.VATPro.My.MyProject.Application.DataCon.SaveVATRet(R, False)
             Next
             Dim E As String = "", D As String = ""
-            Dim Before As Date = Now.AddSeconds(-1)
-            Assert.True(Api.PrintVATReturns(E, D, {"123456782,21A1", "123456782,24A1"}))
-            Dim Printed As String() = IO.Directory.GetFiles(IO.Path.Combine(Properties.AppDataPath, "Printouts"), "VAT Return 123456782*.pdf").
-                Where(Function(F) IO.File.GetLastWriteTime(F) >= Before).OrderBy(Function(F) F).Select(Function(F) IO.File.ReadAllText(F, Text.Encoding.GetEncoding(1252))).ToArray
+            Dim Printed As String() = TestData.Printed("VAT Return 123456782*.pdf", Sub() Assert.True(Api.PrintVATReturns(E, D, {"123456782,21A1", "123456782,24A1"}))).
+                Select(Function(F) IO.File.ReadAllText(F, Text.Encoding.GetEncoding(1252))).ToArray
             Assert.Equal(2, Printed.Length)
             Assert.All(Printed, Sub(T) Assert.Contains("(£600.00) Tj", T))
             Assert.Equal({False, True}, Printed.Select(Function(T) T.Contains("acquisitions of goods made in Northern")))

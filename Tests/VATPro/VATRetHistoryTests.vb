@@ -71,9 +71,7 @@ Public Class VATRetHistoryTests
                                  End Sub))
             Assert.Equal("1000.00|400.00|600.00 False", Boxes)
 
-            Dim Before As Date = Now.AddSeconds(-1)
-            F.PrintToPdfBtn.PerformClick()
-            Dim Pdf As String = IO.Directory.GetFiles(IO.Path.Combine(Properties.AppDataPath, "Printouts"), "VAT Return 123456782*.pdf").Single(Function(P) IO.File.GetLastWriteTime(P) >= Before)
+            Dim Pdf As String = Assert.Single(TestData.Printed("VAT Return 123456782*.pdf", Sub() F.PrintToPdfBtn.PerformClick()))
             Dim Printed As String = IO.File.ReadAllText(Pdf, System.Text.Encoding.GetEncoding(1252))
             ' A period ending after March 2021 prints on the template with the Northern Ireland boxes.
             Assert.Contains("(Box 2 - VAT due in the period on acquisitions of goods made in Northern) Tj", Printed)
