@@ -27,13 +27,14 @@ Public Module SnPForms
     ''' <summary>
     ''' Runs Work, answering each modal window it opens with the next step whose name fits; returns
     ''' the titles and texts of the message boxes met on the way. A window left unanswered for 20
-    ''' seconds is closed and fails the test, as do a step that throws and a step never used.
+    ''' seconds is closed and fails the test, as do a step that throws and a step never used. A step
+    ''' that meets a button not shown yet is taken again on a later tick.
     ''' </summary>
     Public Function Run(Work As Action, ParamArray Steps() As Tuple(Of String, Action(Of Form))) As List(Of String)
-        Dim Todo As New Queue(Of Tuple(Of String, Action(Of Form)))(Steps)
+        Dim Todo As New LinkedList(Of Tuple(Of String, Action(Of Form)))(Steps)
         Dim Seen As New HashSet(Of Form)
         Dim Msgs As New List(Of String)
-        Dim Stuck As Form = Nothing, Since As Date = Now, Unanswered As String = Nothing
+        Dim Stuck As Form = Nothing, Since As Date = Now, Unanswered As String = Nothing, NotReadySince As Date? = Nothing
         Dim T As New Timer With {.Interval = 50}
         AddHandler T.Tick, Sub()
                                Dim F As Form
@@ -43,13 +44,20 @@ Public Module SnPForms
                                    Exit Sub
                                End Try
                                If F Is Nothing Then Exit Sub
-                               If Todo.Count > 0 AndAlso F.GetType().Name = Todo.Peek().Item1 Then
+                               If Todo.Count > 0 AndAlso F.GetType().Name = Todo.First.Value.Item1 Then
                                    Seen.Add(F)
                                    If F.GetType().Name.Contains("MessageBox") Then Msgs.Add(F.Text & ": " & CStr(F.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F)))
-                                   Dim S As Action(Of Form) = Todo.Dequeue().Item2
+                                   Dim S As Tuple(Of String, Action(Of Form)) = Todo.First.Value
+                                   Todo.RemoveFirst()
                                    F.BeginInvoke(Sub()
                                                      Try
-                                                         S(F)
+                                                         S.Item2.Invoke(F)
+                                                         NotReadySince = Nothing
+                                                     Catch ex As NotReadyException When (Now - If(NotReadySince, Now)).TotalSeconds < 20
+                                                         NotReadySince = If(NotReadySince, Now)
+                                                         ' The work that showed the window still lays it out: a later tick answers it again.
+                                                         Todo.AddFirst(S)
+                                                         Seen.Remove(F)
                                                      Catch ex As Exception
                                                          Unanswered = If(Unanswered, F.GetType().Name & ": " & ex.ToString())
                                                          F.Close()
@@ -86,8 +94,15 @@ Public Module SnPForms
 
     ''' <summary>Presses the button showing Text (ignoring an access key's "&amp;").</summary>
     Public Sub Click(F As Control, Text As String)
-        All(Of Button)(F).First(Function(B) B.Text.Replace("&", "") = Text).PerformClick()
+        Dim B As Button = All(Of Button)(F).First(Function(X) X.Text.Replace("&", "") = Text)
+        If Not B.CanSelect Then Throw New NotReadyException
+        B.PerformClick()
     End Sub
+
+    ''' <summary>A button to click is not shown yet.</summary>
+    Public Class NotReadyException
+        Inherits Exception
+    End Class
 
     ''' <summary>Points at the item with the mouse and double-clicks it, as the list's users do.</summary>
     Public Sub DoubleClick(Lv As ListView, Item As ListViewItem)
