@@ -7,12 +7,6 @@ Imports VATPro
 ''' </summary>
 Public Class HmrcRetrievalTests
 
-    Friend Shared ReadOnly Property Con As LandaVio.DataConnection
-        Get
-            Return Global.VATPro.My.MyProject.Application.DataCon
-        End Get
-    End Property
-
     ''' <summary>The two registrations and the obligations each had open before the returns.</summary>
     Friend Shared Function TwoRegistrations(ByRef Open As VATProTypes.Obligation()()) As LandaVio.VATReg()
         VATRetSubmitTests.UseSandbox()

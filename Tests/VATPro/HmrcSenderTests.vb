@@ -6,12 +6,6 @@ Imports VATPro
 ''' </summary>
 Public Class HmrcSenderTests
 
-    Private Shared ReadOnly Property Con As LandaVio.DataConnection
-        Get
-            Return Global.VATPro.My.MyProject.Application.DataCon
-        End Get
-    End Property
-
     ''' <summary>
     ''' Answers the sign-in window: HMRC's page answers with a code at once; the user closes it.
     ''' </summary>

@@ -100,10 +100,4 @@ Public Class SettingsTests
                                     End Sub)
     End Function
 
-    Private Shared ReadOnly Property Con As LandaVio.DataConnection
-        Get
-            Return Global.VATPro.My.MyProject.Application.DataCon
-        End Get
-    End Property
-
 End Class

@@ -7,12 +7,6 @@ Imports NPOI.SS.UserModel
 ''' </summary>
 Public Class SnPImportTests
 
-    Private Shared ReadOnly Property Con As LandaVio.DataConnection
-        Get
-            Return Global.VATPro.My.MyProject.Application.DataCon
-        End Get
-    End Property
-
     ''' <summary>
     ''' Writes the rows to a new .xls, .xlsx or .csv file named Name in a temporary folder: the
     ''' first row holds the headers; in workbooks, yyyy-MM-dd texts go in as dates and numbers as

@@ -6,12 +6,6 @@ Imports VATPro
 ''' </summary>
 Public Class SnPListTests
 
-    Private Shared ReadOnly Property Con As LandaVio.DataConnection
-        Get
-            Return Global.VATPro.My.MyProject.Application.DataCon
-        End Get
-    End Property
-
     Friend Shared Function AddPurchase(vrID As Long, InvNo As String, InvDate As String, Net As Decimal, VAT As Decimal, Optional Desc As String = "Stock") As Long
         Dim P As New LandaVio.Purchases
         P.vatRegID = CStr(vrID) : P.InvoiceNo = InvNo : P.invDate = InvDate : P.purchaseDesc = Desc

@@ -75,12 +75,6 @@ Public Class SnPTemplateTests
         End Using
     End Sub
 
-    Private Shared ReadOnly Property Con As LandaVio.DataConnection
-        Get
-            Return Global.VATPro.My.MyProject.Application.DataCon
-        End Get
-    End Property
-
     ' Open Template in the registrations import copies the template into the documents folder
     ' for the user to fill in; Import Data then brings in what was entered there.
     <Fact>

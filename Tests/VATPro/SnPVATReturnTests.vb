@@ -6,12 +6,6 @@ Imports VATPro
 ''' </summary>
 Public Class SnPVATReturnTests
 
-    Private Shared ReadOnly Property Con As LandaVio.DataConnection
-        Get
-            Return Global.VATPro.My.MyProject.Application.DataCon
-        End Get
-    End Property
-
     ''' <summary>A quarterly registration whose year starts in January, selected.</summary>
     Private Shared Function QuarterlyReg(App As VATProApp) As Long
         Dim ID As Long = App.AddVATReg("123456782", "Alpha Ltd")

@@ -57,10 +57,4 @@ Public Class ToolsTests
         End Using
     End Sub
 
-    Private Shared ReadOnly Property Con As LandaVio.DataConnection
-        Get
-            Return Global.VATPro.My.MyProject.Application.DataCon
-        End Get
-    End Property
-
 End Class

@@ -66,3 +66,14 @@ Public Class VATProApp
         End If
     End Sub
 End Class
+
+''' <summary>
+''' The program's open data file (My.Application.DataCon), which the screens under test use.
+''' </summary>
+Public Module ProgramData
+    Public ReadOnly Property Con As LandaVio.DataConnection
+        Get
+            Return Global.VATPro.My.MyProject.Application.DataCon
+        End Get
+    End Property
+End Module

@@ -66,10 +66,4 @@ Public Class VATRegsTests
         End Using
     End Sub
 
-    Private Shared ReadOnly Property Con As LandaVio.DataConnection
-        Get
-            Return Global.VATPro.My.MyProject.Application.DataCon
-        End Get
-    End Property
-
 End Class

@@ -6,12 +6,6 @@ Imports VATPro
 ''' </summary>
 Public Class VATRetHistoryTests
 
-    Private Shared ReadOnly Property Con As LandaVio.DataConnection
-        Get
-            Return Global.VATPro.My.MyProject.Application.DataCon
-        End Get
-    End Property
-
     ''' <summary>
     ''' Keeps a submission of the return as cVATSub.SubmitReturns does: on success the return gets
     ''' HMRC's receipt and is marked submitted.
