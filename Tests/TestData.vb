@@ -27,7 +27,7 @@ Public Module TestData
     ''' </summary>
     Public Function Printed(ByVal Pattern As String, ByVal Print As Action) As String()
         Dim Folder As String = IO.Path.Combine(Global.VATPro.Properties.AppDataPath, "Printouts")
-        Dim Old = If(IO.Directory.Exists(Folder), IO.Directory.GetFiles(Folder), {}).ToDictionary(Function(P) P, Function(P) IO.File.GetLastWriteTimeUtc(P))
+        Dim Old = If(IO.Directory.Exists(Folder), IO.Directory.GetFiles(Folder, Pattern), {}).ToDictionary(Function(P) P, Function(P) IO.File.GetLastWriteTimeUtc(P))
         Print()
         Return IO.Directory.GetFiles(Folder, Pattern).Where(Function(P) Not Old.ContainsKey(P) OrElse IO.File.GetLastWriteTimeUtc(P) <> Old(P)).OrderBy(Function(P) P).ToArray
     End Function
