@@ -172,7 +172,10 @@ Public Class HmrcSenderTests
             Dim F As mainMenu = Global.VATPro.My.MyProject.Forms.mainMenu
             F.Show()
             Dim Shown As New List(Of String)
+            ' Opening, the window asks the licence server for the expiry date this unlicensed
+            ' machine's licence store lacks; the stand-in refuses and the user is told.
             Dim Msgs As List(Of String) = Run(Sub() F.AdvancedSettingsToolStripMenuItem.PerformClick(),
+                Press("MessageBoxForm", "OK"),
                 Answer("frmAdvSett", Sub(D)
                                          Dim A As frmAdvSett = D
                                          Click(A, "Create Test Credentials")
@@ -187,7 +190,7 @@ Public Class HmrcSenderTests
                                          Shown.Add(D.Text & "|" & All(Of TextBox)(D).Single().Text)
                                          Click(D, "Ok")
                                      End Sub))
-            Assert.Empty(Msgs)
+            Assert.Equal({LicenceGateTests.ExpiryRefused}, Msgs)
             Dim VRN As String = Text.RegularExpressions.Regex.Match(Shown(0), "VAT Registration Number: (\d{9})$").Groups(1).Value
             Dim ARN As String = Text.RegularExpressions.Regex.Match(Shown(1), "ARN: ([A-Z]ARN\d{7})\r?\n").Groups(1).Value
             Assert.Matches("^   New Test User Created\|Sender ID: \d{12}\r?\nSender Password: [a-z]{12}\r?\nVAT Registration Number: \d{9}$", Shown(0))

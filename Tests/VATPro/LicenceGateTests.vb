@@ -12,6 +12,8 @@ Public Class LicenceGateTests
     Implements IDisposable
 
     Private Const MadeUpKey As String = "ABCDE-12345-95300-67890-KLMNO"
+    ' The message that tells the user the licence server refused the expiry date.
+    Friend Const ExpiryRefused As String = "   License Validation: The license could not be validated." & vbCrLf & "License request refused by the license server (EXPDATE)"
     Private ReadOnly Store As New IxneTo.FileLicense With {.AppRef = "VATPRO1", .SerialRegPath = Licensing.APP_REF}
     Private ReadOnly SavedKeys As New List(Of Tuple(Of String, String, Object))
     Private ReadOnly SettingsFile As String = Store.URL_SettingsFile("VATPRO1")
@@ -135,7 +137,6 @@ Public Class LicenceGateTests
     Public Sub AdvancedSettings_ExpiryRefreshAndLicenceRequest_AreRefusedAndTheUserIsTold()
         Dim Expires As Date = Now.Date.AddDays(20)
         Store.License("CurrExpDate") = Format(Expires, "yyyy-MM-dd")
-        Dim Refused As String = "   License Validation: The license could not be validated." & vbCrLf & "License request refused by the license server (EXPDATE)"
         Using App As New VATProApp
             Dim M As mainMenu = Global.VATPro.My.MyProject.Forms.mainMenu
             M.Show()
@@ -150,7 +151,7 @@ Public Class LicenceGateTests
                                      End Sub),
                 Press("MessageBoxForm", "OK"), Press("MessageBoxForm", "Yes"), Press("MessageBoxForm", "OK"))
             Dim NextYear As String = Format(Expires.AddYears(1), "d")
-            Assert.Equal({Refused, Refused, "Request License: Are you sure that you wish to request a license for the year ending " & NextYear,
+            Assert.Equal({ExpiryRefused, ExpiryRefused, "Request License: Are you sure that you wish to request a license for the year ending " & NextYear,
                           "Error Occurred: License request refused by the license server (REQLIC)"}, Msgs)
             Assert.Equal("20", Days)
             Assert.Equal("Request license for year ending " & NextYear, Offer)

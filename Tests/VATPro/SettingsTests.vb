@@ -55,12 +55,10 @@ Public Class SettingsTests
         Using App As New VATProApp
             Dim F As New frmSetup
             F.Show()
-            ' Opening, the window asks the licence server for the licence's expiry date; on this
-            ' unlicensed machine that may be refused with a message, which is answered.
-            Dim Refused As New Timer With {.Interval = 50}
-            AddHandler Refused.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType().Name = "MessageBoxForm" AndAlso X.Text.Contains("License Validation")).ToList().ForEach(Sub(B) B.Close())
-            Refused.Start()
+            ' Opening, the window asks the licence server for the expiry date this unlicensed
+            ' machine's licence store lacks; the stand-in refuses and the user is told.
             Dim Msgs As List(Of String) = Run(Sub() F.AdvancedSettingBtn.PerformClick(),
+                Press("MessageBoxForm", "OK"),
                 Answer("frmAdvSett", Sub(D)
                                          Dim A As frmAdvSett = D
                                          A.chkAdminPassword.Checked = True : A.AdminPwd.Text = "ad"
@@ -71,8 +69,8 @@ Public Class SettingsTests
                                          A.CloseBtn.PerformClick()
                                      End Sub),
                 Press("MessageBoxForm", "OK"))
-            Refused.Stop()
-            Assert.Equal({"   Invalid Password: Please enter an [Administrator Password] with a minimum length of 3 characters."}, Msgs)
+            Assert.Equal({LicenceGateTests.ExpiryRefused,
+                          "   Invalid Password: Please enter an [Administrator Password] with a minimum length of 3 characters."}, Msgs)
             Dim AS1 As AdvSettings = Global.VATPro.My.MyProject.Application.AdvSetting
             Assert.Equal({"adm1", "sub1", "1"}, {AS1.AdminPassword, AS1.SubmissionPassword, Properties.SERVSTAT})
             F.Close()
