@@ -18,8 +18,22 @@ Public Class XThreads
     Private Shared Function XInitThreads() As Integer
     End Function
 
+    <DllImport("libX11.so.6")>
+    Private Shared Function XOpenDisplay(Name As IntPtr) As IntPtr
+    End Function
+
+    ' A connection to the test display held while the tests run: Xvfb resets when its last client
+    ' leaves and then refuses the next connection for a moment, and the program's windows, drawing
+    ' and progress threads open and close theirs.
+    Private Shared Display As IntPtr
+
     Public Sub New(Sink As IMessageSink)
         MyBase.New(Sink)
         XInitThreads()
+        For Tries As Integer = 1 To 100
+            Display = XOpenDisplay(IntPtr.Zero)
+            If Display <> IntPtr.Zero Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
     End Sub
 End Class

@@ -251,7 +251,7 @@ Public Class HmrcTests
         Assert.True(C.SubmitAgentAuth())
         Assert.True(C.AccetoInvitation(Con.API_GetInvitationData(C.AgntID(0)).InvitationID, True))
         Assert.True(C.CheckRelationShip())
-        Assert.True(C.CheckRelationShip(SndrID, Reg.VRN, Reg.VatRegDate))
+        Assert.True(C.CheckRelationShip(SndrID, Reg.VRN, Reg.VatRegDate), String.Join(";", C.Failed.Select(Function(F) F.SubItems(2).Text)))
     End Sub
 
 End Class
