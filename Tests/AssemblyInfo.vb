@@ -24,7 +24,7 @@ Public Class XThreads
 
     ' A connection to the test display held while the tests run: Xvfb resets when its last client
     ' leaves and then refuses the next connection for a moment, and the program's windows, drawing
-    ' and progress threads open and close theirs.
+    ' and progress threads open and close theirs. The first window waits for it (at most ten seconds).
     Private Shared Display As IntPtr
 
     Public Sub New(Sink As IMessageSink)
