@@ -341,9 +341,9 @@ namespace AlnoDor
         /// </summary>
         protected void CreateNewLocation (string Loc)
         {
-            // In a .NET regex "\\$" is a literal backslash at the end, so one trailing separator
+            // In a .NET regex @"\\$" is a literal backslash at the end, so one trailing separator
             // is removed before the existence check.
-            string l2 = Regex.Replace (Loc, "\\$", "");
+            string l2 = Regex.Replace (Loc, @"\\$", "");
             if (!My.MyProject.Computer.FileSystem.DirectoryExists(l2))
             {
                 My.MyProject.Computer.FileSystem.CreateDirectory(l2);

@@ -48,6 +48,13 @@ Public Class BackupTests
         Assert.True(B.BackUpProcess())
         Assert.True(File.Exists(L & " 01/VAT Pro.mdb"))
         Assert.False(File.Exists(L & " 01/Mappings.xml"))
+
+        ' A backup folder whose name holds a dollar sign, as an administrative share's does, is
+        ' used as it is: its Documents folder is made there and nowhere else.
+        File.WriteAllText(D & "/Settings/xml/UserSettings.xml", "<VATPRO><Locations><Backup>" & D & "\Admin$\</Backup></Locations><Folders><DOCS>" & D & "\UserDocs</DOCS></Folders></VATPRO>")
+        Assert.True(NewBackUp(D).BackUpProcess())
+        Assert.True(File.Exists(D & "/Admin$/" & Name & "/Documents/Returns/VR1.xml"))
+        Assert.False(Directory.Exists(D & "/Admin"))
     End Sub
 
     <Fact>
