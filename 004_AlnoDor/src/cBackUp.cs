@@ -37,18 +37,17 @@ namespace AlnoDor
             get
             {
                 string result;
-                string l1 = this.BackUpLoc;
-                string l2 = this.m_AppName;
-                l2 = this.AppStr(l2, Strings.Format(DateAndTime.Now, "yyyy-MM-dd"), " ");
-                result = l1 + "\\" + l2;
+                string BLoc = this.BackUpLoc;
+                string FolderName = this.AppStr(this.m_AppName, Strings.Format(DateAndTime.Now, "yyyy-MM-dd"), " ");
+                result = BLoc + "\\" + FolderName;
                 if (My.MyProject.Computer.FileSystem.DirectoryExists(result))
                 {
                     int jj = 0;
                     // Only folders matching "<name> *" are scanned, so the plain first folder of
                     // the day never counts; with "X 2024-01-05" and "X 2024-01-05 03" present the
                     // next is "X 2024-01-05 04".
-                    foreach (string ff in My.MyProject.Computer.FileSystem.GetDirectories(l1, Microsoft.VisualBasic.FileIO.SearchOption.SearchTopLevelOnly, new string[]{
-                l2 + " *"
+                    foreach (string ff in My.MyProject.Computer.FileSystem.GetDirectories(BLoc, Microsoft.VisualBasic.FileIO.SearchOption.SearchTopLevelOnly, new string[]{
+                FolderName + " *"
             }))
                     {
                         // Val reads the leading number after the space and gives 0 for text, so a

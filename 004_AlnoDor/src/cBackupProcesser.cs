@@ -178,18 +178,18 @@ namespace AlnoDor
                 {
                     messageRaisedEvent("Initialising Backup");
                 }
-                var l1 = this.BackUpLoc;
+                var BLoc = this.BackUpLoc;
                 // Both lists are read before anything is created, so the progress count does not
                 // include the new backup folder even when it sits inside the documents tree.
-                var l2 = My.MyProject.Computer.FileSystem.GetDirectories(this.m_UserDocsLocation, Microsoft.VisualBasic.FileIO.SearchOption.SearchAllSubDirectories, new String[] { "*" });
-                var l3 = My.MyProject.Computer.FileSystem.GetFiles(this.m_UserDocsLocation, Microsoft.VisualBasic.FileIO.SearchOption.SearchAllSubDirectories, new String[] { "*" });
+                var Fldrs = My.MyProject.Computer.FileSystem.GetDirectories(this.m_UserDocsLocation, Microsoft.VisualBasic.FileIO.SearchOption.SearchAllSubDirectories, new String[] { "*" });
+                var Files = My.MyProject.Computer.FileSystem.GetFiles(this.m_UserDocsLocation, Microsoft.VisualBasic.FileIO.SearchOption.SearchAllSubDirectories, new String[] { "*" });
                 InitPBEventHandler initPBEvent = this.InitPBEvent;
                 if (initPBEvent != null)
                 {
                     // The six fixed steps are the six IncrementPB calls after this point; the
                     // folder and file loops add one for each entry, so the bar ends exactly at
                     // Max.
-                    initPBEvent(0, checked(l2.Count + l3.Count + 6), 0);
+                    initPBEvent(0, checked(Fldrs.Count + Files.Count + 6), 0);
                 }
                 MessageRaisedEventHandler messageRaisedEvent2 = this.MessageRaisedEvent;
                 if (messageRaisedEvent2 != null)
@@ -198,12 +198,12 @@ namespace AlnoDor
                 }
                 // Dir returns an empty string when the folder does not exist, so the backup root
                 // is created on the first run.
-                if (Operators.CompareString(FileSystem.Dir(l1, FileAttribute.Directory), "", false) == 0)
+                if (Operators.CompareString(FileSystem.Dir(BLoc, FileAttribute.Directory), "", false) == 0)
                 {
-                    My.MyProject.Computer.FileSystem.CreateDirectory(l1);
+                    My.MyProject.Computer.FileSystem.CreateDirectory(BLoc);
                     Thread.Sleep(10);
                 }
-                l1 = this.CreateNewBackupLocation(l1);
+                BLoc = this.CreateNewBackupLocation(BLoc);
                 Thread.Sleep(10);
 
                 IncrementPBEventHandler incrementPBEvent = this.IncrementPBEvent;
@@ -211,9 +211,9 @@ namespace AlnoDor
                 {
                     incrementPBEvent();
                 }
-                var l4 = l1 + "\\Documents";
+                var DocsLoc = BLoc + "\\Documents";
 
-                CreateNewLocation (l4);
+                CreateNewLocation (DocsLoc);
                 Thread.Sleep(10);
                 incrementPBEvent = this.IncrementPBEvent;
                 if (incrementPBEvent != null)
@@ -227,7 +227,7 @@ namespace AlnoDor
                 }
                 // A missing file is skipped without a message, so a backup can succeed without one
                 // of these three files.
-                BackUpPayrollsFile (this.m_PayrollsFile, l1);
+                BackUpPayrollsFile (this.m_PayrollsFile, BLoc);
                 Thread.Sleep(10);
                 incrementPBEvent = this.IncrementPBEvent;
                 if (incrementPBEvent != null)
@@ -240,7 +240,7 @@ namespace AlnoDor
                     messageRaisedEvent2("Backing Up [" + this.m_UserSettings + "]");
                 }
                 // Files of the same name overwrite each other in the backup root.
-                BackUpPayrollsFile(m_UserSettings, l1);
+                BackUpPayrollsFile(m_UserSettings, BLoc);
                 Thread.Sleep(10);
                 incrementPBEvent = this.IncrementPBEvent;
                 if (incrementPBEvent != null)
@@ -252,7 +252,7 @@ namespace AlnoDor
                 {
                     messageRaisedEvent2("Backing Up [" + this.m_MappingFile + "]");
                 }
-                BackUpPayrollsFile(this.m_MappingFile, l1);
+                BackUpPayrollsFile(this.m_MappingFile, BLoc);
                 Thread.Sleep(10);
                 incrementPBEvent = this.IncrementPBEvent;
                 if (incrementPBEvent != null)
@@ -261,13 +261,13 @@ namespace AlnoDor
                 }
                 // Folders are created before files, so every destination folder of CopyFiles
                 // already exists.
-                CreateFolderStruture(l2, this.m_UserDocsLocation, l4);
+                CreateFolderStruture(Fldrs, this.m_UserDocsLocation, DocsLoc);
                 incrementPBEvent = this.IncrementPBEvent;
                 if (incrementPBEvent != null)
                 {
                     incrementPBEvent();
                 }
-                CopyFiles(l3, this.m_UserDocsLocation, l4);
+                CopyFiles(Files, this.m_UserDocsLocation, DocsLoc);
                 incrementPBEvent = this.IncrementPBEvent;
                 if (incrementPBEvent != null)
                 {
@@ -276,14 +276,13 @@ namespace AlnoDor
                 FinishedEventHandler finishedEvent = FinishedEvent;
                 if (finishedEvent != null)
                 {
-                    finishedEvent(true, l1);
+                    finishedEvent(true, BLoc);
                 }
             }
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception ex2 = ex;
-                Interaction.MsgBox(ex2.Message, MsgBoxStyle.Exclamation, "   Creating Backup");
+                Interaction.MsgBox(ex.Message, MsgBoxStyle.Exclamation, "   Creating Backup");
                 FinishedEventHandler finishedEvent2 = FinishedEvent;
                 if (finishedEvent2 != null)
                 {
@@ -312,13 +311,12 @@ namespace AlnoDor
         /// </summary>
         protected string CreateNewBackupLocation(string BLoc)
         {
-            string l2 = this.m_AppName;
-            l2 = this.AppStr(l2, Strings.Format(DateAndTime.Now, "yyyy-MM-dd"), " ");
-            string NewLoc = BLoc + "\\" + l2;
+            string FolderName = this.AppStr(this.m_AppName, Strings.Format(DateAndTime.Now, "yyyy-MM-dd"), " ");
+            string NewLoc = BLoc + "\\" + FolderName;
             if (My.MyProject.Computer.FileSystem.DirectoryExists(NewLoc))
             {
                 int jj = 0;
-                foreach (string ff in My.MyProject.Computer.FileSystem.GetDirectories(BLoc, Microsoft.VisualBasic.FileIO.SearchOption.SearchTopLevelOnly, new string[] { l2 + " *" }))
+                foreach (string ff in My.MyProject.Computer.FileSystem.GetDirectories(BLoc, Microsoft.VisualBasic.FileIO.SearchOption.SearchTopLevelOnly, new string[] { FolderName + " *" }))
                 {
                     int j = checked((int)Math.Round(Conversion.Val(Strings.Mid(ff, Strings.Len(NewLoc) + 2))));
                     if (j > jj)
@@ -343,15 +341,15 @@ namespace AlnoDor
         {
             // In a .NET regex @"\\$" is a literal backslash at the end, so one trailing separator
             // is removed before the existence check.
-            string l2 = Regex.Replace (Loc, @"\\$", "");
-            if (!My.MyProject.Computer.FileSystem.DirectoryExists(l2))
+            string Folder = Regex.Replace (Loc, @"\\$", "");
+            if (!My.MyProject.Computer.FileSystem.DirectoryExists(Folder))
             {
-                My.MyProject.Computer.FileSystem.CreateDirectory(l2);
+                My.MyProject.Computer.FileSystem.CreateDirectory(Folder);
             }
             MessageRaisedEventHandler messageRaisedEvent = this.MessageRaisedEvent;
             if (messageRaisedEvent != null)
             {
-                messageRaisedEvent("Creating Backup Folder ["+l2+"]");
+                messageRaisedEvent("Creating Backup Folder ["+Folder+"]");
             }
         }
 
@@ -364,15 +362,15 @@ namespace AlnoDor
         {
             // Both roots lose one trailing backslash so the prefix swap below matches paths
             // returned by GetDirectories, which have none there.
-            string l2 = Strings.Mid(UD, 1, Conversions.ToInteger(Operators.SubtractObject(Strings.Len(UD), Interaction.IIf(Operators.CompareString((string)Strings.Right(UD, 1), "\\", false) == 0, 1, 0))));
-            string l3 = Strings.Mid(BLoc, 1, Conversions.ToInteger(Operators.SubtractObject(Strings.Len(BLoc), Interaction.IIf(Operators.CompareString((string)Strings.Right(BLoc, 1), "\\", false) == 0, 1, 0))));
+            string UDRoot = Strings.Mid(UD, 1, Conversions.ToInteger(Operators.SubtractObject(Strings.Len(UD), Interaction.IIf(Operators.CompareString(Strings.Right(UD, 1), "\\", false) == 0, 1, 0))));
+            string BLocRoot = Strings.Mid(BLoc, 1, Conversions.ToInteger(Operators.SubtractObject(Strings.Len(BLoc), Interaction.IIf(Operators.CompareString(Strings.Right(BLoc, 1), "\\", false) == 0, 1, 0))));
             var enumerator = Fldrs.GetEnumerator();
             while (enumerator.MoveNext())
             {
                 // Replace swaps every occurrence, not only the leading one, so a folder name that
                 // repeats the root text is also rewritten. Matching is case-sensitive and needs
                 // the exact root spelling.
-                string ff = Strings.Replace(enumerator.Current, l2, l3, 1, -1, CompareMethod.Binary);
+                string ff = Strings.Replace(enumerator.Current, UDRoot, BLocRoot, 1, -1, CompareMethod.Binary);
                 MessageRaisedEventHandler messageRaisedEvent = this.MessageRaisedEvent;
                 if (messageRaisedEvent != null)
                 {
@@ -396,13 +394,13 @@ namespace AlnoDor
         /// </summary>
         protected void CopyFiles(ReadOnlyCollection<string> Files, string UD, string BLoc)
         {
-            string l2 = Strings.Mid(UD, 1, Conversions.ToInteger(Operators.SubtractObject(Strings.Len(UD), Interaction.IIf(Operators.CompareString((string)Strings.Right(UD, 1), "\\", false) == 0, 1, 0))));
-            string l3 = Strings.Mid(BLoc, 1, Conversions.ToInteger(Operators.SubtractObject(Strings.Len(BLoc), Interaction.IIf(Operators.CompareString((string)Strings.Right(BLoc, 1), "\\", false) == 0, 1, 0))));
+            string UDRoot = Strings.Mid(UD, 1, Conversions.ToInteger(Operators.SubtractObject(Strings.Len(UD), Interaction.IIf(Operators.CompareString(Strings.Right(UD, 1), "\\", false) == 0, 1, 0))));
+            string BLocRoot = Strings.Mid(BLoc, 1, Conversions.ToInteger(Operators.SubtractObject(Strings.Len(BLoc), Interaction.IIf(Operators.CompareString(Strings.Right(BLoc, 1), "\\", false) == 0, 1, 0))));
             var enumerator = Files.GetEnumerator();
             while (enumerator.MoveNext())
             {
                 string sourceFileName = enumerator.Current;
-                string ff = Strings.Replace(sourceFileName, l2, l3, 1, -1, CompareMethod.Binary);
+                string ff = Strings.Replace(sourceFileName, UDRoot, BLocRoot, 1, -1, CompareMethod.Binary);
                 MessageRaisedEventHandler messageRaisedEvent = this.MessageRaisedEvent;
                 if (messageRaisedEvent != null)
                 {
@@ -422,7 +420,7 @@ namespace AlnoDor
             get
             {
                 string result = m_BackupLocation;
-                if (Operators.CompareString((string)Strings.Right(result, 1), "\\", false) == 0)
+                if (Operators.CompareString(Strings.Right(result, 1), "\\", false) == 0)
                 {
                     result = Strings.Mid(result, 1, checked(Strings.Len(result) - 1));
                 }
