@@ -11,7 +11,7 @@ Public Class ConverterTests
 
     Private Shared ReadOnly Enc As New Encryptor("ENCRYPTION_KEY_PLACEHOLDER")
 
-    ' The version-1 data file (schema.md 6A), one statement at a time as Jet takes them.
+    ' The version-1 data file, one statement at a time as Jet takes them.
     Private Shared ReadOnly V1 As String() = {
         "CREATE TABLE [Version] ([Number] LONG);",
         "CREATE TABLE DataInitialised ([IsInit] BIT);",
