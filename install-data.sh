@@ -1,11 +1,11 @@
 #!/bin/sh
-# Lays out the data folder as the Windows installer would: 010_VATPro/data under
+# Lays out the data folder as the Windows installer would: VATPro/data under
 # /usr/share/Valvatec Software/VAT Pro (Mono's CommonApplicationData), the blank database made
 # from its SQL, an empty documents folder, and the other spellings the code uses for the same
 # files and folders as symlinks. Files already there (the user's settings, mappings, add-ins) are
 # kept; the program's settings.xml and the blank database are laid anew.
 set -e
-cd "$(dirname "$0")/010_VATPro/data"
+cd "$(dirname "$0")/VATPro/data"
 D="/usr/share/Valvatec Software/VAT Pro"
 mkdir -p "$D/UserDocs"
 cp -Rn . "$D/"
