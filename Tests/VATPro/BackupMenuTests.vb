@@ -33,7 +33,7 @@ Public Class BackupMenuTests
         Return Titles
     End Function
 
-    ' Job 41: Tools > Backup, asked and confirmed, twice.
+    ' Tools > Backup, asked and confirmed, twice.
     <Fact>
     Public Sub Backup_MakesANewFolderWithTheDataFileSettingsAndMappingsThenTheNext()
         Using App As New VATProApp
@@ -52,7 +52,7 @@ Public Class BackupMenuTests
         End Using
     End Sub
 
-    ' Job 42: Tools > Restore from backup puts the data of the backup back and reopens it.
+    ' Tools > Restore from backup puts the data of the backup back and reopens it.
     <Fact>
     Public Sub Restore_PutsTheBackedUpDataBackAndReopensIt()
         Using App As New VATProApp
@@ -67,7 +67,7 @@ Public Class BackupMenuTests
         End Using
     End Sub
 
-    ' Job 6: the /b start asks and backs up, or changes nothing when cancelled; either way the
+    ' The /b start asks and backs up, or changes nothing when cancelled; either way the
     ' start ends there, without the main menu.
     <Fact>
     Public Sub BackupOnlyStart_AsksBacksUpAndEnds()

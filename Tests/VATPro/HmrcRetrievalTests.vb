@@ -49,7 +49,7 @@ Public Class HmrcRetrievalTests
         Return Format(Dt, "dd/MM/yyyy")
     End Function
 
-    ' Job 16: open obligations of both registrations (no dates), then the fulfilled ones in a
+    ' Open obligations of both registrations (no dates), then the fulfilled ones in a
     ' date range, after a range longer than a year is refused by the prompt; each list exported.
     <Fact>
     Public Sub Obligations_OpenAndFulfilled_LongRangeRefused_Exported()
@@ -104,7 +104,7 @@ Public Class HmrcRetrievalTests
         End Using
     End Sub
 
-    ' Jobs 17-19: the returns submitted in a date range, one viewed (its nine boxes) and printed,
+    ' The returns submitted in a date range, one viewed (its nine boxes) and printed,
     ' the list exported; then the liabilities and the payments in that range, each exported.
     <Fact>
     Public Sub ReturnsLiabilitiesPayments_IntoTheirReports_ViewedPrintedExported()
@@ -175,7 +175,7 @@ Public Class HmrcRetrievalTests
         Return Application.OpenForms.OfType(Of T).Single(Function(F) F.Visible)
     End Function
 
-    ' Job 20: the penalties of both registrations (HMRC Data Retrieval → VAT Penalties), a late
+    ' The penalties of both registrations (HMRC Data Retrieval → VAT Penalties), a late
     ' submission's and a late payment's details, and the financial details of the penalty charged.
     <Fact>
     Public Sub Penalties_LateSubmissionAndPaymentDetails_FinancialDetails()
@@ -219,7 +219,7 @@ Public Class HmrcRetrievalTests
         End Using
     End Sub
 
-    ' Job 21: a VAT number checked as requester (the result shown and printed), an unknown one
+    ' A VAT number checked as requester (the result shown and printed), an unknown one
     ' refused, then a batch of both into the report, exported and printed.
     <Fact>
     Public Sub VATNumberCheck_KnownUnknownAndBatch()

@@ -21,7 +21,7 @@ Public Class HmrcSenderTests
                                End Sub)
     End Function
 
-    ' Job 31: a new sender is saved and granted access through the sign-in window (Sender Details
+    ' A new sender is saved and granted access through the sign-in window (Sender Details
     ' → Grant Authorisation), then re-authorised, each time with fresh tokens.
     <Fact>
     Public Sub Sender_GrantedAndReauthorised()
@@ -62,7 +62,7 @@ Public Class HmrcSenderTests
         Loop
     End Sub
 
-    ' Job 33: an agent (Sender Details → Agent Authorisation) asks a client for authorisation,
+    ' An agent (Sender Details → Agent Authorisation) asks a client for authorisation,
     ' lists its invitations and cancels one; the relationship check fails; it asks again, the
     ' client accepts in the sandbox, and the check passes.
     <Fact>
@@ -143,7 +143,7 @@ Public Class HmrcSenderTests
             Assert.Equal({"Status", "Cancelled", "Accepted"}, SnPListTests.ExportedRows(Out).Select(Function(R) R.Split("|"c)(4)))
             Assert.EndsWith("|" & Con.API_GetInvitationData(New LandaVio.AgentIDS(SndrID, Reg.ID)).InvitationID, Seen(6))
 
-            ' Job 45: the agent-authorisation test window (Tools → Test Agent Authorisation) lists the
+            ' The agent-authorisation test window (Tools → Test Agent Authorisation) lists the
             ' agent's requests and checks the relationship.
             Dim Harness As New List(Of String)
             Run(Sub() F.ToolsToolStripMenuItem.DropDownItems.Cast(Of ToolStripItem).Single(Function(I) I.Text = "Test &Agent Authorisation").PerformClick(),
@@ -163,7 +163,7 @@ Public Class HmrcSenderTests
         End Using
     End Sub
 
-    ' Job 27: a sandbox test organisation and a test agent made from Advanced Settings; each new
+    ' A sandbox test organisation and a test agent made from Advanced Settings; each new
     ' user is shown and saved as a sender (the organisation with its registration).
     <Fact>
     Public Sub AdvancedSettings_TestOrganisationAndAgent()
@@ -205,7 +205,7 @@ Public Class HmrcSenderTests
         End Using
     End Sub
 
-    ' Job 44: the fraud-prevention headers tested (Tools → Test Headers, a hidden item, so its
+    ' The fraud-prevention headers tested (Tools → Test Headers, a hidden item, so its
     ' window is opened as the item would): this request's headers, the feedback on the last VAT API
     ' request, and an API never called refused.
     <Fact>

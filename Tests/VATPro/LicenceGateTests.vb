@@ -53,7 +53,7 @@ Public Class LicenceGateTests
         Return F.Controls.Find(Name, True)(0)
     End Function
 
-    ' Job 1: the start shows the licence dialog (a made-up key refused, the online request refused
+    ' The start shows the licence dialog (a made-up key refused, the online request refused
     ' by the server), then the About box, and is cancelled, so no main menu is made.
     <Fact>
     Public Sub Start_WithNoLicence_ShowsTheLicenceDialogThenTheAboutBoxAndEnds()
@@ -82,7 +82,7 @@ Public Class LicenceGateTests
         Assert.False(Licensing.ProgramLicensed)
     End Sub
 
-    ' Jobs 46 and 47: the version and support link; clicking the copyright deletes the local
+    ' The version and support link; clicking the copyright deletes the local
     ' licence, double-clicking the logo resets it and asks for a licence again. The edition is read
     ' from the same store.
     <Fact>
@@ -105,7 +105,7 @@ Public Class LicenceGateTests
         End Using
     End Sub
 
-    ' Job 43: Tools → Revoke License of numbers the licence server doesn't hold (the local licence
+    ' Tools → Revoke License of numbers the licence server doesn't hold (the local licence
     ' gone meanwhile): the revoke form shows the program's numbers and reports the server's refusal,
     ' and the program keeps running.
     <Fact>
@@ -131,7 +131,7 @@ Public Class LicenceGateTests
         End Using
     End Sub
 
-    ' Job 26: Advanced Settings refreshes an expiry date due within a month and offers the licence
+    ' Advanced Settings refreshes an expiry date due within a month and offers the licence
     ' for the next year; the server refuses both and the user is told each time.
     <Fact>
     Public Sub AdvancedSettings_ExpiryRefreshAndLicenceRequest_AreRefusedAndTheUserIsTold()

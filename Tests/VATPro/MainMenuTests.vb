@@ -2,7 +2,7 @@ Imports VATPro
 
 Public Class MainMenuTests
 
-    ' Job 1: the main menu opens behind the gate; what it offers follows the registration count.
+    ' The main menu opens behind the gate; what it offers follows the registration count.
     <Fact>
     Public Sub MainMenu_OpensWithTheRegistrationCount()
         Using App As New VATProApp
@@ -25,7 +25,7 @@ Public Class MainMenuTests
         End Using
     End Sub
 
-    ' Jobs 7 and 48: Select Registration makes the registration found by its number the working one
+    ' Select Registration makes the registration found by its number the working one
     ' and the main menu shows it; File, Exit closes the main menu, and the program's shutdown then
     ' releases the data file's lock.
     <Fact>
@@ -54,7 +54,7 @@ Public Class MainMenuTests
         End Using
     End Sub
 
-    ' Job 4: while another user on another computer holds the data file's lock, a start is refused
+    ' While another user on another computer holds the data file's lock, a start is refused
     ' with who holds it and since when.
     <Fact>
     Public Sub Lock_HeldByAnotherUser_RefusesTheStart()
@@ -68,7 +68,7 @@ Public Class MainMenuTests
         End Using
     End Sub
 
-    ' Job 5: the /s run shows the Settings dialog alone (its default instance, before any main menu);
+    ' The /s run shows the Settings dialog alone (its default instance, before any main menu);
     ' a data file chosen there is copied and opened, and the lock is released at the end.
     <Fact>
     Public Sub SettingsOnlyRun_ChangesTheDataFileWithoutTheMainMenu()

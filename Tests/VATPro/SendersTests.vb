@@ -5,7 +5,7 @@ Imports VATPro
 ''' </summary>
 Public Class SendersTests
 
-    ' Jobs 30 and 32: a sender needs a name; its type comes from the drop-down list; registrations
+    ' A sender needs a name; its type comes from the drop-down list; registrations
     ' are linked to it one by one or all at once, and a linked sender cannot be deleted.
     <Fact>
     Public Sub Senders_AddLinkRegistrationsAndRefuseDelete()

@@ -5,7 +5,7 @@ Imports VATPro
 ''' </summary>
 Public Class SettingsTests
 
-    ' Job 22: "Change" on the alternative location copies the data file to the new file chosen,
+    ' "Change" on the alternative location copies the data file to the new file chosen,
     ' which then becomes the data file the program has open.
     <Fact>
     Public Sub DataFileLocation_ChangedCopiesTheDataFileAndReopensIt()
@@ -22,7 +22,7 @@ Public Class SettingsTests
         End Using
     End Sub
 
-    ' Jobs 23 and 24: the documents and backup folders picked in the folder selector, and the proxy
+    ' The documents and backup folders picked in the folder selector, and the proxy
     ' set in Proxy Settings, are kept in the user settings.
     <Fact>
     Public Sub DocumentsBackupFoldersAndProxy_AreKept()
@@ -47,7 +47,7 @@ Public Class SettingsTests
         End Using
     End Sub
 
-    ' Job 25: Advanced Settings refuses a password shorter than 3 characters, then keeps the admin
+    ' Advanced Settings refuses a password shorter than 3 characters, then keeps the admin
     ' and submission passwords and the sandbox switch; the admin password is then asked for before
     ' VAT Registrations opens, and a wrong one is refused.
     <Fact>

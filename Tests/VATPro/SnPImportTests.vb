@@ -90,7 +90,7 @@ Public Class SnPImportTests
         Click(H, "Assign")
     End Sub
 
-    ' Job 9: purchases come in from an .xlsx file whose date column the user links by hand and
+    ' Purchases come in from an .xlsx file whose date column the user links by hand and
     ' saves as the default mapping; .xls and .csv files with the same headers then come in at once.
     <Fact>
     Public Sub ImportPurchases_FromXlsxXlsAndCsv_ThroughASavedColumnMapping()

@@ -38,7 +38,7 @@ Public Class SnPListTests
         Return D
     End Function
 
-    ' Job 8: the list shows every registration's invoices, then the one chosen with Change; a
+    ' The list shows every registration's invoices, then the one chosen with Change; a
     ' purchase is edited and a sale deleted through their forms; the list goes to a spreadsheet.
     <Fact>
     Public Sub PurchasesAndSales_ListsARegistrationsInvoices_EditsDeletesAndExports()
@@ -92,7 +92,7 @@ Public Class SnPListTests
         End Using
     End Sub
 
-    ' Job 15: the hidden Purchases screen, opened as its button would, lists by the filters, adds a
+    ' The hidden Purchases screen, opened as its button would, lists by the filters, adds a
     ' purchase and edits it through the invoice form, and exports what it lists; the Sales screen
     ' lists and exports in the same columns.
     <Fact>

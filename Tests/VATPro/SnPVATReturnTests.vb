@@ -32,7 +32,7 @@ Public Class SnPVATReturnTests
         Return Shown
     End Function
 
-    ' Job 10: the first quarter's sales and purchases, with an EC supply, an EC acquisition and an
+    ' The first quarter's sales and purchases, with an EC supply, an EC acquisition and an
     ' overseas service, make the quarter's return; April's sale waits for the next one.
     <Fact>
     Public Sub GenerateVATReturn_FromTheQuartersInvoices_FillsTheNineBoxes()

@@ -5,7 +5,7 @@ Imports VATPro
 ''' </summary>
 Public Class ToolsTests
 
-    ' Job 39: Quick Start opens its template as a new document; imported blank it asks for the
+    ' Quick Start opens its template as a new document; imported blank it asks for the
     ' information, filled in it saves the sender with its registration linked.
     <Fact>
     Public Sub QuickStart_LoadsASenderAndItsRegistrationFromTheTemplate()
@@ -31,7 +31,7 @@ Public Class ToolsTests
         End Using
     End Sub
 
-    ' Job 40: Remove Imported Data lists the imports and removes the chosen one with its rows.
+    ' Remove Imported Data lists the imports and removes the chosen one with its rows.
     <Fact>
     Public Sub RemoveImportedData_RemovesTheImportAndItsRows()
         Using App As New VATProApp

@@ -5,7 +5,7 @@ Imports VATPro
 ''' </summary>
 Public Class VATRegsTests
 
-    ' Job 28: a registration needs a company name and a VAT number; saved ones are found by name,
+    ' A registration needs a company name and a VAT number; saved ones are found by name,
     ' edited and deleted.
     <Fact>
     Public Sub VATRegistrations_AddRefuseSearchEditDelete()
@@ -38,7 +38,7 @@ Public Class VATRegsTests
         End Using
     End Sub
 
-    ' Job 29: Import Registrations opens the template as a new document; filled in, it imports:
+    ' Import Registrations opens the template as a new document; filled in, it imports:
     ' known numbers are updated, new ones inserted, and an unknown sender is created.
     <Fact>
     Public Sub ImportRegistrations_FromTheTemplateFilledIn()
