@@ -51,7 +51,8 @@ Public Class BackupTests
 
         ' A backup folder whose name holds a dollar sign, as an administrative share's does, is
         ' used as it is: its Documents folder is made there and nowhere else.
-        File.WriteAllText(D & "/Settings/xml/UserSettings.xml", "<VATPRO><Locations><Backup>" & D & "\Admin$\</Backup></Locations><Folders><DOCS>" & D & "\UserDocs</DOCS></Folders></VATPRO>")
+        Dim US As String = D & "/Settings/xml/UserSettings.xml"
+        File.WriteAllText(US, File.ReadAllText(US).Replace("\Backups\", "\Admin$\"))
         Assert.True(NewBackUp(D).BackUpProcess())
         Assert.True(File.Exists(D & "/Admin$/" & Name & "/Documents/Returns/VR1.xml"))
         Assert.False(Directory.Exists(D & "/Admin"))
