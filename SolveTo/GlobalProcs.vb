@@ -332,8 +332,9 @@ Public Module GlobalProcs
         Dim Strs() As String
         If S IsNot Nothing Then
             Strs = Array.FindAll(S, New Predicate(Of String)(AddressOf FindNonBlank))
+            Return Strs.Length = 0
         End If
-        Return False
+        Return True
     End Function
 
     ''' <summary>
