@@ -39,6 +39,6 @@ Module Errhandling
 
     Public Sub DispErr(ByVal ex As Exception)
 
-        MsgBox("Note the error and request help" & vbCrLf & "Source : " & ex.Source & vbCrLf & "Description : " & Err.Description, MsgBoxStyle.Exclamation, "  Error Occured")
+        MsgBox("Note the error and request help" & vbCrLf & "Source : " & ex.Source & vbCrLf & "Description : " & ex.Message, MsgBoxStyle.Exclamation, "  Error Occured")
     End Sub
 End Module
