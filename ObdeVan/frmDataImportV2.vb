@@ -78,6 +78,7 @@ Public Class frmDataImportV2
         sr.InitForm(Con, False, False)
         sr.ShowDialog()
         If sr.IsOK Then SelectedVRID = sr.vrID
+        sr.Dispose()
 
     End Sub
 
@@ -92,6 +93,7 @@ Public Class frmDataImportV2
     End Sub
 
     Private Sub OKBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKBtn.Click
+        If IsProcessing Then Exit Sub
         Try
 
             Dim vrID As Long = SelectedVRID
