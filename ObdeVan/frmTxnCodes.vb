@@ -63,8 +63,8 @@ Public Class frmTxnCodes
             CurrTxnCode.tcAltRef = tcAltRef.Text
             If DataCon.SaveTxnCode(CurrTxnCode) Then
                 ' SubItems(4) is the Alternative Code column. The row is only updated after the
-                ' save succeeds.
-                lvTxnCodes.SelectedItems(0).SubItems(4).Text = CurrTxnCode.tcAltRef
+                ' save succeeds. It is found by its key, as the selection may have been cleared.
+                lvTxnCodes.Items(CStr(CurrTxnCode.tcID)).SubItems(4).Text = CurrTxnCode.tcAltRef
             End If
         End If
     End Sub
@@ -72,7 +72,7 @@ Public Class frmTxnCodes
         If (CurrTxnCodePur IsNot Nothing) Then
             CurrTxnCodePur.tcAltRef = tcAltRefPur.Text
             If DataCon.SaveTxnCode(CurrTxnCodePur) Then
-                lvTxnCodesPur.SelectedItems(0).SubItems(4).Text = CurrTxnCodePur.tcAltRef
+                lvTxnCodesPur.Items(CStr(CurrTxnCodePur.tcID)).SubItems(4).Text = CurrTxnCodePur.tcAltRef
             End If
         End If
 
