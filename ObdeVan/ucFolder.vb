@@ -36,6 +36,7 @@ Friend Class ucFolder
             ' Cancelling the dialog leaves the current path unchanged.
             If ofdDlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 txtFolder.Text = ofdDlg.FileName
+                RaiseEvent FolderChanged(Me, System.EventArgs.Empty)
             End If
         Catch ex As Exception
             ' Errors from the dialog are shown as a message rather than passed to the caller.
