@@ -443,6 +443,7 @@ Public Class Converter
         Dim DR As OleDbDataReader = GetRecordset(Con, "SELECT DataInitialised.IsInit FROM DataInitialised WHERE (((DataInitialised.IsInit)=True)) OR (((DataInitialised.IsInit)=1));")
 
         If DR.Read Then RV = GetBoolean(DR, "IsInit")
+        DR.Close()
         IsInit = RV
     End Function
     ''' <summary>
@@ -630,6 +631,7 @@ Public Class Converter
             If Vers = 17 Then
                 Vers17to18(DC)
                 Vers += 1
+                SetVersion(DC, Vers)
             End If
             If Vers = 18 Then
                 Vers18to19(DC)
@@ -644,8 +646,8 @@ Public Class Converter
                 Vers += 1
             End If
 
-            ' This is written only after every step has returned. If a step throws, the stored
-            ' version stays unchanged and the next run starts from it again.
+            ' This is written after every step has returned. Version 18 is also written as soon as
+            ' Vers17to18 returns. If a step throws, the next run starts from the last stored version.
             SetVersion(DC, Vers)
             DC.Close()
 
@@ -760,7 +762,7 @@ Public Class Converter
     ''' Rewrites every amount in VATReturns, Purchases and Sales as the encrypted pence string from
     ''' GetDBTextEnc. This must run only once per database, because a second pass would read "1250"
     ''' as pounds and store "125000". It is reached only through the version ladder, which records
-    ''' the new version after all steps succeed.
+    ''' version 18 as soon as this step returns.
     ''' </summary>
     Protected Sub Vers17to18(ByVal Con As OleDbConnection)
 
@@ -1192,7 +1194,8 @@ Public Class Converter
     End Function
     ''' <summary>
     ''' Turns a stored encrypted amount into a plain digit string in pence. It decrypts, forces two
-    ''' decimal places, then drops every non-digit. For example "12.5" becomes "12.50" then "1250",
+    ''' decimal places, then drops every character except digits and a minus sign. For example
+    ''' "12.5" becomes "12.50" then "1250", "-3.2" becomes "-320",
     ''' "7" becomes "7.00" then "700", and "1,234.56" becomes "123456". A null or empty column
     ''' returns "" without decrypting.
     ''' </summary>
@@ -1212,7 +1215,7 @@ Public Class Converter
             End If
             ' This runs after the padding, so the last two digits are always the pence. Removing
             ' the separator first would lose track of which digits were pence.
-            RV = Regex.Replace(RV, "[^0-9]", "")
+            RV = Regex.Replace(RV, "[^0-9-]", "")
         End If
         Return RV
     End Function

@@ -102,6 +102,8 @@ Public Class ConverterTests
         Next
         ' Version 1 kept the amounts in pounds.
         Query(Db, "INSERT INTO Sales (vatRegID, InvoiceNo, encnetAmt, encvatAmt, encgrossAmt) VALUES (1, 'S1', ?, ?, ?)", Enc.EncryptString("100"), Enc.EncryptString("20.5"), Enc.EncryptString("120.50"))
+        ' A credit note keeps its minus sign.
+        Query(Db, "INSERT INTO Sales (vatRegID, InvoiceNo, encnetAmt, encvatAmt, encgrossAmt) VALUES (1, 'S2', ?, ?, ?)", Enc.EncryptString("-100"), Enc.EncryptString("-20.5"), Enc.EncryptString("-120.50"))
         Query(Db, "INSERT INTO Purchases (vatRegID, InvoiceNo, encnetAmt, encgrossAmt, encRecVAT) VALUES (1, 'P1', ?, ?, ?)", Enc.EncryptString("50"), Enc.EncryptString("60"), Enc.EncryptString("10"))
         Query(Db, "INSERT INTO VATReturns (vatRegistrationID, encVATSales, encVATNet) VALUES (1, ?, ?)", Enc.EncryptString("20.5"), Enc.EncryptString("1,234.56"))
         Assert.True(Start(D))
@@ -114,6 +116,8 @@ Public Class ConverterTests
         Dim Con As DataConnection = Open(Db)
         Dim Sl As LandaVio.Sales = Con.GetSales(1)
         Assert.Equal({100D, 20.5D, 120.5D}, {Sl.netAmt, Sl.vatAmt, Sl.grossAmt})
+        Sl = Con.GetSales(2)
+        Assert.Equal({-100D, -20.5D, -120.5D}, {Sl.netAmt, Sl.vatAmt, Sl.grossAmt})
         Dim P As LandaVio.Purchases = Con.GetPurchases(1)
         Assert.Equal({50D, 60D, 10D, 0D}, {P.netAmt, P.grossAmt, P.RecVAT, P.NonRecVAT})
         Dim R As VATReturn = Con.GetVatRet(1)
