@@ -499,6 +499,7 @@ Partial Public Class DataConnection
                 If tmpID = VRID Then selI = nmVl
                 nmVl = nmVl + 1
             End While
+            rs.Close()
         Catch ex As Exception
             If rs IsNot Nothing Then rs.Close()
             ShowErr(ex)
