@@ -11,9 +11,8 @@ Partial Public Class DataConnection
 
     ''' <summary>
     ''' Builds print data for one return, chosen by VRN and period key. Only the first row read is
-    ''' used. Any error is swallowed after the reader is closed. The result is Nothing when no row
-    ''' matches, and partly filled when a field read fails, because rv is created before the fields
-    ''' are read.
+    ''' used. Errors close the reader and are rethrown to the caller. The result is Nothing when no
+    ''' row matches.
     ''' </summary>
     Public Function GetVATRetPRintDataForVRNAndKey(VRN As String, PKey As String) As VatRetData
         Dim rv As VatRetData = Nothing
@@ -67,6 +66,7 @@ Partial Public Class DataConnection
             If Not rd Is Nothing Then
                 rd.Close()
             End If
+            Throw
         End Try
         Return rv
     End Function
