@@ -205,7 +205,7 @@ Partial Public Class DataConnection
                                         ByRef totNRVat As Long, IncTxnCode As Boolean)
         Dim dr As OleDbDataReader = Nothing
         lv.Items.Clear()
-        TotNet = 0 : TotVat = 0 : TotGross = 0
+        TotNet = 0 : TotVat = 0 : TotGross = 0 : totNRVat = 0
 
         Try
             Dim IsForWarr = IsVatRetForCashAcc(m_con, vrID)
@@ -441,6 +441,7 @@ Partial Public Class DataConnection
                     subRs.SetOrigs()
                 Else : subRs.InitNew()
                 End If
+                dr.Close()
             Else : subRs.InitNew()
             End If
 
