@@ -121,6 +121,7 @@ Partial Class DataConnection
             Else
                 Rtn.InitNew(TestMode)
             End If
+            If rdr IsNot Nothing Then rdr.Close()
             Return Rtn
         Catch ex As Exception
             If rdr IsNot Nothing Then rdr.Close()
@@ -240,6 +241,7 @@ Partial Class DataConnection
             Else
                 Rtn.InitNew(TestMode)
             End If
+            If rdr IsNot Nothing Then rdr.Close()
             Return Rtn
         Catch ex As Exception
             If rdr IsNot Nothing Then rdr.Close()
@@ -340,6 +342,7 @@ Partial Class DataConnection
             Else
                 Rtn.InitNew(TestMode)
             End If
+            If rdr IsNot Nothing Then rdr.Close()
             Return Rtn
         Catch ex As Exception
             If rdr IsNot Nothing Then rdr.Close()
