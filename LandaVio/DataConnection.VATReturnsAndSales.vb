@@ -26,7 +26,7 @@ Partial Public Class DataConnection
                 End If
             End If
         Catch ex As Exception
-            ShowErr(ex)
+            Msg = ex.Message
         End Try
     End Sub
 
@@ -36,7 +36,7 @@ Partial Public Class DataConnection
             Cmd.Parameters.AddWithValue("[sndrID]", SndrID)
             Cmd.ExecuteNonQuery()
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -47,6 +47,7 @@ Partial Public Class DataConnection
             RunQuery(m_con, "UPDATE VatRegs SET sndrID=NULL", Nothing)
             RunQuery(m_con, "DELETE * FROM Senders", Nothing)
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -67,6 +68,7 @@ Partial Public Class DataConnection
                 Cmd.ExecuteNonQuery()
             End If
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
