@@ -253,7 +253,7 @@ Friend Class SQLBuilder
                 ' Values equal to the text "<NULL>" mark a database NULL, so that exact text can
                 ' never be stored as a value.
                 If _Values(I) = "<NULL>" Then
-                    Cmd.Parameters.AddWithValue("[" & _Names(I) & "]", DBNull.Value)
+                    If _Names(I) <> "" Then Cmd.Parameters.AddWithValue("[" & _Names(I) & "]", DBNull.Value)
                 Else
                     AddParam(Cmd, _Names(I), _Values(I))
                 End If
