@@ -391,7 +391,7 @@ Public Class Sales
             If m_grossAmt <> 0 Then nTouched += 1                   ' gross amount
             If m_vatRate <> "" Then nTouched += 1                   ' vat rate
             If m_salesNotes <> "" Then nTouched += 1                ' notes
-            If m_toECMbrState <> "" Then nTouched += 1              ' to ECMbr code
+            If m_toECMbrState <> "" AndAlso m_toECMbrState <> "False" Then nTouched += 1 ' to ECMbr code
             If m_PaytDate <> "" Then nTouched += 1                  ' payment date
             If m_ImportID <> "" Then nTouched += 1                  ' import ID
             If m_TxnCode <> "" Then nTouched += 1                   ' TxnCode
@@ -410,6 +410,7 @@ Public Class Sales
             Dim result As Boolean = False
             '
             If m_vatRegID <> o_vatRegID Then result = True          ' registration ID
+            If m_vatRetID <> o_vatRetID Then result = True          ' retailer ID
             If m_InvoiceNo <> o_InvoiceNo Then result = True        ' invoice no.
             If m_salesDesc <> o_salesDesc Then result = True        ' description
             If m_invDate <> o_invDate Then result = True            ' invoice date
