@@ -270,11 +270,13 @@ Partial Public Class cVATSub
         ' cannot be sent. Method must be set before GetRequestStream, which refuses a GET.
         If Data <> "" Then
             wRequest.Method = "POST"
-            Dim Sendingstream As System.IO.Stream = wRequest.GetRequestStream
-            Dim writer As New System.IO.StreamWriter(Sendingstream)
-            writer.Write(Data)
-            writer.Close()
-            Sendingstream.Close()
+            Using Sendingstream As System.IO.Stream = wRequest.GetRequestStream
+                Using writer As New System.IO.StreamWriter(Sendingstream)
+                    writer.Write(Data)
+                    writer.Close()
+                End Using
+                Sendingstream.Close()
+            End Using
         Else
             wRequest.Method = "GET"
         End If
