@@ -332,7 +332,7 @@ Partial Public Class cVATSub
         ' The default proxy is process-wide. The previous one is returned so the caller can
         ' restore it.
         Dim Old As IWebProxy = System.Net.WebRequest.DefaultWebProxy
-        System.Net.WebRequest.DefaultWebProxy = Proxy
+        System.Net.WebRequest.DefaultWebProxy = P
         Return Old
     End Function
 
@@ -698,16 +698,19 @@ Partial Public Class cVATSub
     End Function
 
     Protected Function DeviceManAndModel() As String
-        Dim Searcher = New ManagementObjectSearcher("SELECT * FROM Win32_ComputerSystem")
         Dim Man As String = ""
         Dim Mod1 As String = ""
+        Using Searcher = New ManagementObjectSearcher("SELECT * FROM Win32_ComputerSystem")
+            Using Results As ManagementObjectCollection = Searcher.Get()
 
-        ' If several rows come back, the last row's values are kept. If none come back, both
-        ' values stay empty.
-        For Each Q As ManagementBaseObject In Searcher.Get()
-            Man = PercentEncode(Q("manufacturer").ToString)
-            Mod1 = PercentEncode(Q("model").ToString)
-        Next
+                ' If several rows come back, the last row's values are kept. If none come back, both
+                ' values stay empty.
+                For Each Q As ManagementBaseObject In Results
+                    Man = PercentEncode(Q("manufacturer").ToString)
+                    Mod1 = PercentEncode(Q("model").ToString)
+                Next
+            End Using
+        End Using
 
         Man = "device-manufacturer=" & CheckVal(Man, "Manufacturer")
         Mod1 = "device-model=" & CheckVal(Mod1, "Model")
@@ -718,13 +721,13 @@ Partial Public Class cVATSub
 
     ''' <summary>
     ''' The values arriving here are already percent-encoded, so they hold only unreserved
-    ''' characters and %XX escapes. This pattern also rejects ".", "_" and "~", so a value
-    ''' containing any of those goes to getDefSetting. An empty value matches the pattern and is
+    ''' characters and %XX escapes. This pattern accepts those, including ".", "_" and "~", so
+    ''' such a value is returned as it is. An empty value matches the pattern and is
     ''' returned empty rather than replaced.
     ''' </summary>
     Private Function CheckVal(ByVal s As String, ByVal Typ As String) As String
         Dim RV As String = ""
-        If Regex.IsMatch(s, "^[0-9A-Za-z\-%]*$") Then
+        If Regex.IsMatch(s, "^[0-9A-Za-z\-%._~]*$") Then
             'Return string if it fits inot characher class 
             RV = s
         Else
@@ -842,7 +845,7 @@ Partial Public Class cVATSub
             BRK.Close()
         End If
 
-        If RV = "" OrElse Not Regex.IsMatch(RV, "^[0-9A-Za-z\-%]*$") Then
+        If RV = "" OrElse Not Regex.IsMatch(RV, "^[0-9A-Za-z\-%._~]*$") Then
             Dim FName As String = System.Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
             If Not FName.EndsWith("\") Then FName = FName & "\"
             FName = FName & "Valvatec Software\VAT Pro\settings\xml\settings.xml"
@@ -857,7 +860,7 @@ Partial Public Class cVATSub
             End If
         End If
 
-        If RV = "" OrElse Not Regex.IsMatch(RV, "^[0-9A-Za-z\-%]*$") Then
+        If RV = "" OrElse Not Regex.IsMatch(RV, "^[0-9A-Za-z\-%._~]*$") Then
             Select Case UCase(nm)
 
                 Case "MANUFACTURER"

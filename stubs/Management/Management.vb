@@ -28,6 +28,10 @@ Namespace System.Management
 
     Public Class ManagementObjectCollection
         Inherits List(Of ManagementBaseObject)
+        Implements IDisposable
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 
     Public Class ManagementException
