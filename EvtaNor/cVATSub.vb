@@ -91,6 +91,8 @@ Partial Public Class cVATSub
 
             For I = 0 To IC
                 '-Now Go through list of VRIDS to get VAT Returns to Submit
+                m_LastErrCode = ""
+                m_LastErrDesc = ""
                 Dim VRData As API_VATRetData = m_Con.API_GetVATRetData(m_VRIDS(I))
                 ' This is created before the Try so the Catch can put the error on it, and the
                 ' record is saved below whether the return succeeded or failed.
