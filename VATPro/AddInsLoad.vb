@@ -20,6 +20,7 @@ Module AddInsLoad
         ProcFuncPurc = AI.chkPFPurchases.Checked
         ProcFuncSale = AI.chkPFSales.Checked
         ProcFuncVATRet = AI.chkPFVATRets.Checked
+        AI.Dispose()
 
     End Sub
     Public Sub ShowColsMap()
