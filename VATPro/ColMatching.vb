@@ -110,8 +110,8 @@ Module ColMatching
             SV = V
         End Sub
         Public Function Match(ByVal V As String) As Boolean
-            ' Candidates lose spaces and underscores but keep dots, and case is ignored.
-            Match = (StrComp(SV, Replace(Replace(V, " ", ""), "_", ""), CompareMethod.Text) = 0)
+            ' Candidates lose spaces, underscores and dots, and case is ignored.
+            Match = (StrComp(SV, Replace(Replace(Replace(V, " ", ""), "_", ""), ".", ""), CompareMethod.Text) = 0)
         End Function
     End Class
 
