@@ -405,7 +405,7 @@ Module Export
 
                 For cnt = 0 To lstvw.Items.Count - 1
                     lstvw.Items(cnt).Text = lstvw.Items(cnt).Text.Replace(vbCrLf, vbCr)
-                    tStr = """" & lstvw.Items(cnt).Text & """"
+                    tStr = """" & lstvw.Items(cnt).Text.Replace("""", """""") & """"
 
                     xItmSub = lstvw.Items(cnt).SubItems.Count - 1
                     If xItmSub > ColCnt Then xItmSub = ColCnt
@@ -414,7 +414,7 @@ Module Export
                         lstvw.Items(cnt).SubItems(i).Text = lstvw.Items(cnt).SubItems(i).Text.Replace(vbCrLf, vbCr)
 
                         tStr = tStr & My.Application.Culture.TextInfo.ListSeparator
-                        tStr = tStr & """" & lstvw.Items(cnt).SubItems(i).Text & """"
+                        tStr = tStr & """" & lstvw.Items(cnt).SubItems(i).Text.Replace("""", """""") & """"
                     Next
                     xWr.WriteLine(tStr)
                 Next
@@ -584,7 +584,7 @@ Module Export
     ''' </summary>
     Private Sub AddToBodyLine(ByRef BdyLine As String, Txt As String)
         If BdyLine <> "" Then BdyLine = BdyLine & My.Application.Culture.TextInfo.ListSeparator
-        BdyLine = BdyLine & """" & Txt.Replace(vbCrLf, vbCr) & """"
+        BdyLine = BdyLine & """" & Txt.Replace(vbCrLf, vbCr).Replace("""", """""") & """"
     End Sub
 
     Public Sub exportVATRet(lstvw As ListView)
@@ -796,7 +796,7 @@ Module Export
                     With lstvw.Items(cnt)
                         ' Only the company name has its line breaks collapsed; the other fields
                         ' are written as they stand.
-                        Dim coName As String = .Text.Replace(vbCrLf, vbCr)
+                        Dim coName As String = .Text.Replace(vbCrLf, vbCr).Replace("""", """""")
                         Dim vatRgNo As String = .SubItems(1).Text
                         Dim builder As New System.Text.StringBuilder
                         ' Placeholder {0} is the list separator, and {1} to {13} are the thirteen
