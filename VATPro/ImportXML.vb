@@ -48,7 +48,7 @@ Friend Module ImportXML
         SR.Close()
         fs.Close()
 
-        Strip = System.Text.RegularExpressions.Regex.Replace(Strip, " xmlns:[^=]*="".*""", "")
+        Strip = System.Text.RegularExpressions.Regex.Replace(Strip, " xmlns:[^=]*=""[^""]*""", "")
         Strip = System.Text.RegularExpressions.Regex.Replace(Strip, " xmlns=""[^""=]*""", "")
 
         Return Strip
