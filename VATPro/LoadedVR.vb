@@ -14,8 +14,9 @@ Module LoadedVR
     ''' </summary>
     Public Function SetSelectedVR() As Boolean
         Dim L As Long = SelectedVRID
-        Dim F As New frmSetVatReg
-        F.ShowDialog()
+        Using F As New frmSetVatReg
+            F.ShowDialog()
+        End Using
         mainMenu.SetVRCompName()
         Return Not (L = SelectedVRID)
     End Function
