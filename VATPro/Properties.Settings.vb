@@ -504,7 +504,7 @@ Partial Module Properties
             Dim Root As Xml.XmlNode
             Dim Locs, Loc As Xml.XmlNode
 
-            Doc.Load(F)
+            If F.Length > 0 Then Doc.Load(F)
             Root = Doc.DocumentElement
             If Root Is Nothing Then
                 Root = Doc.CreateElement("VATPRO")
