@@ -241,7 +241,11 @@ Partial Module Properties
             Dim Has As Boolean = False
             If Dir(PayrollsFile, FileAttribute.Hidden) <> "" Then
                 Dim xmlDoc As New Xml.XmlDocument
-                xmlDoc.Load(PayrollsFile)
+                Try
+                    xmlDoc.Load(PayrollsFile)
+                Catch ex As Xml.XmlException
+                    Return False
+                End Try
                 Dim nd As Xml.XmlNode = xmlDoc.SelectSingleNode("Payrolls")
                 If Not nd Is Nothing Then
                     If nd.SelectNodes("Payroll").Count > 0 Then Has = True
