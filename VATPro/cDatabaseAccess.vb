@@ -249,14 +249,14 @@ Friend Class cDatabaseAccess
         End Get
     End Property
     ''' <summary>
-    ''' Returns an open connection or Nothing. The caller owns the connection and must close it.
+    ''' Returns an open connection, or throws when it cannot be opened. The caller owns the connection and must close it.
     ''' </summary>
     Protected Function GetConnection() As OleDb.OleDbConnection
         Dim fConStr As String
         Dim Con As OleDb.OleDbConnection = Nothing
 
         ' ConnectionString is read outside the Try, so a missing database file raises its
-        ' exception to the caller. A failure inside Open is swallowed and returns Nothing instead.
+        ' exception to the caller. A failure inside Open is raised to the caller as well.
         fConStr = ConnectionString
 
         Try
@@ -264,6 +264,7 @@ Friend Class cDatabaseAccess
             Con.Open()
         Catch ex As Exception
             Con = Nothing
+            Throw New Exception("Unable to open the database", ex)
         End Try
         Return Con
     End Function
@@ -456,7 +457,7 @@ Friend Class cDatabaseAccess
     End Function
     ''' <summary>
     ''' Returns True when the structure query runs, and throws when it fails. If no connection can
-    ''' be opened, the function still returns True, because of the initial assignment.
+    ''' be opened, GetConnection throws.
     ''' </summary>
     Public Function ValidTable() As Boolean
         Dim Con As OleDb.OleDbConnection
@@ -492,7 +493,7 @@ Friend Class cDatabaseAccess
 
     End Function
     ''' <summary>
-    ''' Counts every row in VPConnector, not just the pending rows GetDataQuery returns. Returns 0
+    ''' Counts every row in VPConnector, not just the pending rows GetDataQuery returns. Throws
     ''' when no connection can be opened.
     ''' </summary>
     Public Function GetNoRecs() As Long
@@ -614,7 +615,7 @@ Friend Class cDatabaseAccess
 
     ''' <summary>
     ''' Resets result columns and moves each row to progress 1. R as Nothing leaves the table alone
-    ''' and returns True. Returns False only when no connection can be opened.
+    ''' and returns True. Throws when no connection can be opened.
     ''' </summary>
     Public Function ClearFields(ByVal R() As cVATImport.VATRow) As Boolean
         Dim Con As OleDb.OleDbConnection
