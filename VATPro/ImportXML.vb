@@ -54,6 +54,15 @@ Friend Module ImportXML
         Return Strip
     End Function
 
+    ''' <summary>
+    ''' A profile name as an XPath string literal, so a name holding an apostrophe still matches.
+    ''' </summary>
+    Public Function XPathLiteral(ByVal s As String) As String
+        If InStr(s, "'") = 0 Then Return "'" & s & "'"
+        If InStr(s, """") = 0 Then Return """" & s & """"
+        Return "concat('" & Replace(s, "'", "', ""'"", '") & "')"
+    End Function
+
     Public Function GetXMLVal(ByVal N As XmlNode, ByVal XP As String) As String
         Dim V As String = ""
 

@@ -201,7 +201,7 @@ Friend MustInherit Class cImportBase
                         For C = 1 To NoOfCols
                             Dim s As String = TrimTxt(WS.Cells(DR, C).text)
                             If s <> "" Then
-                                If HeaderField <> "" Then HeaderField = WS.Cells.Address(DR, C)
+                                If HeaderField = "" Then HeaderField = WS.Cells(DR, C).Address(True, True)
                                 If HSCol < 0 AndAlso Replace(UCase(s), " ", "") = UCheckIncludeCol Then
                                     HSCol = C - 1
 
@@ -590,6 +590,7 @@ Friend MustInherit Class cImportBase
     Protected Function _LoadCSVColsHdr(ByRef F As String, ByRef CF As String, ByRef NR As Long, ByVal Del As String, ByVal DE As Boolean, ByVal Typ As String, Optional ByVal SetMissing As Boolean = False, Optional ByVal PreFix As String = "") As Boolean
         Dim ret As Boolean = False
 
+        Dim Flds As FileIO.TextFieldParser = Nothing
         Try
             Dim RC As Long = 0
             Dim c As Integer
@@ -597,7 +598,7 @@ Friend MustInherit Class cImportBase
             LoadDefMapping()
             ' The header line is read with the same delimiter and quote settings that
             ' SaveCalcDataCSV uses for the data rows.
-            Dim Flds As FileIO.TextFieldParser = New FileIO.TextFieldParser(F)
+            Flds = New FileIO.TextFieldParser(F)
             SC = 0
 
             ' HSCol is a zero-based field index, matching how ValidRow indexes Fld.
@@ -678,6 +679,7 @@ Friend MustInherit Class cImportBase
             Dim I1 As Integer = CInt((NR * 2) - 1)
             IncPBMax(I1)
         Catch ex As Exception
+            If Flds IsNot Nothing Then Flds.Close()
             Throw New Exception(ex.Message, ex)
         End Try
         Return ret
@@ -866,7 +868,7 @@ Friend MustInherit Class cImportBase
                 SNode.Attributes.Append(sa)
                 Node.AppendChild(SNode)
             End If
-            Dim PNode As XmlNode = SNode.SelectSingleNode("Profile[@Name='" & ProfileName & "']")
+            Dim PNode As XmlNode = SNode.SelectSingleNode("Profile[@Name=" & XPathLiteral(ProfileName) & "]")
             If PNode Is Nothing Then
                 PNode = xMLDom.CreateElement("Profile")
                 Dim nn As XmlAttribute = xMLDom.CreateAttribute("Name")
@@ -935,7 +937,7 @@ Friend MustInherit Class cImportBase
 
                 Dim xrd As String = "mappings/section[@Type='" & sn & "']"
 
-                Dim xp As String = xrd & "/Profile[@Name='" & PNm & "']/Map"
+                Dim xp As String = xrd & "/Profile[@Name=" & XPathLiteral(PNm) & "]/Map"
                 Dim Maxz1 As Integer = UBound(DCols)
                 For I As Integer = 0 To Maxz1
                     Dim lvi As New ListViewItem
@@ -1234,7 +1236,7 @@ Friend MustInherit Class cImportBase
                 End Select
 
                 If PFName <> "" Then
-                    Dim xpmap As String = xp & "/Profile[@Name='" & PFName & "']/Map"
+                    Dim xpmap As String = xp & "/Profile[@Name=" & XPathLiteral(PFName) & "]/Map"
                     Dim nsmap As XmlNodeList = xdoc.SelectNodes(xpmap & "[@Field='" & UCase(PNm) & "']/@Src")
                     If nsmap.Count > 0 Then
                         ' If a field has several Map entries, the last one wins here.
@@ -1279,7 +1281,7 @@ Friend MustInherit Class cImportBase
                 End Select
 
                 If PFName <> "" Then
-                    Dim xpmap As String = xp & "/Profile[@Name='" & PFName & "']/Map"
+                    Dim xpmap As String = xp & "/Profile[@Name=" & XPathLiteral(PFName) & "]/Map"
                     Dim Maxz1 As Integer = UBound(DCols)
                     For I As Integer = 0 To Maxz1
                         ' DefMappingName is set only when DCols has at least one entry.
@@ -1634,7 +1636,7 @@ Friend MustInherit Class cImportBase
             For i = 0 To UBound(R)
                 Dim v As String = R(i)
                 If InStr(v, Del) > 0 Then
-                    If Not (v.StartsWith("""") And v.EndsWith("""")) Then v = """" & v & """"
+                    If Not (v.StartsWith("""") And v.EndsWith("""")) Then v = """" & Replace(v, """", """""") & """"
                 End If
                 If i > 0 Then s = s & Del
                 s = s & v

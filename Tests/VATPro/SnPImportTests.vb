@@ -112,7 +112,8 @@ Public Class SnPImportTests
                                      End Sub),
                 Answer("frmCapMap", Sub(D)
                                         Dim M As frmCapMap = D
-                                        M.ProfileName.Text = "Bank"
+                                        ' A name with an apostrophe is saved and found again like any other.
+                                        M.ProfileName.Text = "Bob's bank"
                                         M.chkDef.Checked = True
                                         Click(M, "Yes")
                                     End Sub),
