@@ -802,6 +802,7 @@ Friend Class cImportSnP : Inherits cImportBase
                         flags = DuplicateFlag.Duplicate
                         CheckSales = True
                     End If
+                    .Dispose()
                 End With
             End If
         End If
@@ -865,6 +866,7 @@ Friend Class cImportSnP : Inherits cImportBase
                         UpdateRec = True
                         CheckSalesUpd = True
                     End If
+                    .Dispose()
                 End With
             End If
         End If
@@ -922,6 +924,7 @@ Friend Class cImportSnP : Inherits cImportBase
                         flags = DuplicateFlag.Duplicate
                         CheckPurchase = True
                     End If
+                    .Dispose()
                 End With
             End If
         End If
