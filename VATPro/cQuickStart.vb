@@ -161,16 +161,15 @@ Friend Class cQuickStart
         Public Sub Save(ByRef NoRecs As Long)
             Dim SndrID As String = ""
 
+            ' A pending pair is moved into the list whether or not there is a sender name.
+            If HasVRN Or HasCompName Then
+                Me.SaveReg()
+            End If
             If HasSndrName Then
                 If m_sndrName <> "" Then
                     Dim SndrRec As New LandaVio.SenderRec
                     SndrRec.SenderName = m_sndrName
                     My.Application.DataCon.SaveSenderRec(SndrRec, False)
-                    ' A pending pair is moved into the list only on this path. Without a sender
-                    ' name it is not saved.
-                    If HasVRN Or HasCompName Then
-                        Me.SaveReg()
-                    End If
                     ' Taken after SaveSenderRec, so the registrations carry whatever ID that call
                     ' leaves on the record.
                     SndrID = SndrRec.sndrID
@@ -187,7 +186,7 @@ Friend Class cQuickStart
                         ' becomes "123456789". Anything else is cut to its first nine characters:
                         ' "GB123456789" becomes "GB1234567".
                         VATRec.VRN = Left(VR.VRN, 9)
-                        Dim VAT2 As String = Replace(VR.VRN, " ", "")
+                        Dim VAT2 As String = If(Replace(VR.VRN, " ", ""), "")
                         If System.Text.RegularExpressions.Regex.IsMatch(VAT2, "^[0-9]{9}$") Then
                             VATRec.VRN = VAT2
                         End If

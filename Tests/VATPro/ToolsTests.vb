@@ -17,12 +17,17 @@ Public Class ToolsTests
                                      Click(D, "Import Data")
                                      Dim WB As Microsoft.Office.Interop.Excel.Workbook = New Microsoft.Office.Interop.Excel.Application().Workbooks.Open(IO.Directory.GetFiles(App.DocsFolder, "QS-*.xls").Single())
                                      Dim WS As Microsoft.Office.Interop.Excel.Worksheet = WB.Worksheets(1)
+                                     ' A registration with no sender name is saved, and the information is still asked for.
+                                     WS.Cells(3, 2) = "987654321" : WS.Cells(4, 2) = "Beta Ltd"
+                                     WB.Save()
+                                     Click(D, "Import Data")
                                      WS.Cells(3, 2) = "123 456 782" : WS.Cells(4, 2) = "Acme Ltd" : WS.Cells(5, 2) = "Agent One"
                                      WB.Save()
                                      Click(D, "Import Data")
                                  End Sub),
-                Press("MessageBoxForm", "OK"))
-            Assert.Equal({"   Import Data: Please enter the required information into the spreadsheet and try again."}, Msgs)
+                Press("MessageBoxForm", "OK"), Press("MessageBoxForm", "OK"))
+            Assert.Equal(Enumerable.Repeat("   Import Data: Please enter the required information into the spreadsheet and try again.", 2), Msgs)
+            Assert.Equal("Beta Ltd", Con.GetVATReg(Con.GetvrIDforVRN("987654321")).CompanyName)
             Dim R As LandaVio.VATReg = Con.GetVATReg(Con.GetvrIDforVRN("123456782"))
             Assert.Equal("Acme Ltd", R.CompanyName)
             Assert.Equal(Con.GetSndrIDForSenderName("Agent One"), CLng(R.sndrID))
