@@ -1204,7 +1204,7 @@ Friend Class cVATImport
 
         GetRow2013.PeriodStart = LandaVio.GlobalProcs.FormatXD(GetText(WS, "PeriodStart", {"VAT Period Start Date", "Start Date", "Period Start Date", "Period Start"}, _UseCellName, _IsDataInCols, False, False, "yyyy-MM-dd"))
         GetRow2013.PeriodEnd = LandaVio.GlobalProcs.FormatXD(GetText(WS, "PeriodEnd", {"VAT Period End Date", "End Date", "Period End Date", "Period End"}, _UseCellName, _IsDataInCols, False, False, "yyyy-MM-dd"))
-        GetRow2013.ReturnDueDate = LandaVio.GlobalProcs.FormatXD(GetText(WS, "ReturnDue", {"VAT Return Date", "Return Date", "VAT Return Due Date", "Return Due Date", "Return Due"}, _UseCellName, _IsDataInCols, False, False, "0.00"))
+        GetRow2013.ReturnDueDate = LandaVio.GlobalProcs.FormatXD(GetText(WS, "ReturnDue", {"VAT Return Date", "Return Date", "VAT Return Due Date", "Return Due Date", "Return Due"}, _UseCellName, _IsDataInCols, False, False, "yyyy-MM-dd"))
 
         GetRow2013.VATDueOnOutputs = StripOutSymbols(GetText(WS, "VATDueOnOutputs", {"VAT due in the period on sales and other outputs", "Box 1", "VAT Due On Outputs", "VAT due on sales"}, _UseCellName, _IsDataInCols, False, True, "0.00"))
         GetRow2013.VATDueOnECAcquisitions = StripOutSymbols(GetText(WS, "VATDueOnECAcquisitions", {"VAT due in the period on acquisitions from other member states of the EC", "Box 2", "VAT Due On EC Acquisitions", "VAT due on acquisitions"}, _UseCellName, _IsDataInCols, True, True, "0.00"))

@@ -46,6 +46,15 @@ Public Class VATRetImportTests
                           "123 4567 82|Alpha Ltd|31/03/2024|07/05/2024|£600.00|",
                           "987 6543 21|Beta Ltd|30/06/2024||£60.00|",
                           "987 6543 21|Beta Ltd|31/03/2024|07/05/2024||£200.00"}, Rows(S.lvVATRets))
+            ' With "header not in the first row" on, one return on a labelled sheet below a title,
+            ' its due date read as a date.
+            Global.VATPro.My.MyProject.Application.DataCon.SetProcFuncEnabled("DATAROWS", False)
+            Global.VATPro.My.MyProject.Application.DataCon.SetProcFuncEnabled("NOT1ST", True)
+            Dim Sheet As String()() = {New String() {"Quarterly return"}}.Concat(Headers.Zip(
+                {"987654321", "2024-07-01", "2024-09-30", "2024-11-07", "80", "0", "80", "20", "60", "400", "100", "0", "0"},
+                Function(H, V) New String() {H, V})).ToArray()
+            Assert.Contains("1 record has been imported", Import(S, SnPImportTests.MakeFile("Return.xlsx", Sheet)))
+            Assert.Contains("987 6543 21|Beta Ltd|30/09/2024|07/11/2024|£60.00|", Rows(S.lvVATRets))
             F.Close()
         End Using
     End Sub
