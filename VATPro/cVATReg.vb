@@ -122,6 +122,8 @@ Friend Class cVATReg
 
         End If
 
+        ExcFrm.Dispose()
+        colsForm.Dispose()
         Keys = Nothing
         ' Only a non-CSV NB is deleted. This removes the file produced from a spreadsheet and
         ' leaves a CSV path untouched.
@@ -289,6 +291,10 @@ L0:
             End If
         Else
             'Exists
+            If Len(R.CompanyName) > 50 Then
+                AddExc(E, EC, GetID(SF, R, Ri), "Invalid [Company Name]", "")
+                Validate2013 = False
+            End If
         End If
 
         If Len(R.PrinciplePlaceofBusiness) > 50 Then
