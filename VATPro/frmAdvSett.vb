@@ -440,7 +440,7 @@ Friend Class frmAdvSett
 
     Private Sub CreateTestAgentBtn_Click(sender As Object, e As EventArgs) Handles CreateTestAgentBtn.Click
         Try
-            Dim VatSub As New EvtaNor.cVATSub(My.Application.DataCon, SToB(SERVSTAT), Nothing, True, UserSettingsFile, xmlPath, SerNo, PinNo, LicNo, Me.Width, Me.Height, My.Application.Info.ProductName, My.Application.Info.Version.ToString, False)
+            Dim VatSub As New EvtaNor.cVATSub(My.Application.DataCon, chkMTDTest.Checked, Nothing, True, UserSettingsFile, xmlPath, SerNo, PinNo, LicNo, Me.Width, Me.Height, My.Application.Info.ProductName, My.Application.Info.Version.ToString, False)
             Dim NU As EvtaNor.NewAUser = VatSub.CreateATestUSer
 
             If NU IsNot Nothing Then
