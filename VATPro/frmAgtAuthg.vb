@@ -32,9 +32,13 @@ Public Class frmAgtAuthg
     Public Sub Finish(ByVal API As EvtaNor.cVATSub, ByVal Proc As EvtaNor.cVATSub.Process, ByVal RV As Boolean)
         ' Finish is raised on the worker thread, so re-enter on the UI thread before touching any
         ' form. Invoke blocks the worker until the report dialog closes.
+        If Me.IsDisposed OrElse Not Me.IsHandleCreated Then Return
         If Me.InvokeRequired Then
             Dim F As New dlg_Finish(AddressOf Finish)
-            Me.Invoke(F, New Object() {API, Proc, RV})
+            Try
+                Me.Invoke(F, New Object() {API, Proc, RV})
+            Catch ex As InvalidOperationException When Me.IsDisposed OrElse Not Me.IsHandleCreated
+            End Try
             Return
         End If
         Select Case Proc
