@@ -238,6 +238,8 @@ Friend Class frmColHdrs
                 End If
 
             End If
+        Next
+        For Each lvi In Me.lvPairings.Items
             ' Profile rows are matched to system fields by key, using this field's display text.
             If FrmSel.lvPairings.Items.ContainsKey(lvi.Text) Then
 
