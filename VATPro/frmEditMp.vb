@@ -73,6 +73,7 @@ Friend Class frmEditMp
 			Exit Sub
 		End If
 		_ProfileName = selProf.Ref
+		_CurrName = selProf.Ref
 		PopulateMappingProf(lvPairings, selProf.Ref, SpreadSheetName)
 	End Sub
 
@@ -122,7 +123,7 @@ Friend Class frmEditMp
 				mpg.AppendChild(secNd)
 			End If
 			Dim ProfNd As Xml.XmlNode
-			ProfNd = secNd.SelectSingleNode("Profile[@Name='" & ProfileName & "']")
+			ProfNd = secNd.SelectSingleNode("Profile[@Name=" & XPathLiteral(ProfileName) & "]")
 			If ProfNd Is Nothing Then
 				ProfNd = res.CreateElement("Profile")
 				Dim attrN As Xml.XmlAttribute = res.CreateAttribute("Name")
@@ -190,7 +191,7 @@ Friend Class frmEditMp
 				mpg.AppendChild(secNd)
 			End If
 			Dim ProfNd As Xml.XmlNode
-			ProfNd = secNd.SelectSingleNode("Profile[@Name='" & ProfileName & "']")
+			ProfNd = secNd.SelectSingleNode("Profile[@Name=" & XPathLiteral(ProfileName) & "]")
 			If ProfNd Is Nothing Then
 				ProfNd = res.CreateElement("Profile")
 				Dim attrN As Xml.XmlAttribute = res.CreateAttribute("Name")
@@ -239,8 +240,12 @@ Friend Class frmEditMp
 				mpg.AppendChild(secNd)
 			End If
 			Dim ProfNd As Xml.XmlNode
-			ProfNd = secNd.SelectSingleNode("Profile[@Name='" & ProfileName & "']")
+			ProfNd = secNd.SelectSingleNode("Profile[@Name=" & XPathLiteral(ProfileName) & "]")
 			If Not ProfNd Is Nothing Then secNd.RemoveChild(ProfNd)
+			If IsDef Then
+				Dim defAt As Xml.XmlAttribute = secNd.Attributes("Default")
+				If Not defAt Is Nothing AndAlso defAt.Value = ProfileName Then secNd.Attributes.Remove(defAt)
+			End If
 			res.Save(MapPath)
 			Return True
 		Catch ex As Exception
@@ -260,7 +265,7 @@ Friend Class frmEditMp
 				Dim res As New Xml.XmlDocument
 				res.Load(MapPath)
 				Dim secPath As String = "mappings/section[@Type='" & prName & "']"
-				Dim SrPath As String = secPath & "/Profile[@Name='" & PNm & "']/Map"
+				Dim SrPath As String = secPath & "/Profile[@Name=" & XPathLiteral(PNm) & "]/Map"
 				' Hdrs must hold at least as many entries as SpreadSheetName for the checked
 				' option, because the bound comes from SpreadSheetName and Hdrs is indexed with
 				' it.
@@ -359,6 +364,7 @@ Friend Class frmEditMp
 		If f.CanContinue = True Then
 			' A new profile starts with no Map entries; IsDef also makes it the section default.
 			UpdateProf(f.PrfName, f.IsDef)
+			_CurrName = f.PrfName
 			ListMappings(lstH)
 			showProfile()
 		End If
