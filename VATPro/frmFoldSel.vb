@@ -58,11 +58,15 @@ ErrHandler:
 		My.Forms.frmFoldSelNew.Path = NewPath
 		My.Forms.frmFoldSelNew.ShowDialog()
 		If My.Forms.frmFoldSelNew.IsOK Then
+			On Error GoTo ErrHandler
 			NewPath = NewPath & My.Forms.frmFoldSelNew.Folder
 			MkDir(NewPath)
 			Dir1.Path = NewPath
 			Text1.Text = NewPath
 		End If
+		Exit Sub
+ErrHandler:
+		DispErr()
 	End Sub
 
 	Private Sub OkBtn_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OkBtn.Click
