@@ -39,7 +39,9 @@ Friend Class frmRetLiab
             MsgBox("Please enter a valid return from date", vbExclamation, "   Invalid Selection")
         ElseIf Not Date.TryParse(toDt.Text, edt) Then
             MsgBox("Please enter a valid return to date", vbExclamation, "   Invalid Selection")
-        ElseIf CDate(edt) >= sdt.AddYears(1) Then
+        ElseIf edt < sdt Then
+            MsgBox("The return to date cannot be earlier than the return from date", vbExclamation, "   Invalid Selection")
+        ElseIf (edt - sdt).TotalDays > 365 Then
             MsgBox("The return to date cannot be more than 365 days after the return from date", vbExclamation, "   Invalid Selection")
         Else
             If LoadedVR.SelectedVRID > 0 Then
