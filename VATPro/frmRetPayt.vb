@@ -37,6 +37,8 @@ Friend Class frmRetPayt
             MsgBox("Please enter a valid return from date", MsgBoxStyle.Exclamation, "   Invalid Selection")
         ElseIf (Date.TryParse(toDt.Text, edt) = False) Then
             MsgBox("Please enter a valid return to date", MsgBoxStyle.Exclamation, "   Invalid Selection")
+        ElseIf (Date.Compare(edt, sdt) < 0) Then
+            MsgBox("The return to date cannot be earlier than the return from date", MsgBoxStyle.Exclamation, "   Invalid Selection")
         ElseIf (Date.Compare(edt, sdt.AddYears(1)) >= 0) Then
             MsgBox("The return to date cannot be more than 365 days after the return from date", MsgBoxStyle.Exclamation, "   Invalid Selection")
         Else
