@@ -44,6 +44,11 @@ Friend Class frmRetReturns
             Exit Sub
         End If
 
+        If edt < sdt Then
+            MsgBox("The return to date cannot be earlier than the return from date", vbExclamation, "   Invalid Selection")
+            Exit Sub
+        End If
+
         ' Allows exactly one calendar year, so 1 Jan 2024 to 1 Jan 2025 (366 days) passes and 2
         ' Jan 2025 fails.
         If edt > sdt.AddYears(1) Then
