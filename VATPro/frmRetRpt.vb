@@ -46,10 +46,11 @@ Friend Class frmRetRpt
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         If lvSucc.SelectedItems.Count = 1 Then
-            Dim vrs As vatRetSum = New vatRetSum
-            vrs.Ret = RetFromLVItem(lvSucc.SelectedItems(0))
-            vrs.LoadData()
-            vrs.ShowDialog()
+            Using vrs As vatRetSum = New vatRetSum
+                vrs.Ret = RetFromLVItem(lvSucc.SelectedItems(0))
+                vrs.LoadData()
+                vrs.ShowDialog()
+            End Using
         End If
     End Sub
 
