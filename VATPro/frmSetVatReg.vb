@@ -49,13 +49,13 @@ Friend Class frmSetVatReg
             Dim i2 As Integer = 0
             If lvVRS.SelectedItems.Count > 0 Then i2 = lvVRS.SelectedItems(i2).Index + 1
             If i2 >= lvVRS.Items.Count Then i2 = lvVRS.Items.Count - 1
-            lvVRS.Items(i2).Selected = True
+            If lvVRS.Items.Count > 0 Then lvVRS.Items(i2).Selected = True
             e.Handled = True
         ElseIf e.KeyCode = Keys.Up Then
             Dim i2 As Integer = lvVRS.Items.Count - 1
             If lvVRS.SelectedItems.Count > 0 Then i2 = lvVRS.SelectedItems(0).Index - 1
             If i2 < 0 Then i2 = 0
-            lvVRS.Items(i2).Selected = True
+            If lvVRS.Items.Count > 0 Then lvVRS.Items(i2).Selected = True
             e.Handled = True
         End If
     End Sub
