@@ -308,6 +308,7 @@ ErrHand:
                 itm = lvSenders.Items.Add(SenderObj.SenderName)
             End If
             itm.Tag = CStr(SenderObj.sndrID)
+            itm.Name = CStr(SenderObj.sndrID)
             itm.Text = SenderObj.SenderName
         Else
             ChkTouched = False
