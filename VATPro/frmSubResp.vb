@@ -25,9 +25,9 @@ Friend Class frmSubResp
         chkMTD.Checked = SToB(resp.IsMTDSub)
 
         ' All three panels share one spot in the group box, so these flags alone decide what
-        ' shows. The hidden MTD checkbox drives the choice.
-        pnlMTD.Visible = chkMTD.Checked
-        pnlNonMTD.Visible = Not chkMTD.Checked
+        ' shows. The success flag and the hidden MTD checkbox drive the choice.
+        pnlMTD.Visible = chkMTD.Checked AndAlso SToB(resp.IsSuccess)
+        pnlNonMTD.Visible = Not chkMTD.Checked AndAlso SToB(resp.IsSuccess)
         pnlError.Visible = Not SToB(resp.IsSuccess)
 
         ' Fill in the panels if we are successful, otherwise display error message
