@@ -186,7 +186,7 @@ eRR_ON_ERROR:
         Dim Index As Short = Asc(eventArgs.KeyChar)
         ' Backslash is dropped from these boxes; VRN also passes through Nbr_KeyPress.
         If eventArgs.KeyChar = "\" Then Index = 0
-        eventArgs.KeyChar = Chr(Index)
+        If Index = 0 Then eventArgs.KeyChar = Chr(0)
         If Index = 0 Then eventArgs.Handled = True
     End Sub
 
@@ -708,14 +708,14 @@ eRR_ON_ERROR:
     ''' <summary>
     ''' One handler serves both search boxes and the inactive checkbox, so the list is re-queried on
     ''' every keystroke. Setting Selected already raises ItemSelectionChanged, which runs
-    ''' lvSenders_ItemClick before srching is set. The explicit call then acts only if that first
+    ''' lvSenders_ItemClick while srching is set. The explicit call then acts only if that first
     ''' call did not load the row.
     ''' </summary>
     Private Sub findCName_TextChanged(sender As Object, e As EventArgs) Handles findCName.TextChanged, findVRN.TextChanged, chkIncInAct.CheckedChanged
         PopLV()
         If lvSenders.Items.Count = 1 Then
-            lvSenders.Items(0).Selected = True
             srching = True
+            lvSenders.Items(0).Selected = True
             lvSenders_ItemClick(lvSenders.Items(0))
             srching = False
         End If

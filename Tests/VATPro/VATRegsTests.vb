@@ -14,6 +14,12 @@ Public Class VATRegsTests
             Con.SaveSenderRec(S, False)
             Dim F As New frmVATRegs
             F.PrepForm() : F.ShowSenderSelect() : F.Show()
+            ' A typed letter outside the ANSI code page is kept; a backslash is dropped.
+            Dim Keys = {"Ł"c, "\"c}.Select(Function(C) New KeyPressEventArgs(C)).ToArray()
+            For Each K As KeyPressEventArgs In Keys
+                GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F.CompName, {K})
+            Next
+            Assert.Equal({"Ł False", ChrW(0) & " True"}, Keys.Select(Function(K) K.KeyChar & " " & K.Handled))
             F.VRN.Text = "123456782"
             Assert.Equal({"   Missing Value: Please enter a company name"}, Run(Sub() F.SaveBtn.PerformClick(), Press("MessageBoxForm", "OK")))
             F.CompName.Text = "Acme Ltd" : F.VRN.Text = ""
