@@ -90,6 +90,7 @@ Friend Class scrSales
             ElseIf frm.Updated Then
                 UpdateItm(lvSales, frm.salesRec, frm.VR_CompName, frm.VR_VRN)
             End If
+            frm.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
@@ -163,5 +164,6 @@ Friend Class scrSales
         frm.ShowDialog()
         ' The menu's Refs are copied back however the dialog closes.
         mainMenu.SalesRefs = frm.Refs
+        frm.Dispose()
     End Sub
 End Class
