@@ -145,7 +145,7 @@ Friend Class selectVatReg
         findPRef.Text = ""
         ' Each cleared field fires its own change event. The last PopLV covers the case where
         ' nothing changed.
-        chkIncDereg.Checked = False
+        If chkIncDereg.Visible Then chkIncDereg.Checked = False
         Call PopLV()
     End Sub
 End Class
