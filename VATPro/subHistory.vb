@@ -276,11 +276,17 @@ Friend Class subHistory
                 tName = AppDataPath & "\"
                 Dim dataType As String = "VATRET"
                 If tpl.PrepPrinter(PRINTRETSINGLEDOC, lvHist.SelectedItems.Count, True) Then
-                    Dim sqlLoad As String = lvHist.SelectedItems(0).Tag
-                    Dim pdfData As VatRetData = My.Application.DataCon.GetVATRetPRintData(cLongS(sqlLoad))
-                    If tpl.LoadTemplate(GetVRTmpName(pdfData.ToDate), XOffSet(dataType), YOffSet(dataType)) Then
-                        tpl.PrintVatRet(pdfData)
-                    End If
+                    ' Several returns go into one document when single-document printing is chosen.
+                    Dim OneDoc As Boolean = tpl.SingleDoc And lvHist.SelectedItems.Count > 1
+                    If OneDoc Then tpl.SingleDocPrintVRetInit(lvHist.SelectedItems.Count, dataType)
+                    For i As Integer = 0 To lvHist.SelectedItems.Count - 1
+                        Dim sqlLoad As String = lvHist.SelectedItems(i).Tag
+                        Dim pdfData As VatRetData = My.Application.DataCon.GetVATRetPRintData(cLongS(sqlLoad))
+                        If tpl.LoadTemplate(GetVRTmpName(pdfData.ToDate), XOffSet(dataType), YOffSet(dataType)) Then
+                            If OneDoc Then tpl.SingleDocPrintVRet(i, pdfData) Else tpl.PrintVatRet(pdfData)
+                        End If
+                    Next
+                    If OneDoc Then tpl.SingleDocPrintVRetEnd()
                     tpl.ResetProg()
                 End If
 

@@ -71,6 +71,11 @@ Public Class VATRetHistoryTests
             Assert.Contains("(Box 2 - VAT due in the period on acquisitions of goods made in Northern) Tj", Printed)
             Assert.Contains("(Alpha Ltd) Tj", Printed)
             Assert.Contains("(£600.00) Tj", Printed)
+            ' With a second return chosen too, each prints.
+            F.lvHist.Items("3").Selected = True
+            Dim Both As String() = TestData.Printed("VAT Return *.pdf", Sub() F.PrintToPdfBtn.PerformClick())
+            Assert.Equal(2, Both.Length)
+            Assert.Contains(Both, Function(P) IO.Path.GetFileName(P).StartsWith("VAT Return 987654321"))
 
             Dim Out As String = SnPListTests.ExportFolder()
             F.ExpToExcBtn.PerformClick()
