@@ -41,6 +41,7 @@ Partial Friend Class ucFolder
             Folder = F.Path
             RaiseEvent FolderChanged(Me, Nothing)
         End If
+        F.Dispose()
         F = Nothing
     End Sub
 
