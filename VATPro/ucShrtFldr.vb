@@ -49,6 +49,7 @@ Friend Class ucShrtFldr
             SetDefPth(F.Path)
             RaiseEvent FolderChanged(Me, Nothing)
         End If
+        F.Dispose()
         F = Nothing
     End Sub
     Private Sub OpenFolderBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenFolderBtn.Click
