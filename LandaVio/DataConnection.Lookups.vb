@@ -22,6 +22,7 @@ Partial Public Class DataConnection
                 ' reader order.
                 cb.Items.Insert(i - 1, New Lists.ListFld(GetTextTest(rdr, "CompanyName", "VAT reg " & CStr(i)), cLongS(GetTextTest(rdr, "vrID"))))
             End While
+            rdr.Close()
         Catch ex As Exception
             If rdr IsNot Nothing Then rdr.Close()
             ShowErr(ex)
@@ -47,6 +48,7 @@ Partial Public Class DataConnection
             While rdr.Read
                 lst.Add(cIntS(GetTextTest(rdr, "vrID")), GetTextTest(rdr, "CompanyName"))
             End While
+            rdr.Close()
         Catch ex As Exception
             If rdr IsNot Nothing Then rdr.Close()
             ShowErr(ex)
@@ -65,6 +67,7 @@ Partial Public Class DataConnection
                 i += 1
                 cb.Items.Insert(i - 1, New Lists.ListFld(GetTextTest(rdr, "SenderName", "Sender " & CStr(i)), cLongS(GetTextTest(rdr, "sndrID"))))
             End While
+            rdr.Close()
         Catch ex As Exception
             If rdr IsNot Nothing Then rdr.Close()
             ShowErr(ex)
@@ -108,6 +111,7 @@ Partial Public Class DataConnection
                 i += 1
                 cb.Items.Insert(i - 1, New Lists.ListFld(GetTextTest(rdr, "SenderName", "Sender " & CStr(i)), cLongS(GetTextTest(rdr, "sndrID"))))
             End While
+            rdr.Close()
         Catch ex As Exception
             If rdr IsNot Nothing Then rdr.Close()
             ShowErr(ex)
@@ -132,6 +136,7 @@ Partial Public Class DataConnection
                 i += 1
                 cb.Items.Insert(i - 1, New Lists.ListFld(GetTextTest(rdr, "SenderName", "Sender " & CStr(i)), cLongS(GetTextTest(rdr, "sndrID"))))
             End While
+            rdr.Close()
         Catch ex As Exception
             If rdr IsNot Nothing Then rdr.Close()
             ShowErr(ex)
@@ -153,6 +158,7 @@ Partial Public Class DataConnection
                 i += 1
                 Lst.Items.Insert(i - 1, New Lists.ListFld(GetTextTest(rdr, "CompanyName", "VAT reg " & CStr(i)), cLongS(GetTextTest(rdr, "vrID"))))
             End While
+            rdr.Close()
         Catch ex As Exception
             If rdr IsNot Nothing Then rdr.Close()
             ShowErr(ex)
@@ -177,6 +183,7 @@ Partial Public Class DataConnection
                 i += 1
                 Lst.Items.Insert(i - 1, New Lists.ListFld(GetTextTest(rdr, "addInRef"), cLongS(GetTextTest(rdr, "aiID"))))
             End While
+            rdr.Close()
         Catch ex As Exception
             If rdr IsNot Nothing Then rdr.Close()
             ShowErr(ex)
