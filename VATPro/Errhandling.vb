@@ -41,7 +41,7 @@ Module Errhandling
 
         Dim msg As String
         msg = "Note the error and request help" & vbCrLf & "Source : " & ex.Source & vbCrLf & _
-            "Description : " & Err().Description
+            "Description : " & ex.Message
         MsgBox(msg, MsgBoxStyle.Exclamation, "  Error Occured")
 
     End Sub
