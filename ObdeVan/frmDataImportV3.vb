@@ -76,6 +76,7 @@ Public Class frmDataImportV3
         f.ShowDialog()
 
         If f.IsOK Then SelectedVRID = f.vrID
+        f.Dispose()
 
     End Sub
 
@@ -89,6 +90,7 @@ Public Class frmDataImportV3
     End Sub
 
     Private Sub OKBtn_Click(sender As Object, e As EventArgs) Handles OKBtn.Click
+        If IsProcessing Then Exit Sub
 
         Try
             Dim vrID As Long = SelectedVRID
