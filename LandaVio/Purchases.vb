@@ -441,12 +441,12 @@ Public Class Purchases
             If m_grossAmt <> 0 Then nTouched += 1                   ' gross amount
             If m_vatRate <> "" Then nTouched += 1                   ' vat rate
             If m_purchaseNotes <> "" Then nTouched += 1             ' notes
-            If m_toECMbrState <> "" Then nTouched += 1              ' to ECMbr code
+            If m_toECMbrState <> "" AndAlso m_toECMbrState <> "False" Then nTouched += 1 ' to ECMbr code
             ' Recoverable and non-recoverable VAT each count on their own, so a record holding
             ' only 3.20 of non-recoverable VAT is not blank.
             If m_RecVAT <> 0 Then nTouched += 1                     ' recoverable VAT
             If m_NonRecVAT <> 0 Then nTouched += 1                  ' non-recoverable VAT
-            If m_OverSeasServTxn <> "" Then nTouched += 1           ' Overseas Services Txn
+            If m_OverSeasServTxn <> "" AndAlso m_OverSeasServTxn <> "False" Then nTouched += 1 ' Overseas Services Txn
             If m_PaytDate <> "" Then nTouched += 1                  ' payment date
             If m_ImportID <> "" Then nTouched += 1                  ' import ID
             If m_TxnCode <> "" Then nTouched += 1                   ' TxnCode
