@@ -49,7 +49,7 @@ Module Validation
     ''' Nine digits, spaces ignored.
     ''' </summary>
     Public Function ValidateVRN(ByVal S As String) As Boolean
-        Return Regex.IsMatch(Replace(Trim(S), " ", ""), "^[0-9]{9}$")
+        Return Regex.IsMatch(If(Replace(Trim(S), " ", ""), ""), "^[0-9]{9}$")
     End Function
 
     ''' <summary>
