@@ -55,6 +55,10 @@ Friend Class frmRetOblig
             End If
         End If
         If HasSDT And HasEDT Then
+            If edt < sdt Then
+                MsgBox("The return to date cannot be earlier than the return from date", vbExclamation, "   Invalid Selection")
+                Exit Sub
+            End If
             ' AddYears keeps the day and month, so the to date may fall exactly one year after the
             ' from date, but not a day later.
             If edt > sdt.AddYears(1) Then

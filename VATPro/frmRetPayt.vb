@@ -39,7 +39,7 @@ Friend Class frmRetPayt
             MsgBox("Please enter a valid return to date", MsgBoxStyle.Exclamation, "   Invalid Selection")
         ElseIf (Date.Compare(edt, sdt) < 0) Then
             MsgBox("The return to date cannot be earlier than the return from date", MsgBoxStyle.Exclamation, "   Invalid Selection")
-        ElseIf (Date.Compare(edt, sdt.AddYears(1)) >= 0) Then
+        ElseIf ((edt - sdt).TotalDays > 365) Then
             MsgBox("The return to date cannot be more than 365 days after the return from date", MsgBoxStyle.Exclamation, "   Invalid Selection")
         Else
             If (LoadedVR.SelectedVRID > 0) Then
