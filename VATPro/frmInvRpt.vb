@@ -158,12 +158,16 @@ Friend Class frmInvRpt
     ''' </summary>
     Public Sub Finish(ByVal API As EvtaNor.cVATSub, ByVal Proc As EvtaNor.cVATSub.Process, ByVal RV As Boolean)
         'This sub will run in a new thread; therefore, cannot access ANY form control direct
+        If Me.IsDisposed OrElse Not Me.IsHandleCreated Then Exit Sub
         If Me.InvokeRequired Then
             Dim del As New dlg_Finish(AddressOf Finish)
             Dim args() As Object = {API, Proc, RV}
             ' Invoke blocks the worker until this handler has run on the UI thread. Exit Sub stops
             ' the body from also running on the worker.
-            Me.Invoke(del, args)
+            Try
+                Me.Invoke(del, args)
+            Catch ex As InvalidOperationException When Me.IsDisposed OrElse Not Me.IsHandleCreated
+            End Try
             Exit Sub
         End If
 
