@@ -427,12 +427,14 @@ eRR_ON_ERROR:
             Else
                 LI = lvSenders.Items.Add(SenderObj.CompanyName)
                 LI.Tag = CStr(SenderObj.ID)
+                LI.Name = CStr(SenderObj.ID)
                 LI.Text = FormatVRN(SenderObj.VRN)
                 LI.SubItems.Add(SenderObj.CompanyName)
             End If
         Else
             LI = lvSenders.Items.Add(SenderObj.CompanyName)
             LI.Tag = CStr(SenderObj.ID)
+            LI.Name = CStr(SenderObj.ID)
             LI.Text = FormatVRN(SenderObj.VRN)
             LI.SubItems.Add(SenderObj.CompanyName)
         End If
