@@ -151,7 +151,7 @@ ErrHand:
         '**********************************************
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         If eventArgs.KeyChar = "\" Then KeyAscii = 0
-        eventArgs.KeyChar = Chr(KeyAscii)
+        If KeyAscii = 0 Then eventArgs.KeyChar = Chr(0)
         If KeyAscii = 0 Then
             eventArgs.Handled = True
         End If
