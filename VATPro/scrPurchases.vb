@@ -101,6 +101,7 @@ Friend Class scrPurchases
             ElseIf f.Updated Then
                 UpdateItm(Me.lvPurchases, f.PurchasesRec, f.VR_CompName, f.VR_VRN)
             End If
+            f.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
@@ -175,6 +176,7 @@ Friend Class scrPurchases
         f.ShowDialog()
         ' Refs are copied back after the dialog closes, so changes made in it are kept.
         mainMenu.PurcRefs = f.Refs
+        f.Dispose()
     End Sub
 
     Private Sub findInvNo_TextChanged(sender As Object, e As EventArgs) Handles findInvNo.TextChanged
