@@ -796,11 +796,13 @@ Partial Public Class cVATSub
             request.Method = "DELETE"
         ElseIf (data <> "") Then
             request.Method = "POST"
-            Dim requestStream As Stream = request.GetRequestStream()
-            Dim writer As StreamWriter = New StreamWriter(requestStream)
-            writer.Write(data)
-            writer.Close()
-            requestStream.Close()
+            Using requestStream As Stream = request.GetRequestStream()
+                Using writer As StreamWriter = New StreamWriter(requestStream)
+                    writer.Write(data)
+                    writer.Close()
+                End Using
+                requestStream.Close()
+            End Using
         Else
             request.Method = "GET"
         End If
@@ -914,11 +916,13 @@ Partial Public Class cVATSub
         request.ContentType = "application/x-www-form-urlencoded"
         Dim data As String = "client_secret=" & Me.Secret & "&client_id=" & Me.Identity & "&grant_type=client_credentials"
 
-        Dim requestStream As Stream = request.GetRequestStream()
-        Dim writer As New StreamWriter(requestStream)
+        Using requestStream As Stream = request.GetRequestStream()
+            Using writer As New StreamWriter(requestStream)
 
-        writer.Write(data)
-        writer.Close()
+                writer.Write(data)
+                writer.Close()
+            End Using
+        End Using
 
         Try
             ' The answer is closed once read, which frees its connection for the next request.
