@@ -117,7 +117,7 @@ Public Module SnPForms
         Raise(Box, "OnValidated", EventArgs.Empty)
     End Sub
 
-    Private Sub Raise(C As Control, Handler As String, E As EventArgs)
+    Public Sub Raise(C As Control, Handler As String, E As EventArgs)
         GetType(Control).GetMethod(Handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(C, {E})
     End Sub
 

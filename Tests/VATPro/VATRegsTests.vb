@@ -17,7 +17,7 @@ Public Class VATRegsTests
             ' A typed letter outside the ANSI code page is kept; a backslash is dropped.
             Dim Keys = {"Ł"c, "\"c}.Select(Function(C) New KeyPressEventArgs(C)).ToArray()
             For Each K As KeyPressEventArgs In Keys
-                GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F.CompName, {K})
+                Raise(F.CompName, "OnKeyPress", K)
             Next
             Assert.Equal({"Ł False", ChrW(0) & " True"}, Keys.Select(Function(K) K.KeyChar & " " & K.Handled))
             F.VRN.Text = "123456782"
