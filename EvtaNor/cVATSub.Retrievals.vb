@@ -141,12 +141,10 @@ Partial Public Class cVATSub
                         If lst IsNot Nothing Then
                             If Not Pb Is Nothing Then Pb.IncPB("Retrieving Returns")
                             doagain = False
-                            ' The whole For Each repeats when doagain is True after the last key,
-                            ' so a retry starts again at the first period key. Each later key
-                            ' resets doagain, so only the last key's result decides whether the
-                            ' list is run again.
-                            Do
-                                For Each o In lst
+                            ' Each period key is asked for again after one forced token refresh on
+                            ' a 401; a second 401 for the same key is reported.
+                            For Each o In lst
+                                Do
                                     Dim ret As ResponseStat
 
                                     ret = RetrieveReturn(auth, o.PKey)
@@ -209,8 +207,8 @@ Partial Public Class cVATSub
                                             anyreturns = True
                                             doagain = False
                                     End Select
-                                Next
-                            Loop While doagain
+                                Loop While doagain
+                            Next
                         End If
 
                         ' Reached when no return succeeded and no error was reported, for example
